@@ -1,0 +1,63 @@
+Partial Class FrmIntroduzirOrcamento
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GridExcel As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Tb_Versao As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Tb_Ref As System.Windows.Forms.TextBox
+    Friend WithEvents lb_Codigo As System.Windows.Forms.Label
+    Friend WithEvents Tb_Proposta As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Bt_Prop As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Tb_Projeto As System.Windows.Forms.TextBox
+    Friend WithEvents Tb_Cliente As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents dtp_Data As System.Windows.Forms.DateTimePicker
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents bt_Art As System.Windows.Forms.Button
+    Friend WithEvents Tb_Art As System.Windows.Forms.TextBox
+    Friend WithEvents Tb_Descr As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Tb_Quant As System.Windows.Forms.TextBox
+    Friend WithEvents lb_Custo As System.Windows.Forms.Label
+    Friend WithEvents lb_Venda As System.Windows.Forms.Label
+    Friend WithEvents Tb_Custo As System.Windows.Forms.TextBox
+    Friend WithEvents Tb_Venda As System.Windows.Forms.TextBox
+    Friend WithEvents bt_Unidade As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Tb_Un As System.Windows.Forms.TextBox
+    Friend WithEvents bt_Canc_Item As System.Windows.Forms.Button
+    Friend WithEvents bt_Validar As System.Windows.Forms.Button
+    Friend WithEvents Tb_TotalCusto As System.Windows.Forms.TextBox
+    Friend WithEvents Tb_Total As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Tb_Cap As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Tb_Artigo As System.Windows.Forms.TextBox
+    Friend WithEvents cb_Total As System.Windows.Forms.CheckBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Tb_Local As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Tb_MrgP As System.Windows.Forms.TextBox
+    Friend WithEvents Tb_MrgV As System.Windows.Forms.TextBox
+    Friend WithEvents Bt_Conf As System.Windows.Forms.Button
+    Friend WithEvents Bt_Cancelar As System.Windows.Forms.Button
+    Friend WithEvents Bt_Anular As System.Windows.Forms.Button
+    Friend WithEvents Bt_sair As System.Windows.Forms.Button
+    Friend WithEvents Bt_Marcar As System.Windows.Forms.Button
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents tb_TotalVA As System.Windows.Forms.TextBox
+    Friend WithEvents Tb_TotalLiq As System.Windows.Forms.TextBox
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Cb_IVA As System.Windows.Forms.ComboBox
+
+End Class
