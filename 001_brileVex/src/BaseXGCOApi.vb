@@ -1,0 +1,5 @@
+''' <summary>
+''' The program's connector to the ERP (Variaveis.mApiXGCO).
+''' </summary>
+Public Class BaseXGCOApi
+End Class

@@ -1,0 +1,42 @@
+Imports Xunit
+Imports brileVex
+
+Public Class BrileVexTests
+    <Fact>
+    Public Sub NovaChaveComecaComSerieNothingETextosVazios()
+        Dim k As New VelvovoDocComKey
+        Assert.Null(k.Serie)
+        Assert.Equal("", k.TipoDocumento)
+        Assert.Equal("", k.Sector)
+    End Sub
+
+    <Fact>
+    Public Sub ConstrutorDeQuatroArgumentosDefineSoAChave()
+        Dim k As New VelvovoDocComKey("FA", "A", 12, 2024)
+        Assert.Equal("FA", k.TipoDocumento)
+        Assert.Equal("A", k.Serie)
+        Assert.Equal(12, k.Numero)
+        Assert.Equal(2024, k.Ano)
+        Assert.Equal("", k.Sector)
+        Assert.False(k.Finaliza)
+        Assert.False(k.Imprime)
+        Assert.False(k.GeraMovContabilisticos)
+        Assert.Null(k.Data)
+        Assert.Null(k.DirecaoMovimento)
+    End Sub
+
+    <Fact>
+    Public Sub ReloadComecaFalse()
+        Assert.False(New DocComInserirOpcoes().Reload)
+    End Sub
+
+    <Fact>
+    Public Sub CadaLadoDoParEUmaChaveNovaPropria()
+        Dim p As New VelvovoDocComKeyPar
+        Assert.NotNull(p.Origem)
+        Assert.NotNull(p.Destino)
+        Assert.NotSame(p.Origem, p.Destino)
+        p.Origem.Numero = 5
+        Assert.Equal(0, p.Destino.Numero)
+    End Sub
+End Class
