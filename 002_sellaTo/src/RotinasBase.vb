@@ -111,7 +111,7 @@ Module RotinasBase
         Else
             ' The parts are not zero-padded, so month 3 at 9:07 gives "-3-" and "9:7:0", and style
             ' 102 is what reads this text as year-month-day.
-            sTemp = "Convert(DateTime, '" + CStr(Year(oIn)) + "-" + CStr(Month(oIn)) + "-" + CStr(Day(oIn)) + " " + CStr(Hour(oIn)) + ":" + CStr(Minute(oIn)) + ":" + CStr(Second(oIn)) + "', 102)"
+            sTemp = "Convert(DateTime, '" + CStr(Year(oIn)) + "-" + CStr(Month(oIn)) + "-" + CStr(DateAndTime.Day(oIn)) + " " + CStr(Hour(oIn)) + ":" + CStr(Minute(oIn)) + ":" + CStr(Second(oIn)) + "', 102)"
         End If
         Return CStr(sTemp)
     End Function

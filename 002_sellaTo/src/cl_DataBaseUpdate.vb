@@ -362,7 +362,7 @@ Public Class cl_DataBaseUpdate
         '*Autos
         '*************
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Autos]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Autos]( "
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,    [NoAuto] [Int] Not NULL,    [DataAuto] [DateTime] NULL,    [DocERP] [nvarchar](50) NULL, "
         mySql = mySql & " [Estado] [smallint] NULL,    [DataAprovacao] [DateTime] NULL,    [DataFatura] [DateTime] NULL, [Tipo] [smallint] NOT NULL, "
         ' An auto is identified by work, number and Tipo together. The same NoAuto can therefore
@@ -375,7 +375,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Autos_Lin]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Autos_Lin]( "
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,    [NoAuto] [Int] Not NULL,    [NumLinha] [smallint] Not NULL,    [QuantAuto] [money] NULL, "
         mySql = mySql & " [TotalAuto] [money] NULL, [Tipo] [smallint] NOT NULL, "
         ' Lines are keyed like their header plus NumLinha. Compatibiliza08 joins lines to headers
@@ -392,7 +392,7 @@ Public Class cl_DataBaseUpdate
         '*Funcionários
         '*************
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Funcionarios]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Funcionarios]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL,    [Nome] [nvarchar](60) NULL,    [Morada] [nvarchar](50) NULL,    [Localidade] [nvarchar](50) NULL, "
         mySql = mySql & " [CodPostal] [nvarchar](10) NULL,    [Telemovel] [nvarchar](15) NULL,    [NIF] [nvarchar](15) NULL,    [NISS] [nvarchar](15) NULL,    [DataNasc] [DateTime] NULL, "
         mySql = mySql & " [DataAdm] [DateTime] NULL,    [Vencimento] [money] NULL,    [CustoHoraNor] [money] NULL,    [CustoHoraExt1] [money] NULL,   [CustoHoraExt2] [money] NULL, "
@@ -407,7 +407,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] TEXTIMAGE_ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Funcionarios_MO]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Funcionarios_MO]( "
         mySql = mySql & " [Id] [Int] IDENTITY(1, 1) Not NULL,	[DataRegisto] [DateTime] NULL,    [CodObra] [nvarchar](15) NULL,    [CodFunc] [nvarchar](10) NULL,    [QtdHoraNor] [money] NULL, "
         mySql = mySql & " [QtdHorExt1] [money] NULL,    [QtdHorExt2] [money] NULL,    [QtdHorExt3] [money] NULL,    [QtdHorExt4] [money] NULL,    [QtdHorExt5] [money] NULL, "
         mySql = mySql & " [VlrHorNor] [money] NULL,    [VlrHorExt1] [money] NULL,    [VlrHorExt2] [money] NULL,    [VlrHorExt3] [money] NULL,    [VlrHorExt4] [money] NULL, "
@@ -424,7 +424,7 @@ Public Class cl_DataBaseUpdate
         '*Obras
         '*************
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Obras]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Obras]( "
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,    [DescrObra] [nvarchar](50) NULL,    [DescrObraCompleta] [ntext] NULL,    [Obs] [ntext] NULL,    [Morada] [nvarchar](100) NULL,    [Localidade] [nvarchar](50) NULL, "
         mySql = mySql & " [CodPostal] [nvarchar](8) NULL,    [GPS] [nvarchar](50) NULL,    [CodCliente] [nvarchar](15) NULL,    [Estado] [smallint] NULL,    [DataCriacao] [DateTime] NULL,    [DataInicio] [DateTime] NULL,    [DataPrevFim] [DateTime] NULL, "
         mySql = mySql & " [DataFim] [DateTime] NULL,    [DataFecho] [DateTime] NULL,    [TipoObra] [nvarchar](10) NULL,    [ObraRel] [nvarchar](25) NULL,    [OperaNovo] [nvarchar](10) NULL,    [OperaDataNovo] [DateTime] NULL, "
@@ -445,7 +445,7 @@ Public Class cl_DataBaseUpdate
         '*************
         '*Orçamentos
         '*************
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Orcamentos](   " & " [CodObra] [nvarchar](15) Not NULL, " & "   [NumLinha] [smallint] Not NULL, " & "   [ArtOrc] [nvarchar](30) Not NULL, "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Orcamentos](   " & " [CodObra] [nvarchar](15) Not NULL, " & "   [NumLinha] [smallint] Not NULL, " & "   [ArtOrc] [nvarchar](30) Not NULL, "
         mySql = mySql & " [Descr] [ntext] NULL,    [Un] [nvarchar](10) NULL,    [QuantOrc] [money] NULL,    [PUnitOrc] [money] NULL,    [TotalOrc] [money] NULL,     [QuantFat] [money] NULL, "
         mySql = mySql & " [TotalFat] [money] NULL, "
         mySql = mySql & " [Tipo] [smallint] Not NULL, "
@@ -464,7 +464,7 @@ Public Class cl_DataBaseUpdate
         '*Parâmetros
         '*************
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Parametros]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Parametros]( "
         mySql = mySql & " [Numero] [smallint] Not NULL,    [Setor] [nvarchar](3) NULL,    [Arm] [nvarchar](6) NULL,    [TpDocFt] [nvarchar](3) NULL, "
         ' DescFat onward are the columns that Compatibiliza03, 06, 07, 16, 18 and 21 add to older
         ' databases.
@@ -481,7 +481,7 @@ Public Class cl_DataBaseUpdate
         '*Tipos Obra
         '*************
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_TiposObra]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_TiposObra]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_TiposObra] PRIMARY KEY CLUSTERED "
@@ -491,7 +491,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_Utilizadores]( "
+        mySql = " CREATE TABLE [dbo].[isi_Utilizadores]( "
         mySql = mySql & " [CodUtil] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Nome] [nvarchar](50) NULL, "
         mySql = mySql & " [Password] [nvarchar](10) NULL, "
@@ -506,7 +506,7 @@ Public Class cl_DataBaseUpdate
         '* Utilizadores
         '************
 
-        mySql = " CREATE TABLE [dbo].[velvovo_Utilizadores_OBR]( "
+        mySql = " CREATE TABLE [dbo].[isi_Utilizadores_OBR]( "
         mySql = mySql & "[CodUtil] [nvarchar](10) Not NULL, "
         mySql = mySql & "[Nivel] [smallint] NULL, "
         mySql = mySql & "Constraint [PK_velvovo_Utilizadores_OBR] PRIMARY KEY CLUSTERED  "
@@ -516,7 +516,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & ") ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_TrabAMais]( "
+        mySql = "CREATE TABLE [dbo].[isi_OBR_TrabAMais]( "
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,"
         mySql = mySql & " [IdTrab] [smallint] Not NULL, "
         mySql = mySql & " [DataTrab] [DateTime] NULL, "
@@ -535,7 +535,7 @@ Public Class cl_DataBaseUpdate
         '**************
         '*Arquivo de Ficheiros
         '**************
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_ArquivoFicheiros]( "
+        mySql = "CREATE TABLE [dbo].[isi_OBR_ArquivoFicheiros]( "
         mySql = mySql & " [CodEntidade] [nvarchar](15) Not NULL,    [TipoEntidade] [smallint] Not NULL,    [FicheiroNumero] [Int]  Not NULL, "
         mySql = mySql & " [TipoArquivo] [nvarchar](10) Not NULL,    [Descricao] [ntext] NULL,    [Data] [DateTime] NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_ArquivoFicheiros] PRIMARY KEY CLUSTERED "
@@ -544,7 +544,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] TEXTIMAGE_ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_TiposArquivo]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_TiposArquivo]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_TiposArquivo] PRIMARY KEY CLUSTERED "
@@ -566,7 +566,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] TEXTIMAGE_ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_ImpTemp]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_ImpTemp]( "
         mySql = mySql & " [Ano] [smallint] Not NULL,    [Mes] [smallint] Not NULL,    [Obra] [nvarchar](15) Not NULL,    [Valor] [money] NULL, "
         mySql = mySql & " [Id] [Int] IDENTITY(1, 1) Not NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_ImpTemp] PRIMARY KEY CLUSTERED  "
@@ -577,7 +577,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_CustosIndiretos]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_CustosIndiretos]( "
         mySql = mySql & " [Ano] [smallint] Not NULL,    [Mes] [smallint] Not NULL,    [Obra] [nvarchar](15) Not NULL,"
         mySql = mySql & " [Valor] [money] NULL, [Per] [money] NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_CustosIndiretos] PRIMARY KEY CLUSTERED  "
@@ -588,7 +588,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_TiposEquipamentos]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_TiposEquipamentos]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_TiposEquipamentos] PRIMARY KEY CLUSTERED  "
@@ -598,7 +598,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_TiposDespesas]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_TiposDespesas]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_TiposDespesas] PRIMARY KEY CLUSTERED  "
@@ -608,7 +608,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Equipamentos]( "
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Equipamentos]( "
         mySql = mySql & "  [CodEquip] [nvarchar](15) Not NULL,    [Nome] [nvarchar](50) NULL,    [Tipo] [nvarchar](10) NULL,    [Proprio] [smallint] NULL,    [Abatido] [smallint] NULL, "
         mySql = mySql & " [ValorUnit] [money] NULL,    [Unidade] [nvarchar](5) NULL,    [Marca] [nvarchar](30) NULL,    [Modelo] [nvarchar](30) NULL,    [Matricula] [nvarchar](15) NULL, "
         mySql = mySql & " [AnoMatricula] [smallint] NULL,    [DataAq] [DateTime] NULL, "
@@ -620,7 +620,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Equipamentos_Imp]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Equipamentos_Imp]( "
         mySql = mySql & " [Id] [int] IDENTITY(1,1) NOT NULL,    [DataRegisto] [DateTime] NULL,    [CodObra] [nvarchar](15) NULL,    [CodEquip] [nvarchar](15) NULL,    [Descr] [nvarchar](50) NULL, "
         mySql = mySql & " [Quant] [money] NULL, "
         mySql = mySql & " [ValorUnit] [money] NULL, [OperaNovo] [nvarchar](10) NULL,	[OperaDataNovo] [datetime] NULL,	[OperaUp] [nvarchar](10) NULL,	[OperaDataUp] [datetime] NULL,"
@@ -631,7 +631,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Despesas_Imp]( "
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Despesas_Imp]( "
         mySql = mySql & " [Id] [Int] IDENTITY(1, 1) Not NULL,	[DataRegisto] [DateTime] NULL,    [CodObra] [nvarchar](15) NULL,    [TipoDespesa] [nvarchar](10) NULL, "
         mySql = mySql & " [Descr] [nvarchar](50) NULL,    [Quant] [money] NULL,    [ValorUnit] [money] NULL,    [OperaNovo] [nvarchar](10) NULL,    [OperaDataNovo] [DateTime] NULL, "
         mySql = mySql & " [OperaUp] [nvarchar](10) NULL, "
@@ -643,7 +643,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY]"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_ImprimirObra]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_ImprimirObra]( "
         mySql = mySql & " [Utiliz] [nvarchar](10) Not NULL,    [CodObra] [nvarchar](15) Not NULL,    [Tipo] [smallint] Not NULL,    [Ord] [smallint] Not NULL,"
         mySql = mySql & " [Data_1] [DateTime] NULL,    [Data_2] [DateTime] NULL,    [Texto_1] [nvarchar](30) NULL,    [Texto_2] [nvarchar](30) NULL,    [Texto_3] [nvarchar](100) NULL,    [Texto_4] [nvarchar](100) NULL,"
         mySql = mySql & " [Texto_5] [nvarchar](100) NULL,    [Valor_1] [money] NULL,    [Valor_2] [money] NULL,"
@@ -667,7 +667,7 @@ Public Class cl_DataBaseUpdate
         '************
 
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Adiantamentos]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Adiantamentos]( "
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,    [Id_Ad] [Int] IDENTITY(1, 1) Not NULL,	[Data] [DateTime] NULL,    [Descr] [nvarchar](50) NULL, "
         mySql = mySql & " [ValorAd] [money] NULL, "
         mySql = mySql & " [ValorReg] [money] NULL, [Inc_Autos] [smallint] NULL, "
@@ -679,7 +679,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Autos_Reg]("
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Autos_Reg]("
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,    [NoAuto] [Int] Not NULL,    [Id_Ad] [Int] Not NULL,"
         mySql = mySql & " [ValorReg] [money] NULL,"
         mySql = mySql & " Constraint [PK_velvovo_OBR_Autos_Reg] PRIMARY KEY CLUSTERED "
@@ -696,7 +696,7 @@ Public Class cl_DataBaseUpdate
         '************
 
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Categorias]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Categorias]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_Categorias] PRIMARY KEY CLUSTERED  "
@@ -711,7 +711,7 @@ Public Class cl_DataBaseUpdate
         'Menu Opções
         '*************
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_MenuOpcoes]("
+        mySql = " CREATE TABLE [dbo].[isi_OBR_MenuOpcoes]("
         mySql = mySql & " [CodUtil] [nvarchar](9) Not NULL,    [Opcao] [nvarchar](50) Not NULL,    [NomeOpcao] [nvarchar](100) NULL,"
         mySql = mySql & " [Estado] [smallint] NULL,"
         mySql = mySql & " Constraint [PK_velvovo_OBR_MenuOpcoes] PRIMARY KEY CLUSTERED "
@@ -722,7 +722,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY]"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Propostas_Cab]("
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Propostas_Cab]("
         mySql = mySql & " [Proposta] [nvarchar](10) Not NULL,    [Versao] [nvarchar](10) Not NULL,    [Referencia] [nvarchar](30) NULL,    [Data] [DateTime] NULL,"
         mySql = mySql & " [Cliente] [nvarchar](50) NULL,    [Projeto] [nvarchar](30) NULL,    [Localidade] [nvarchar](50) NULL,    [IVA] [money] NULL,"
         mySql = mySql & " [CodObra] [nvarchar](15) NULL,"
@@ -734,7 +734,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY]"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Propostas_Lin]("
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Propostas_Lin]("
         mySql = mySql & "  [Proposta] [nvarchar](10) Not NULL,    [Versao] [nvarchar](10) Not NULL,    [Capitulo] [nvarchar](15) Not NULL,    [Artigo] [nvarchar](30) NULL,"
         mySql = mySql & "  [Trabalho] [nvarchar](Max) NULL,    [Unidade] [nvarchar](3) NULL,    [Quant] [money] NULL,    [VlrUnit] [money] NULL,    [Desconto] [money] NULL,"
         mySql = mySql & " [VlrUnitCusto] [money] NULL,    [Totaliza] [smallint] NULL,"
@@ -763,25 +763,25 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Obras ADD"
+        mySql = "ALTER TABLE  isi_OBR_Obras ADD"
         mySql = mySql & " Contrato  [nvarchar](20) NULL, VossaObra [nvarchar](20) NULL"
         myAceDad.ExecutaSql(mySql)
 
         ' Existing rows get empty text instead of NULL in the new columns. Rows inserted later
         ' keep NULL unless the inserting code sets a value.
-        mySql = "Update velvovo_OBR_Obras Set Contrato='', VossaObra='' "
+        mySql = "Update isi_OBR_Obras Set Contrato='', VossaObra='' "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ADD"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ADD"
         mySql = mySql & " DescFat  [nvarchar](15) NULL"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Parametros Set DescFat='' "
+        mySql = "Update isi_OBR_Parametros Set DescFat='' "
         myAceDad.ExecutaSql(mySql)
 
         ' This creates the table without CustoPrevisto and ValorFat. Compatibiliza05 and 08 add
         ' those columns, so these three steps must run in that order.
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_TrabAMais]( "
+        mySql = "CREATE TABLE [dbo].[isi_OBR_TrabAMais]( "
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,"
         mySql = mySql & " [IdTrab] [smallint] Not NULL, "
         mySql = mySql & " [DataTrab] [DateTime] NULL, "
@@ -809,7 +809,7 @@ Public Class cl_DataBaseUpdate
         '**************
         '*Arquivo de Ficheiros
         '**************
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_ArquivoFicheiros]( "
+        mySql = "CREATE TABLE [dbo].[isi_OBR_ArquivoFicheiros]( "
         mySql = mySql & " [CodEntidade] [nvarchar](15) Not NULL,    [TipoEntidade] [smallint] Not NULL,    [FicheiroNumero] [Int]  Not NULL, "
         mySql = mySql & " [TipoArquivo] [nvarchar](10) Not NULL,    [Descricao] [ntext] NULL,    [Data] [DateTime] NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_ArquivoFicheiros] PRIMARY KEY CLUSTERED "
@@ -818,7 +818,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] TEXTIMAGE_ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_TiposArquivo]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_TiposArquivo]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_TiposArquivo] PRIMARY KEY CLUSTERED "
@@ -852,18 +852,18 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Obras ADD "
+        mySql = "ALTER TABLE  isi_OBR_Obras ADD "
         mySql = mySql & " CustoPrevisto  money Null "
         myAceDad.ExecutaSql(mySql)
         ' Existing rows start at 0 instead of NULL. Each UPDATE must follow its ALTER, because the
         ' column does not exist until the ALTER has run.
-        mySql = "Update velvovo_OBR_Obras Set CustoPrevisto=0 "
+        mySql = "Update isi_OBR_Obras Set CustoPrevisto=0 "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "ALTER TABLE  velvovo_OBR_TrabAMais ADD "
+        mySql = "ALTER TABLE  isi_OBR_TrabAMais ADD "
         mySql = mySql & " CustoPrevisto  money Null "
         myAceDad.ExecutaSql(mySql)
-        mySql = "Update velvovo_OBR_TrabAMais Set CustoPrevisto=0 "
+        mySql = "Update isi_OBR_TrabAMais Set CustoPrevisto=0 "
         myAceDad.ExecutaSql(mySql)
 
     End Sub
@@ -877,14 +877,14 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ADD"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ADD"
         mySql = mySql & " ObraCI  [nvarchar](15) NULL"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Parametros Set ObraCI='' "
+        mySql = "Update isi_OBR_Parametros Set ObraCI='' "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_ImpTemp]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_ImpTemp]( "
         mySql = mySql & " [Ano] [smallint] Not NULL,    [Mes] [smallint] Not NULL,    [Obra] [nvarchar](15) Not NULL,    [Valor] [money] NULL, "
         mySql = mySql & " [Id] [Int] IDENTITY(1, 1) Not NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_ImpTemp] PRIMARY KEY CLUSTERED  "
@@ -897,7 +897,7 @@ Public Class cl_DataBaseUpdate
 
         ' CustosIndiretos is created here without Per. Compatibiliza10 adds Per, so 10 must run
         ' after this step.
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_CustosIndiretos]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_CustosIndiretos]( "
         mySql = mySql & " [Ano] [smallint] Not NULL,    [Mes] [smallint] Not NULL,    [Obra] [nvarchar](15) Not NULL,"
         mySql = mySql & " [Valor] [money] NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_CustosIndiretos] PRIMARY KEY CLUSTERED  "
@@ -919,20 +919,20 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Obras ADD"
+        mySql = "ALTER TABLE  isi_OBR_Obras ADD"
         mySql = mySql & " Retencao   money Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Obras Set Retencao=0 "
+        mySql = "Update isi_OBR_Obras Set Retencao=0 "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ADD"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ADD"
         mySql = mySql & " TpDocRet_D   nvarchar(3)  Null,TpDocRet_C   nvarchar(3)  Null,SerieRet_D   nvarchar(10)  Null, SerieRet_C  nvarchar(10)  Null,DescRet  nvarchar(15)  Null"
         myAceDad.ExecutaSql(mySql)
 
         ' The two series columns start as the text 0, while the type and description columns start
         ' empty.
-        mySql = "Update velvovo_OBR_Parametros Set TpDocRet_D='',TpDocRet_C='' , SerieRet_D='0', SerieRet_C='0',DescRet='' "
+        mySql = "Update isi_OBR_Parametros Set TpDocRet_D='',TpDocRet_C='' , SerieRet_D='0', SerieRet_C='0',DescRet='' "
         myAceDad.ExecutaSql(mySql)
 
     End Sub
@@ -949,54 +949,54 @@ Public Class cl_DataBaseUpdate
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
         ' ValorFat must exist before the UPDATE statements below that fill it.
-        mySql = "ALTER TABLE  velvovo_OBR_TrabAMais ADD"
+        mySql = "ALTER TABLE  isi_OBR_TrabAMais ADD"
         mySql = mySql & " ValorFat   money Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_TrabAMais Set ValorFat=0 "
+        mySql = "Update isi_OBR_TrabAMais Set ValorFat=0 "
         myAceDad.ExecutaSql(mySql)
 
         ' Valor becomes the sum of TotalOrc over budget lines whose Tipo equals IdTrab, rounded to
         ' 2 decimals, or 0 when there are no such lines. For example, lines of 100.004 and 50.001
         ' sum to 150.005, which is stored as 150.01. Rows with IdTrab 0 or below keep their value.
-        mySql = " Update velvovo_OBR_TrabAMais "
-        mySql = mySql & " set Valor=coalesce((select round(sum(o.TotalOrc),2) from velvovo_OBR_Orcamentos as o where o.CodObra=velvovo_OBR_TrabAMais.CodObra And o.Tipo=velvovo_OBR_TrabAMais.IdTrab),0) "
-        mySql = mySql & " where velvovo_OBR_TrabAMais.IdTrab > 0 "
+        mySql = " Update isi_OBR_TrabAMais "
+        mySql = mySql & " set Valor=coalesce((select round(sum(o.TotalOrc),2) from isi_OBR_Orcamentos as o where o.CodObra=isi_OBR_TrabAMais.CodObra And o.Tipo=isi_OBR_TrabAMais.IdTrab),0) "
+        mySql = mySql & " where isi_OBR_TrabAMais.IdTrab > 0 "
         myAceDad.ExecutaSql(mySql)
 
         ' Only auto lines with a matching header count, and only where the header has Estado 2 or
         ' NoAuto 0. Grouping by work and Tipo inside a query already limited to one work and one
         ' Tipo yields at most one sum.
-        mySql = " Update velvovo_OBR_TrabAMais  "
-        mySql = mySql & " set ValorFat=coalesce((select round(sum(l.TotalAuto),2) from velvovo_OBR_Autos as c "
-        mySql = mySql & " inner Join velvovo_OBR_Autos_Lin as l ON l.CodObra=c.CodObra And l.NoAuto=c.NoAuto And l.Tipo=c.Tipo "
-        mySql = mySql & " where ((c.estado=2 and c.Tipo>0 ) Or (c.Tipo>0 and c.NoAuto=0)) and  c.CodObra=velvovo_OBR_TrabAMais.CodObra and c.Tipo=velvovo_OBR_TrabAMais.IdTrab group by c.CodObra,c.Tipo),0) "
-        mySql = mySql & " where velvovo_OBR_TrabAMais.IdTrab > 0 "
+        mySql = " Update isi_OBR_TrabAMais  "
+        mySql = mySql & " set ValorFat=coalesce((select round(sum(l.TotalAuto),2) from isi_OBR_Autos as c "
+        mySql = mySql & " inner Join isi_OBR_Autos_Lin as l ON l.CodObra=c.CodObra And l.NoAuto=c.NoAuto And l.Tipo=c.Tipo "
+        mySql = mySql & " where ((c.estado=2 and c.Tipo>0 ) Or (c.Tipo>0 and c.NoAuto=0)) and  c.CodObra=isi_OBR_TrabAMais.CodObra and c.Tipo=isi_OBR_TrabAMais.IdTrab group by c.CodObra,c.Tipo),0) "
+        mySql = mySql & " where isi_OBR_TrabAMais.IdTrab > 0 "
         myAceDad.ExecutaSql(mySql)
 
         ' A work's ValorOrc is rebuilt from its Tipo 0 budget lines only, so extra-work lines
         ' never count in it. This overwrites the value for every work, and a work with no lines
         ' gets 0.
-        mySql = " Update velvovo_OBR_Obras "
-        mySql = mySql & " set ValorOrc=coalesce((select round(sum(o.TotalOrc),2) from velvovo_OBR_Orcamentos as o where o.CodObra=velvovo_OBR_Obras.CodObra And o.Tipo=0),0) "
+        mySql = " Update isi_OBR_Obras "
+        mySql = mySql & " set ValorOrc=coalesce((select round(sum(o.TotalOrc),2) from isi_OBR_Orcamentos as o where o.CodObra=isi_OBR_Obras.CodObra And o.Tipo=0),0) "
         myAceDad.ExecutaSql(mySql)
 
         ' This ALTER follows the ValorOrc update because that update does not need the new column.
         ' The ValorFat update below does need it.
-        mySql = "ALTER TABLE  velvovo_OBR_Obras ADD"
+        mySql = "ALTER TABLE  isi_OBR_Obras ADD"
         mySql = mySql & " ValorFat   money Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Obras Set ValorFat=0 "
+        mySql = "Update isi_OBR_Obras Set ValorFat=0 "
         myAceDad.ExecutaSql(mySql)
 
         ' This uses the same rule as for TrabAMais, with Tipo fixed at 0. Auto lines with Estado 2
         ' or NoAuto 0 are summed per work and rounded to 2 decimals.
-        mySql = " Update velvovo_OBR_Obras   "
+        mySql = " Update isi_OBR_Obras   "
         mySql = mySql & " set ValorFat= "
-        mySql = mySql & " coalesce((select round(sum(l.TotalAuto),2) from velvovo_OBR_Autos As c  "
-        mySql = mySql & " inner Join velvovo_OBR_Autos_Lin as l ON l.CodObra=c.CodObra And l.NoAuto=c.NoAuto And l.Tipo=c.Tipo  "
-        mySql = mySql & " where((c.estado = 2 And c.Tipo = 0) Or (c.Tipo = 0 And c.NoAuto = 0)) And  c.CodObra=velvovo_OBR_Obras.CodObra "
+        mySql = mySql & " coalesce((select round(sum(l.TotalAuto),2) from isi_OBR_Autos As c  "
+        mySql = mySql & " inner Join isi_OBR_Autos_Lin as l ON l.CodObra=c.CodObra And l.NoAuto=c.NoAuto And l.Tipo=c.Tipo  "
+        mySql = mySql & " where((c.estado = 2 And c.Tipo = 0) Or (c.Tipo = 0 And c.NoAuto = 0)) And  c.CodObra=isi_OBR_Obras.CodObra "
         mySql = mySql & " group by c.CodObra),0)  "
         myAceDad.ExecutaSql(mySql)
 
@@ -1012,21 +1012,21 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Funcionarios ADD"
+        mySql = "ALTER TABLE  isi_OBR_Funcionarios ADD"
         mySql = mySql & " Quadro   smallint Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Funcionarios Set Quadro=0 "
+        mySql = "Update isi_OBR_Funcionarios Set Quadro=0 "
         myAceDad.ExecutaSql(mySql)
 
         ' Adding the key fails if TiposObra already has a primary key or holds repeated Codigo
         ' values. The remaining statements of this step still run after such a failure.
-        mySql = " ALTER TABLE velvovo_OBR_TiposObra "
+        mySql = " ALTER TABLE isi_OBR_TiposObra "
         mySql = mySql & " ADD Constraint PK_velvovo_OBR_TiposObra  "
         mySql = mySql & " PRIMARY KEY CLUSTERED (Codigo) "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_TiposEquipamentos]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_TiposEquipamentos]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_TiposEquipamentos] PRIMARY KEY CLUSTERED  "
@@ -1036,7 +1036,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_TiposDespesas]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_TiposDespesas]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_TiposDespesas] PRIMARY KEY CLUSTERED  "
@@ -1046,7 +1046,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Equipamentos]( "
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Equipamentos]( "
         mySql = mySql & "  [CodEquip] [nvarchar](15) Not NULL,    [Nome] [nvarchar](50) NULL,    [Tipo] [nvarchar](10) NULL,    [Proprio] [smallint] NULL,    [Abatido] [smallint] NULL, "
         mySql = mySql & " [ValorUnit] [money] NULL,    [Unidade] [nvarchar](5) NULL,    [Marca] [nvarchar](30) NULL,    [Modelo] [nvarchar](30) NULL,    [Matricula] [nvarchar](15) NULL, "
         mySql = mySql & " [AnoMatricula] [smallint] NULL,    [DataAq] [DateTime] NULL, "
@@ -1058,7 +1058,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Equipamentos_Imp]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Equipamentos_Imp]( "
         mySql = mySql & " [Id] [int] IDENTITY(1,1) NOT NULL,    [DataRegisto] [DateTime] NULL,    [CodObra] [nvarchar](15) NULL,    [CodEquip] [nvarchar](15) NULL,    [Descr] [nvarchar](50) NULL, "
         mySql = mySql & " [Quant] [money] NULL, "
         mySql = mySql & " [ValorUnit] [money] NULL, [OperaNovo] [nvarchar](10) NULL,	[OperaDataNovo] [datetime] NULL,	[OperaUp] [nvarchar](10) NULL,	[OperaDataUp] [datetime] NULL,"
@@ -1069,7 +1069,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Despesas_Imp]( "
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Despesas_Imp]( "
         mySql = mySql & " [Id] [Int] IDENTITY(1, 1) Not NULL,	[DataRegisto] [DateTime] NULL,    [CodObra] [nvarchar](15) NULL,    [TipoDespesa] [nvarchar](10) NULL, "
         mySql = mySql & " [Descr] [nvarchar](50) NULL,    [Quant] [money] NULL,    [ValorUnit] [money] NULL,    [OperaNovo] [nvarchar](10) NULL,    [OperaDataNovo] [DateTime] NULL, "
         mySql = mySql & " [OperaUp] [nvarchar](10) NULL, "
@@ -1101,14 +1101,14 @@ Public Class cl_DataBaseUpdate
         Cria_U_velvovo_Obras()
 
         ' Per needs the CustosIndiretos table from Compatibiliza06. Existing rows start at 0.
-        mySql = "ALTER TABLE  velvovo_OBR_CustosIndiretos ADD"
+        mySql = "ALTER TABLE  isi_OBR_CustosIndiretos ADD"
         mySql = mySql & " Per money Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_CustosIndiretos Set Per=0 "
+        mySql = "Update isi_OBR_CustosIndiretos Set Per=0 "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_ImprimirObra]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_ImprimirObra]( "
         mySql = mySql & " [Utiliz] [nvarchar](10) Not NULL,    [CodObra] [nvarchar](15) Not NULL,    [Tipo] [smallint] Not NULL,    [Ord] [smallint] Not NULL,"
         mySql = mySql & " [Data_1] [DateTime] NULL,    [Data_2] [DateTime] NULL,    [Texto_1] [nvarchar](30) NULL,    [Texto_2] [nvarchar](30) NULL,    [Texto_3] [nvarchar](100) NULL,    [Texto_4] [nvarchar](100) NULL,"
         mySql = mySql & " [Texto_5] [nvarchar](100) NULL,    [Valor_1] [money] NULL,    [Valor_2] [money] NULL,"
@@ -1134,7 +1134,7 @@ Public Class cl_DataBaseUpdate
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
 
-        mySql = " Update velvovo_OBR_Orcamentos "
+        mySql = " Update isi_OBR_Orcamentos "
         ' REPLACE is applied to a cast to nvarchar(4000), so descriptions longer than 4000
         ' characters are written back cut to 4000. The VB literal sends one quoted single quote as
         ' the text to remove.
@@ -1152,7 +1152,7 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Adiantamentos]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Adiantamentos]( "
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,    [Id_Ad] [Int] IDENTITY(1, 1) Not NULL,	[Data] [DateTime] NULL,    [Descr] [nvarchar](50) NULL, "
         mySql = mySql & " [ValorAd] [money] NULL, "
         mySql = mySql & " [ValorReg] [money] NULL, [Inc_Autos] [smallint] NULL, "
@@ -1164,7 +1164,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Autos_Reg]("
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Autos_Reg]("
         mySql = mySql & " [CodObra] [nvarchar](15) Not NULL,    [NoAuto] [Int] Not NULL,    [Id_Ad] [Int] Not NULL,"
         mySql = mySql & " [ValorReg] [money] NULL,"
         mySql = mySql & " Constraint [PK_velvovo_OBR_Autos_Reg] PRIMARY KEY CLUSTERED "
@@ -1178,15 +1178,15 @@ Public Class cl_DataBaseUpdate
 
         ' Each ALTER COLUMN fails if a stored value is longer than 10 characters. The other
         ' statements still run.
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ALTER COLUMN"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ALTER COLUMN"
         mySql = mySql & " SerieFT nvarchar(10)  NULL"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ALTER COLUMN"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ALTER COLUMN"
         mySql = mySql & " SerieRet_D nvarchar(10)  NULL"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ALTER COLUMN"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ALTER COLUMN"
         mySql = mySql & " SerieRet_C nvarchar(10)  NULL"
         myAceDad.ExecutaSql(mySql)
 
@@ -1200,15 +1200,15 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ALTER COLUMN"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ALTER COLUMN"
         mySql = mySql & " SerieFT nvarchar(10)  NULL"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ALTER COLUMN"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ALTER COLUMN"
         mySql = mySql & " SerieRet_D nvarchar(10)  NULL"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ALTER COLUMN"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ALTER COLUMN"
         mySql = mySql & " SerieRet_C nvarchar(10)  NULL"
         myAceDad.ExecutaSql(mySql)
     End Sub
@@ -1221,11 +1221,11 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Funcionarios ADD"
+        mySql = "ALTER TABLE  isi_OBR_Funcionarios ADD"
         mySql = mySql & " Inativo smallint Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Funcionarios Set Inativo=0 "
+        mySql = "Update isi_OBR_Funcionarios Set Inativo=0 "
         myAceDad.ExecutaSql(mySql)
     End Sub
 
@@ -1239,14 +1239,14 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Funcionarios ADD"
+        mySql = "ALTER TABLE  isi_OBR_Funcionarios ADD"
         mySql = mySql & " Categoria nvarchar(10) Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Funcionarios Set Categoria='' "
+        mySql = "Update isi_OBR_Funcionarios Set Categoria='' "
         myAceDad.ExecutaSql(mySql)
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_Categorias]( "
+        mySql = " CREATE TABLE [dbo].[isi_OBR_Categorias]( "
         mySql = mySql & " [Codigo] [nvarchar](10) Not NULL, "
         mySql = mySql & " [Descr] [nvarchar](30) NULL, "
         mySql = mySql & " Constraint [PK_velvovo_OBR_Categorias] PRIMARY KEY CLUSTERED  "
@@ -1266,11 +1266,11 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ADD"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ADD"
         mySql = mySql & " ClasseDescritor nvarchar(8) Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Parametros Set ClasseDescritor='' "
+        mySql = "Update isi_OBR_Parametros Set ClasseDescritor='' "
         myAceDad.ExecutaSql(mySql)
     End Sub
     ''' <summary>
@@ -1282,7 +1282,7 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = " CREATE TABLE [dbo].[velvovo_OBR_MenuOpcoes]("
+        mySql = " CREATE TABLE [dbo].[isi_OBR_MenuOpcoes]("
         mySql = mySql & " [CodUtil] [nvarchar](9) Not NULL,    [Opcao] [nvarchar](50) Not NULL,    [NomeOpcao] [nvarchar](100) NULL,"
         mySql = mySql & " [Estado] [smallint] NULL,"
         mySql = mySql & " Constraint [PK_velvovo_OBR_MenuOpcoes] PRIMARY KEY CLUSTERED "
@@ -1304,11 +1304,11 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ADD"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ADD"
         mySql = mySql & " TpDocCI nvarchar(3) Null, SerieCI nvarchar(10) null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Parametros Set TpDocCI='' ,SerieCI='0'"
+        mySql = "Update isi_OBR_Parametros Set TpDocCI='' ,SerieCI='0'"
         myAceDad.ExecutaSql(mySql)
     End Sub
     ''' <summary>
@@ -1321,7 +1321,7 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Obras ADD"
+        mySql = "ALTER TABLE  isi_OBR_Obras ADD"
         mySql = mySql & " DataAdj DateTime Null,DataRet DateTime Null,DataPlan DateTime Null,DataEnc DateTime Null ,DataLac DateTime Null,DataConcProd DateTime Null,DataEmb DateTime Null,DataCarga DateTime Null,DataIns DateTime Null,DataConc DateTime Null"
         myAceDad.ExecutaSql(mySql)
 
@@ -1336,7 +1336,7 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Propostas_Cab]("
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Propostas_Cab]("
         mySql = mySql & " [Proposta] [nvarchar](10) Not NULL,    [Versao] [nvarchar](10) Not NULL,    [Referencia] [nvarchar](30) NULL,    [Data] [DateTime] NULL,"
         mySql = mySql & " [Cliente] [nvarchar](50) NULL,    [Projeto] [nvarchar](30) NULL,    [Localidade] [nvarchar](50) NULL,    [IVA] [money] NULL,"
         mySql = mySql & " [CodObra] [nvarchar](15) NULL,"
@@ -1348,7 +1348,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY]"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "CREATE TABLE [dbo].[velvovo_OBR_Propostas_Lin]("
+        mySql = "CREATE TABLE [dbo].[isi_OBR_Propostas_Lin]("
         mySql = mySql & "  [Proposta] [nvarchar](10) Not NULL,    [Versao] [nvarchar](10) Not NULL,    [Capitulo] [nvarchar](15) Not NULL,    [Artigo] [nvarchar](30) NULL,"
         mySql = mySql & "  [Trabalho] [nvarchar](Max) NULL,    [Unidade] [nvarchar](3) NULL,    [Quant] [money] NULL,    [VlrUnit] [money] NULL,    [Desconto] [money] NULL,"
         mySql = mySql & " [VlrUnitCusto] [money] NULL,    [Totaliza] [smallint] NULL,"
@@ -1361,11 +1361,11 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ) ON [PRIMARY] TEXTIMAGE_ON [PRIMARY]"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "ALTER TABLE  velvovo_OBR_Obras ADD"
+        mySql = "ALTER TABLE  isi_OBR_Obras ADD"
         mySql = mySql & " Proposta nvarchar(10) Null, Versao nvarchar(10) null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Obras set Proposta='', Versao=''"
+        mySql = "Update isi_OBR_Obras set Proposta='', Versao=''"
         myAceDad.ExecutaSql(mySql)
     End Sub
     ''' <summary>
@@ -1378,11 +1378,11 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = "ALTER TABLE  velvovo_OBR_Parametros ADD"
+        mySql = "ALTER TABLE  isi_OBR_Parametros ADD"
         mySql = mySql & " GrupoSubEmp nvarchar(6) Null"
         myAceDad.ExecutaSql(mySql)
 
-        mySql = "Update velvovo_OBR_Parametros Set GrupoSubEmp='' "
+        mySql = "Update isi_OBR_Parametros Set GrupoSubEmp='' "
         myAceDad.ExecutaSql(mySql)
 
     End Sub
@@ -1392,22 +1392,22 @@ Public Class cl_DataBaseUpdate
         Dim myAceDad As New Geral.AcessoDados
         myAceDad.ConectionString = mySession.ConnectionString.ToString
 
-        mySql = " Update velvovo_OBR_Orcamentos "
-        mySql = mySql & " SET velvovo_OBR_Orcamentos.QuantFat=coalesce((SELECT         sum(a.QuantAuto) "
-        mySql = mySql & " From velvovo_OBR_Autos_Lin As a "
+        mySql = " Update isi_OBR_Orcamentos "
+        mySql = mySql & " SET isi_OBR_Orcamentos.QuantFat=coalesce((SELECT         sum(a.QuantAuto) "
+        mySql = mySql & " From isi_OBR_Autos_Lin As a "
         ' The subquery is already limited to a single NumLinha, so grouping by it returns at most
         ' one row. When there are no matching lines the value is 0.
-        mySql = mySql & " Where (a.CodObra = velvovo_OBR_Orcamentos.CodObra) And (a.Tipo = velvovo_OBR_Orcamentos.Tipo) And a.NumLinha = velvovo_OBR_Orcamentos.Numlinha "
+        mySql = mySql & " Where (a.CodObra = isi_OBR_Orcamentos.CodObra) And (a.Tipo = isi_OBR_Orcamentos.Tipo) And a.NumLinha = isi_OBR_Orcamentos.Numlinha "
         mySql = mySql & " Group By a.Numlinha),0) "
         mySql = mySql & " , "
-        mySql = mySql & " velvovo_OBR_Orcamentos.TotalFat = coalesce((SELECT         sum(a.TotalAuto) "
-        mySql = mySql & " From velvovo_OBR_Autos_Lin As a "
-        mySql = mySql & " Where (a.CodObra = velvovo_OBR_Orcamentos.CodObra) And (a.Tipo = velvovo_OBR_Orcamentos.Tipo) And a.NumLinha = velvovo_OBR_Orcamentos.Numlinha "
+        mySql = mySql & " isi_OBR_Orcamentos.TotalFat = coalesce((SELECT         sum(a.TotalAuto) "
+        mySql = mySql & " From isi_OBR_Autos_Lin As a "
+        mySql = mySql & " Where (a.CodObra = isi_OBR_Orcamentos.CodObra) And (a.Tipo = isi_OBR_Orcamentos.Tipo) And a.NumLinha = isi_OBR_Orcamentos.Numlinha "
         mySql = mySql & " Group By a.Numlinha),0) "
         mySql = mySql & " Where "
         ' Lines with QuantOrc of 0, negative or NULL are left unchanged, so their QuantFat and
         ' TotalFat keep whatever they held before.
-        mySql = mySql & " velvovo_OBR_Orcamentos.QuantOrc > 0 "
+        mySql = mySql & " isi_OBR_Orcamentos.QuantOrc > 0 "
 
         myAceDad.ExecutaSql(mySql)
 
@@ -1428,7 +1428,7 @@ Public Class cl_DataBaseUpdate
         ' An empty list inserts nothing.
         If myRsTab.Rows.Count > 0 Then
             For Each myReg In myRsTab.Rows
-                mySql = "Insert Into U_velvovo_Obr_Obras (CodObra,DescrObra) Values ("
+                mySql = "Insert Into U_ISI_OBR_OBRAS (CodObra,DescrObra) Values ("
                 ' The column names Código and Descrição must match the columns that Lista returns.
                 ' Single quotes are doubled so that names containing them stay inside the SQL
                 ' literal.

@@ -1,0 +1,102 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmMain))
+        Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
+        Me.Mnu_Obras = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Analises = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Custos = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Sistema = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Sair = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuStrip1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'MenuStrip1
+        '
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Obras, Me.Mnu_Analises, Me.Mnu_Custos, Me.Mnu_Sistema})
+        Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.MenuStrip1.Name = "MenuStrip1"
+        Me.MenuStrip1.Size = New System.Drawing.Size(800, 24)
+        Me.MenuStrip1.TabIndex = 0
+        Me.MenuStrip1.Text = "MenuStrip1"
+        '
+        'Mnu_Obras
+        '
+        Me.Mnu_Obras.Name = "Mnu_Obras"
+        Me.Mnu_Obras.Size = New System.Drawing.Size(52, 20)
+        Me.Mnu_Obras.Tag = "1"
+        Me.Mnu_Obras.Text = "&Obras"
+        '
+        'Mnu_Analises
+        '
+        Me.Mnu_Analises.Name = "Mnu_Analises"
+        Me.Mnu_Analises.Size = New System.Drawing.Size(67, 20)
+        Me.Mnu_Analises.Tag = "2"
+        Me.Mnu_Analises.Text = "&Análises"
+        '
+        'Mnu_Custos
+        '
+        Me.Mnu_Custos.Name = "Mnu_Custos"
+        Me.Mnu_Custos.Size = New System.Drawing.Size(56, 20)
+        Me.Mnu_Custos.Tag = "3"
+        Me.Mnu_Custos.Text = "&Custos"
+        '
+        'Mnu_Sistema
+        '
+        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Sair})
+        Me.Mnu_Sistema.Name = "Mnu_Sistema"
+        Me.Mnu_Sistema.Size = New System.Drawing.Size(60, 20)
+        Me.Mnu_Sistema.Tag = "4"
+        Me.Mnu_Sistema.Text = "&Sistema"
+        '
+        'Mnu_Sair
+        '
+        Me.Mnu_Sair.Name = "Mnu_Sair"
+        Me.Mnu_Sair.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_Sair.Text = "Sai&r"
+        '
+        'FrmMain
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(800, 450)
+        Me.Controls.Add(Me.MenuStrip1)
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MainMenuStrip = Me.MenuStrip1
+        Me.Name = "FrmMain"
+        Me.Text = "Controlo de Obras"
+        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
+        Me.MenuStrip1.ResumeLayout(False)
+        Me.MenuStrip1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents Mnu_Obras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Analises As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Custos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Sistema As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Sair As System.Windows.Forms.ToolStripMenuItem
+End Class

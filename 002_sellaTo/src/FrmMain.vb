@@ -1,0 +1,48 @@
+''' <summary>
+''' Main window. Each area is a top-level menu with a dotted Tag ("1", "2", …); each form's item
+''' goes under its area with the next Tag ("1.1", "1.2", …) and a Click handler here that opens
+''' it. FrmDefinirOpcoes lists the tagged items; those stored as forbidden for the user who logged
+''' in are disabled when this window opens.
+''' </summary>
+Public Class FrmMain
+
+    Private Sub FrmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.Text = sNomeAplicacao & " - " & mySession.User_Name
+        InibirOpcoes()
+    End Sub
+
+    ''' <summary>
+    ''' Disables every tagged menu item that cl_Obras.LerOpcaoMenu gives with Estado -1 (forbidden)
+    ''' for mySession.User_Id. A forbidden area disables all of its items.
+    ''' </summary>
+    Private Sub InibirOpcoes()
+        Dim mylist As New List(Of ToolStripItem)
+        Dim oObra As New cl_Obras
+        Dim mydt1 As DataTable
+
+        For Each item As ToolStripItem In MenuStrip1.Items
+            JuntaOpcoes(item, mylist)
+        Next
+        For Each obj As ToolStripItem In mylist
+            If obj.Tag > "" Then
+                mydt1 = oObra.LerOpcaoMenu(mySession.User_Id, obj.Tag)
+                If mydt1.Rows.Count > 0 Then
+                    If mydt1.Rows(0).Item("Estado") = -1 Then obj.Enabled = False
+                End If
+            End If
+        Next
+    End Sub
+
+    Private Sub JuntaOpcoes(ByVal Current As ToolStripItem, ByRef menues As List(Of ToolStripItem))
+        menues.Add(Current)
+        If TypeOf Current Is ToolStripMenuItem Then
+            For Each item As ToolStripItem In CType(Current, ToolStripMenuItem).DropDownItems
+                JuntaOpcoes(item, menues)
+            Next
+        End If
+    End Sub
+
+    Private Sub Mnu_Sair_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Sair.Click
+        Me.Close()
+    End Sub
+End Class
