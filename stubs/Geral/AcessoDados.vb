@@ -11,6 +11,8 @@ Namespace Geral
         Private Function Abre() As MySqlConnection
             Dim cn As New MySqlConnection(ConectionString & ";CharacterSet=utf8mb4;SslMode=None;ConvertZeroDateTime=True")
             cn.Open()
+            ' Literals and CASTs take the database's collation, as on SQL Server (else UNIONs of them fail).
+            Using cmd As New MySqlCommand("SET collation_connection = utf8mb4_uca1400_as_ci", cn) : cmd.ExecuteNonQuery() : End Using
             Return cn
         End Function
 
