@@ -15,7 +15,7 @@ Public Class DadosTests
         Return New Geral.AcessoDados With {.ConectionString = BaseDadosTeste.Ligacao(If(sBase, fx.Nome))}.DataTable_Get(sql)
     End Function
     Private Function Esquema(sBase As String) As String()
-        Return Le("SELECT table_name, column_name, column_type, column_key FROM information_schema.columns WHERE table_schema='" & sBase & "' ORDER BY 1, 2").Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray).ToLower()).ToArray()
+        Return Le("SELECT table_name, column_name, column_type, column_key, extra FROM information_schema.columns WHERE table_schema='" & sBase & "' ORDER BY 1, 2").Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray).ToLower()).ToArray()
     End Function
 
     <Fact>
