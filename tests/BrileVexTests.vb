@@ -31,6 +31,14 @@ Public Class BrileVexTests
     End Sub
 
     <Fact>
+    Public Sub ExemploDoReadme()
+        Dim par As New VelvovoDocComKeyPar
+        par.Origem = New VelvovoDocComKey("ENC", "2024", 15, 2024)
+        par.Destino = New VelvovoDocComKey("FA", "A", 0, 2024)
+        Assert.Equal("ENC -> FA", par.Origem.TipoDocumento & " -> " & par.Destino.TipoDocumento)
+    End Sub
+
+    <Fact>
     Public Sub CadaLadoDoParEUmaChaveNovaPropria()
         Dim p As New VelvovoDocComKeyPar
         Assert.NotNull(p.Origem)
