@@ -86,6 +86,7 @@ Public Class FrmArquivoDigital
             ' With no rows, only the columns are kept, so dtArquivo is never Nothing after this
             ' call, but the grid is not rebound.
             dtArquivo = dt.Clone
+            ActGrelhaCampos()
         End If
 
     End Sub

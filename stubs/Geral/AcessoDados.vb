@@ -8,7 +8,7 @@ Namespace Geral
     Public Class AcessoDados
         Public Property ConectionString As String
 
-        Private Function Abre() As MySqlConnection
+        Friend Function Abre() As MySqlConnection
             Dim cn As New MySqlConnection(ConectionString & ";CharacterSet=utf8mb4;SslMode=None;ConvertZeroDateTime=True")
             cn.Open()
             ' Literals and CASTs take the database's collation, as on SQL Server (else UNIONs of them fail).
