@@ -22,12 +22,42 @@ Friend Module Ecra
         End Try
     End Sub
 
+    ''' <summary>Opens FrmMain, clicks the menu item tagged sTag and runs accao on the form of type T it opens
+    ''' (modal, as the program opens it); closes both afterwards. A failure inside is thrown here.</summary>
+    Sub PeloMenu(Of T As Form)(sTag As String, accao As Action(Of T))
+        Dim main As New sellaTo.FrmMain
+        main.Show()
+        Dim itens As New List(Of ToolStripItem), junta As Action(Of ToolStripItem) = Nothing
+        junta = Sub(i)
+                    itens.Add(i)
+                    If TypeOf i Is ToolStripMenuItem Then
+                        For Each s As ToolStripItem In CType(i, ToolStripMenuItem).DropDownItems : junta(s) : Next
+                    End If
+                End Sub
+        For Each i As ToolStripItem In main.MenuStrip1.Items : junta(i) : Next
+        Dim falha As Exception = Nothing
+        Durante(Sub() itens.Single(Function(i) CStr(i.Tag) = sTag).PerformClick(),
+                Sub(f)
+                    If Not TypeOf f Is T Then Return
+                    Try
+                        accao(DirectCast(f, T))
+                    Catch ex As Exception
+                        falha = ex
+                    Finally
+                        f.Close()
+                    End Try
+                End Sub)
+        main.Close()
+        If falha IsNot Nothing Then Throw New Exception(falha.Message, falha)
+    End Sub
+
     ''' <summary>Runs accao, answering each message box with the button botao ("Yes", "No", "OK"); gives how many it showed.</summary>
-    Function Mensagens(accao As Action, Optional botao As String = "OK") As Integer
+    Function Mensagens(accao As Action, Optional botao As String = "OK", Optional textos As List(Of String) = Nothing) As Integer
         Dim n = 0
         Durante(accao, Sub(f)
                            If Not f.GetType().Name.Contains("MessageBox") Then Return
                            n += 1
+                           textos?.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
                            Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = botao)
                            If b IsNot Nothing Then b.PerformClick() Else f.Close()
                        End Sub)

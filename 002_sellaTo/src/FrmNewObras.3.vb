@@ -147,4 +147,76 @@ Partial Public Class FrmNewObras
         End If
     End Sub
 
+    ''' <summary>
+    ''' Saves the work: the header from the controls (cl_Obras.Escrever), its row in the ERP-side table
+    ''' and the advances grid. A new work or a copy (RsMode NewRecord) is added under the code typed; an
+    ''' existing one is updated. The budget fields (ValorOrc, Proposta, Versao) and ValorFat belong to
+    ''' FrmOrcamento and the autos and are left as stored. A copy does not take the advances on screen,
+    ''' which stay with the work they belong to.
+    ''' </summary>
+    Private Sub Bt_Conf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bt_Conf.Click
+        Dim dt As DataTable
+        Dim row As DataRow
+        Dim sCod As String = Trim(tb_codigo.Text)
+
+        dt = oObra.Ler(sCod)
+        ' The code must be the one validated: a new one for a new work or a copy, the loaded one otherwise.
+        If sCod = "" Or (RsMode = RsTipo.NewRecord) <> (dt.Rows.Count = 0) Then
+            MsgBox("Confirme o código da Obra!", MsgBoxStyle.Exclamation, "Controlo de Obras")
+            tb_codigo.Select()
+            Exit Sub
+        End If
+        ' CodPostal is nvarchar(8) and Vendedor nvarchar(6), narrower than their boxes.
+        If Len(Tb_CdPostal.Text) > 8 Or Len(Tb_Vend.Text) > 6 Then
+            MsgBox("Código Postal ou Vendedor demasiado longo!", MsgBoxStyle.Exclamation, "Controlo de Obras")
+            Exit Sub
+        End If
+        If dt.Rows.Count = 0 Then
+            row = dt.NewRow
+            row("CodObra") = sCod
+            row("DataCriacao") = dtp_DtCria.Value
+            row("OperaNovo") = mySession.User_Id : row("OperaDataNovo") = Now
+            dt.Rows.Add(row)
+        Else
+            row = dt.Rows(0)
+            row("OperaUp") = mySession.User_Id : row("OperaDataUp") = Now
+        End If
+        row("ObraRel") = Tb_ObraRel.Text : row("TipoObra") = Tb_TpObra.Text : row("DescrObra") = Tb_Desc.Text
+        row("DescrObraCompleta") = Tb_DescCom.Text : row("Morada") = Tb_Mor.Text : row("Localidade") = Tb_Loc.Text
+        row("CodPostal") = Tb_CdPostal.Text : row("CodPais") = Tb_Pais.Text : row("GPS") = Tb_GPS.Text : row("Obs") = Tb_Obs.Text
+        row("ContactoObra") = Tb_ContObra.Text : row("NoOrcamento") = Tb_NoOrc.Text : row("RespObra") = Tb_Resp.Text
+        row("Contrato") = Tb_Contrato.Text : row("VossaObra") = Tb_VObra.Text : row("CodCliente") = Tb_Cli.Text
+        row("Vendedor") = Tb_Vend.Text : row("VNumero") = Tb_Vnum.Text
+        row("Retencao") = TransformaEmDouble(Tb_Reter.Text) : row("CustoPrevisto") = TransformaEmDouble(Tb_Custo.Text)
+        row("ValorAdj") = TransformaEmDouble(Tb_Adj.Text)
+        GravaData(row, "DataInicio", Dtp_In) : GravaData(row, "DataPrevFim", Dtp_Prev) : GravaData(row, "DataFim", Dtp_Fim)
+        GravaData(row, "DataFecho", Dtp_Fec) : GravaData(row, "DataAdj", Dtp_Adj) : GravaData(row, "DataRet", dtp_Ret)
+        GravaData(row, "DataPlan", dtp_Plan) : GravaData(row, "DataEnc", dtp_Enc) : GravaData(row, "DataLac", dtp_Lac)
+        GravaData(row, "DataConcProd", dtp_ConcProd) : GravaData(row, "DataEmb", dtp_Emb) : GravaData(row, "DataCarga", dtp_Carga)
+        GravaData(row, "DataIns", dtp_Ins) : GravaData(row, "DataConc", dtp_Conc)
+
+        If Not oObra.Escrever(dt, sCod) Then
+            MsgBox("Erro ao gravar a Obra!", MsgBoxStyle.Critical, "Controlo de Obras")
+            Exit Sub
+        End If
+        Atualiza_U_isi_Obra(sCod, Tb_Desc.Text)
+        If Not bCopiar Then GravaAdiantamentos()
+        bRefresca = True
+        bValidar = False : LimpaPosiciona()
+    End Sub
+
+    ''' <summary>
+    ''' A date field for the save: the picker's date once ticked; the stored date while the picker shows
+    ''' it unticked; 1900-01-01 (no date: the picker's MinDate, as LimpaForm leaves it) otherwise.
+    ''' </summary>
+    Private Sub GravaData(ByVal row As DataRow, ByVal sCampo As String, ByVal dtp As DateTimePicker)
+        If dtp.Value = dtp.MinDate Then
+            row(sCampo) = dtp.MinDate
+        ElseIf dtp.Checked Then
+            row(sCampo) = dtp.Value.Date
+        ElseIf IsDBNull(row(sCampo)) Then
+            row(sCampo) = dtp.MinDate
+        End If
+    End Sub
+
 End Class
