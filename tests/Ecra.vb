@@ -63,4 +63,17 @@ Friend Module Ecra
                        End Sub)
         Return n
     End Function
+
+    ''' <summary>What FrmNewObras needs to load a work on database sBase: the per-database [Obras] settings file
+    ''' (as the start command puts it in place; its path is returned) and the parameters row 1.</summary>
+    Function PreparaObras(sBase As String) As String
+        Dim ini = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Lorveno", "sellaTo." & sBase)
+        Dim pasta = New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not IO.Directory.Exists(IO.Path.Combine(pasta.FullName, "002_sellaTo")) : pasta = pasta.Parent : End While
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(ini))
+        IO.File.Copy(IO.Path.Combine(pasta.FullName, "002_sellaTo", "src", "Lorveno", "sellaTo.sellato"), ini, True)
+        BaseDadosTeste.Executa(sBase, "DELETE FROM isi_OBR_Parametros;" & vbLf &
+            "INSERT INTO isi_OBR_Parametros (Numero, TpDocFt, SerieFt, TpDocRet_D, SerieRet_D, ObraCI, ClasseDescritor, TpDocCI, SerieCI, GrupoSubEmp) VALUES (1, 'FT', 'A', 'RT', 'A', '', '', 'CI', 'A', '')")
+        Return ini
+    End Function
 End Module

@@ -710,7 +710,7 @@ Public Class Cl_Autos
         sSql += " From isi_OBR_TrabAMais As o "
         sSql += " Where o.CodObra ='" & SqlTexto(sObra) & "'  "
         ' Only TM is sorted. The order of rows that share the same TM is not set by this query.
-        sSql += " order by TM "
+        sSql += " order by TM, NoAuto "
 
         Dim cmdSel As New Geral.AcessoDados
         cmdSel.ConectionString = mySession.ConnectionString.ToString
