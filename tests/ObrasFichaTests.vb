@@ -127,6 +127,7 @@ Public Class ObrasFichaTests
                 f.Tb_Desc.Focus()
                 Assert.Equal("Moradia Silva", f.Tb_Desc.Text)
                 Assert.Equal("Cliente Um", f.Tb_NomeCli.Text)
+                Assert.Equal("Moradia", f.Desc_TpObra.Text)
                 Assert.True(f.Bt_Anular.Enabled)
                 f.Tb_Desc.Text = "Moradia Silva II"
                 f.Tb_Custo.Text = "950"

@@ -349,6 +349,8 @@ Partial Public Class FrmNewObras
                     tb_codigo.Text = myDt.Rows(0)("CodObra").ToString
                     Tb_ObraRel.Text = myDt.Rows(0)("ObraRel").ToString
                     Tb_TpObra.Text = myDt.Rows(0)("TipoObra").ToString
+                    Dim Reg_Tp As List(Of String) = New Cl_Validacoes().TpObra(Tb_TpObra.Text)
+                    If Reg_Tp(0) = "1" Then Desc_TpObra.Text = Reg_Tp(1)
                     Tb_Desc.Text = myDt.Rows(0)("DescrObra").ToString
                     lb_NomeObra.Text = myDt.Rows(0)("DescrObra").ToString
                     Tb_DescCom.Text = myDt.Rows(0)("DescrObraCompleta").ToString
