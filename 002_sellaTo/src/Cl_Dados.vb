@@ -1031,7 +1031,7 @@ Public Class Cl_Dados
         Dim cupdate As String = String.Empty
         Dim dt As DataTable
 
-        cupdate = "Select  m.DataRegisto,m.CodEquip,f.Nome,m.Descr,m.Quant,m.ValorUnit,round(m.Quant*m.ValorUnit,2) as Total "
+        cupdate = "Select  m.DataRegisto,m.CodEquip,f.Nome,m.Descr as Descritivo,m.Quant,m.ValorUnit,round(m.Quant*m.ValorUnit,2) as Total "
         cupdate += " From isi_OBR_Equipamentos_Imp As m "
         cupdate += " inner Join isi_Obr_Equipamentos as f ON f.CodEquip=m.CodEquip "
         cupdate += " WHERE (m.CodObra = N'" & sObra & "' and m.CodObra <> N'" & sObr & "')"
@@ -1065,7 +1065,7 @@ Public Class Cl_Dados
         Dim cupdate As String = String.Empty
         Dim dt As DataTable
 
-        cupdate = "Select  m.DataRegisto,m.TipoDespesa,f.Descr as Nome,m.Descr,m.Quant,m.ValorUnit,round(m.Quant*m.ValorUnit,2) as Total "
+        cupdate = "Select  m.DataRegisto,m.TipoDespesa,f.Descr as Nome,m.Descr as Descritivo,m.Quant,m.ValorUnit,round(m.Quant*m.ValorUnit,2) as Total "
         cupdate += " From isi_OBR_Despesas_Imp As m "
         cupdate += " inner Join isi_Obr_TiposDespesas as f ON f.Codigo=m.TipoDespesa "
         cupdate += " WHERE (m.CodObra = N'" & sObra & "' and m.CodObra <> N'" & sObr & "')"

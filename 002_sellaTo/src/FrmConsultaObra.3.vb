@@ -266,7 +266,7 @@ Partial Public Class FrmConsultaObra
                     If IsNothing(inDataI) Then
                         '-> Nada a fazer!
                     Else
-                        Dtp_Inicial.Text = inDataI
+                        Dtp_Inicial.Value = CDate(inDataI)
                     End If
                 Else
                     If CDate(dtDados.Rows(0).Item("DataInicio").ToString) = Dtp_In.MinDate Then
@@ -276,17 +276,17 @@ Partial Public Class FrmConsultaObra
                         If IsNothing(inDataI) Then
                             '-> Nada a fazer!
                         Else
-                            Dtp_Inicial.Text = inDataI
+                            Dtp_Inicial.Value = CDate(inDataI)
                         End If
                     Else
                         Dtp_In.Visible = True
                         Tb_DataIn.Visible = False
-                        Dtp_In.Text = dtDados.Rows(0).Item("DataInicio").ToString
+                        Dtp_In.Value = dtDados.Rows(0).Item("DataInicio")
 
                         If IsNothing(inDataI) Then
-                            Dtp_Inicial.Text = dtDados.Rows(0).Item("DataInicio").ToString
+                            Dtp_Inicial.Value = dtDados.Rows(0).Item("DataInicio")
                         Else
-                            Dtp_Inicial.Text = inDataI
+                            Dtp_Inicial.Value = CDate(inDataI)
                         End If
                     End If
                 End If
@@ -301,7 +301,7 @@ Partial Public Class FrmConsultaObra
                     Else
                         Dtp_Prev.Visible = True
                         Tb_DataPrev.Visible = False
-                        Dtp_Prev.Text = dtDados.Rows(0).Item("DataPrevFim").ToString
+                        Dtp_Prev.Value = dtDados.Rows(0).Item("DataPrevFim")
                     End If
                 End If
 
@@ -315,7 +315,7 @@ Partial Public Class FrmConsultaObra
                     Else
                         Dtp_Fim.Visible = True
                         Tb_DataFim.Visible = False
-                        Dtp_Fim.Text = dtDados.Rows(0).Item("DataFim").ToString
+                        Dtp_Fim.Value = dtDados.Rows(0).Item("DataFim")
                     End If
                 End If
 
@@ -366,6 +366,21 @@ Partial Public Class FrmConsultaObra
 
         myQueroSair = False
 
+    End Sub
+
+    ''' <summary>
+    ''' Applies the period typed in Dtp_Inicial/Dtp_Final to the work on screen.
+    ''' </summary>
+    Private Sub Bt_Ok_Click(sender As Object, e As EventArgs) Handles Bt_Ok.Click
+        If Bt_Excel.Enabled = True Then
+            Call CarregaDados()
+        End If
+    End Sub
+
+    Private Sub Bt_Cancelar_Click(sender As Object, e As EventArgs) Handles Bt_Cancelar.Click
+        Call LimpaForm()
+        Tb_Obra.Text = ""
+        Tb_Obra.Select()
     End Sub
 
     Private Sub Tb_Obra_KeyUp(sender As Object, e As KeyEventArgs) Handles Tb_Obra.KeyUp

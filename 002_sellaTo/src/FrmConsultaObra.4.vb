@@ -476,4 +476,181 @@ Partial Public Class FrmConsultaObra
             .BorderStyle = BorderStyle.None
         End With
     End Sub
+
+    ''' <summary>
+    ''' The extra works (isi_OBR_TrabAMais) are part of the adjudicated value and of the estimated
+    ''' cost, as in the totals by work.
+    ''' </summary>
+    Sub CarregaTrabalhos()
+        Dim Dt As DataTable = oObra.LerValorTrabalhos(Tb_Obra.Text.ToString)
+        If Dt.Rows.Count > 0 Then
+            Dim dblValor As Decimal = TransformaEmDouble(Tb_Adj.Text) + TransformaEmDouble(Dt.Rows(0)("Total"))
+            Tb_Adj.Text = dblValor.ToString("n2")
+            dblValor = TransformaEmDouble(Tb_CustoPrev.Text) + TransformaEmDouble(Dt.Rows(0)("CustoPrevisto"))
+            Tb_CustoPrev.Text = dblValor.ToString("n2")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Binds the table and shows the filter bar. The filters typed are kept while the same work is
+    ''' consulted again and cleared when LimpaForm raised the grid's flag.
+    ''' </summary>
+    Sub ActGrelhaDados(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable, ByRef bLimpaFiltros As Boolean)
+        With Grid
+            .DataSource = dt
+            .TableOptions.AllowSelection = Syncfusion.Windows.Forms.Grid.GridSelectionFlags.Row Or Syncfusion.Windows.Forms.Grid.GridSelectionFlags.AlphaBlend
+            If bLimpaFiltros Then .TableDescriptor.RecordFilters.Clear()
+            Dim gFilter As New Syncfusion.GridHelperClasses.GridDynamicFilter
+            gFilter.WireGrid(Grid)
+            .TopLevelGroupOptions.ShowFilterBar = True
+            For Each descriptor As Syncfusion.Windows.Forms.Grid.Grouping.GridColumnDescriptor In .TableDescriptor.Columns
+                descriptor.AllowFilter = True
+                descriptor.FilterRowOptions.AllowCustomFilter = False
+                descriptor.ReadOnly = True
+            Next
+            bLimpaFiltros = False
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Heading, width and format of one column; formatted numbers are aligned to the right.
+    ''' </summary>
+    Sub ActColuna(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal sCampo As String, ByVal sTitulo As String, ByVal iLargura As Integer, Optional ByVal sFormato As String = "")
+        With Grid.TableDescriptor.Columns(sCampo)
+            .HeaderText = sTitulo
+            .Width = iLargura
+            .Appearance.AnyRecordFieldCell.VerticalAlignment = Syncfusion.Windows.Forms.Grid.GridVerticalAlignment.Middle
+            If InStr(sFormato, "0") > 0 Then
+                .Appearance.AnyRecordFieldCell.HorizontalAlignment = Syncfusion.Windows.Forms.Grid.GridHorizontalAlignment.Right
+            Else
+                .Appearance.AnyRecordFieldCell.HorizontalAlignment = Syncfusion.Windows.Forms.Grid.GridHorizontalAlignment.Left
+            End If
+            If sFormato > "" Then .Appearance.AnyRecordFieldCell.Format = sFormato
+        End With
+    End Sub
+
+    Sub ActGrelhaCampos_Vendas(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_Vendas)
+        Call ActColuna(Grid, "Data", "Data", 90, "dd-MM-yyyy")
+        Call ActColuna(Grid, "Doc", "Documento", 160)
+        Call ActColuna(Grid, "Cliente", "Cliente", 90)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 480)
+        Call ActColuna(Grid, "Valor", "Valor", 120, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_Despesas(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_Despesas)
+        Call ActColuna(Grid, "Data", "Data", 90, "dd-MM-yyyy")
+        Call ActColuna(Grid, "Doc", "Documento", 160)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 570)
+        Call ActColuna(Grid, "Valor", "Valor", 120, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_Artigos(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_Artigos)
+        Call ActColuna(Grid, "Data", "Data", 90, "dd-MM-yyyy")
+        Call ActColuna(Grid, "Doc", "Documento", 160)
+        Call ActColuna(Grid, "Artigo", "Artigo", 110)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 320)
+        Call ActColuna(Grid, "Quant", "Quant.", 80, "### ### ##0.00")
+        Call ActColuna(Grid, "PrUnit", "Pr. Unit.", 90, "### ### ##0.0000")
+        Call ActColuna(Grid, "Valor", "Valor", 110, "### ### ##0.00")
+    End Sub
+
+    ''' <summary>
+    ''' The query leaves ValorMedio at 0: here it becomes the article's average unit value, value
+    ''' over quantity.
+    ''' </summary>
+    Sub ActGrelhaCampos_ArtigosResumo(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        dt.Columns.Remove("ValorMedio")
+        dt.Columns.Add("ValorMedio", GetType(Decimal), "IIF(Quant = 0, 0, Valor / Quant)").SetOrdinal(4)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_ArtRes)
+        Call ActColuna(Grid, "Grupo", "Grupo", 70)
+        Call ActColuna(Grid, "Artigo", "Artigo", 120)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 400)
+        Call ActColuna(Grid, "Quant", "Quant.", 90, "### ### ##0.00")
+        Call ActColuna(Grid, "ValorMedio", "Vlr.Un.Médio", 100, "### ### ##0.0000")
+        Call ActColuna(Grid, "Valor", "Valor", 120, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_Mao(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_Mao)
+        Call ActColuna(Grid, "DataRegisto", "Data", 90)
+        Call ActColuna(Grid, "CodFunc", "Funcionário", 90)
+        Call ActColuna(Grid, "Nome", "Nome", 400)
+        Call ActColuna(Grid, "Tipo", "Tipo", 60)
+        Call ActColuna(Grid, "Quant", "Quant.", 80, "### ### ##0.00")
+        Call ActColuna(Grid, "ValorUnit", "Vlr. Unit.", 90, "### ### ##0.00")
+        Call ActColuna(Grid, "Total", "Total", 110, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_Custos(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_CI)
+        Call ActColuna(Grid, "Ano", "Ano", 80)
+        Call ActColuna(Grid, "Mes", "Mês", 80)
+        Call ActColuna(Grid, "Per", "Período", 100, "### ### ##0.00")
+        Call ActColuna(Grid, "Valor", "Valor", 120, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_Reter(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_Reter)
+        Call ActColuna(Grid, "Data", "Data", 90, "dd-MM-yyyy")
+        Call ActColuna(Grid, "Doc", "Documento", 160)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 570)
+        Call ActColuna(Grid, "Valor", "Valor", 120, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_DespesasDiv(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_DespDiv)
+        Call ActColuna(Grid, "DataRegisto", "Data", 90, "dd-MM-yyyy")
+        Call ActColuna(Grid, "TipoDespesa", "Tipo", 80)
+        Call ActColuna(Grid, "Nome", "Nome", 200)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 280)
+        Call ActColuna(Grid, "Quant", "Quant.", 80, "### ### ##0.00")
+        Call ActColuna(Grid, "ValorUnit", "Vlr. Unit.", 90, "### ### ##0.00")
+        Call ActColuna(Grid, "Total", "Total", 110, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_Equip(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_Equip)
+        Call ActColuna(Grid, "DataRegisto", "Data", 90, "dd-MM-yyyy")
+        Call ActColuna(Grid, "CodEquip", "Equipamento", 90)
+        Call ActColuna(Grid, "Nome", "Nome", 200)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 270)
+        Call ActColuna(Grid, "Quant", "Quant.", 80, "### ### ##0.00")
+        Call ActColuna(Grid, "ValorUnit", "Vlr. Unit.", 90, "### ### ##0.00")
+        Call ActColuna(Grid, "Total", "Total", 110, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_SubContrato(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_SubContrato)
+        Call ActColuna(Grid, "Data", "Data", 90, "dd-MM-yyyy")
+        Call ActColuna(Grid, "Doc", "Documento", 160)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 570)
+        Call ActColuna(Grid, "Valor", "Valor", 120, "### ### ##0.00")
+    End Sub
+
+    Sub ActGrelhaCampos_Consumos(ByVal Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl, ByVal dt As DataTable)
+        Call ActGrelhaDados(Grid, dt, bLimpaFiltros_Consumos)
+        Call ActColuna(Grid, "Data", "Data", 90, "dd-MM-yyyy")
+        Call ActColuna(Grid, "Doc", "Documento", 160)
+        Call ActColuna(Grid, "Artigo", "Artigo", 110)
+        Call ActColuna(Grid, "Descritivo", "Descritivo", 320)
+        Call ActColuna(Grid, "Quant", "Quant.", 80, "### ### ##0.00")
+        Call ActColuna(Grid, "PrUnit", "Pr. Unit.", 90, "### ### ##0.0000")
+        Call ActColuna(Grid, "Valor", "Valor", 110, "### ### ##0.00")
+    End Sub
+
+    ''' <summary>
+    ''' A document row (Doc = TpDoc/Ano/Serie/NNumdoc[/NumLinha]) opens that document in the ERP.
+    ''' </summary>
+    Private Sub Grid_Vendas_TableControlCurrentCellControlDoubleClick(sender As Object, e As Syncfusion.Windows.Forms.Grid.Grouping.GridTableControlControlEventArgs) Handles Grid_Vendas.TableControlCurrentCellControlDoubleClick, Grid_Despesas.TableControlCurrentCellControlDoubleClick, Grid_Artigos.TableControlCurrentCellControlDoubleClick
+        Dim record As Record = e.TableControl.Table.CurrentRecord
+        If (Not (record) Is Nothing) Then
+            Dim vDoc() As String = Split(record.GetValue("Doc").ToString, "/")
+            Dim oDoc As New brileVex.VelvovoDocComKey(vDoc(0), vDoc(2), CInt(vDoc(3)), CInt(vDoc(1)))
+            If mApiXGCO Is Nothing Then mApiXGCO = New brileVex.BaseXGCOApi(mySession.ConnectionString.ToString)
+            mApiXGCO.AbrirDocumento(oDoc)
+        End If
+    End Sub
 End Class

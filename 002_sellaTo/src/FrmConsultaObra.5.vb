@@ -128,6 +128,54 @@ Partial Public Class FrmConsultaObra
         End If
     End Sub
 
+    ''' <summary>
+    ''' Print preview of the grid of the tab on screen, with the work and the period in the header.
+    ''' </summary>
+    Private Sub Bt_Imp_Click(sender As Object, e As EventArgs) Handles Bt_Imp.Click
+        Dim Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl
+        Grid = Painel.SelectedTab.Controls.OfType(Of Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl).FirstOrDefault(Function(g) g.Visible)
+        If Grid Is Nothing Then
+            MsgBox("Não existem dados para imprimir!", MsgBoxStyle.Information, "Controlo de Obras")
+            Exit Sub
+        End If
+        Dim pd As New Syncfusion.GridHelperClasses.GridPrintDocumentAdv(Grid.TableControl)
+        pd.DefaultPageSettings.Margins = New System.Drawing.Printing.Margins(25, 25, 25, 25)
+        AddHandler pd.DrawGridPrintHeader, AddressOf Pd_DrawGridPrintHeader
+        AddHandler pd.DrawGridPrintFooter, AddressOf Pd_DrawGridPrintFooter
+        pd.HeaderHeight = 100
+        pd.FooterHeight = 40
+        pd.DefaultPageSettings.Landscape = True
+        pd.ScaleColumnsToFitPage = True
+        With New PrintPreviewDialog
+            .Document = pd
+            .WindowState = FormWindowState.Maximized
+            .ShowDialog()
+        End With
+    End Sub
+
+    Private Sub Pd_DrawGridPrintHeader(ByVal sender As Object, ByVal e As Syncfusion.GridHelperClasses.GridPrintHeaderFooterTemplateArgs)
+        Dim r As Rectangle = e.DrawRectangle
+        Dim font As New Font("Arial", 14, FontStyle.Bold)
+        Dim sf As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Near}
+        Dim sTexto As String = "Resumo da Obra " & Tb_Obra.Text & " - " & Tb_Desc.Text & vbCrLf &
+                 Painel.SelectedTab.Text & " de " & Format(Dtp_Inicial.Value, "dd-MM-yyyy") & " a " & Format(Dtp_Final.Value, "dd-MM-yyyy")
+        e.Graphics.DrawString(sTexto, font, Brushes.Black, New RectangleF(r.Location.X + 10, r.Location.Y + 10, r.Width, r.Height), sf)
+        font.Dispose()
+        sf.Dispose()
+    End Sub
+
+    Private Sub Pd_DrawGridPrintFooter(ByVal sender As Object, ByVal e As Syncfusion.GridHelperClasses.GridPrintHeaderFooterTemplateArgs)
+        Dim r As Rectangle = e.DrawRectangle
+        Dim font As New Font("Arial", 8)
+        Dim sf As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+        e.Graphics.DrawString(String.Format("Pág. {0} de {1}", e.PageNumber, e.PageCount), font, Brushes.Black, Syncfusion.Windows.Forms.Grid.GridUtil.CenterPoint(r), sf)
+        sf.Alignment = StringAlignment.Far
+        sf.LineAlignment = StringAlignment.Far
+        e.Graphics.DrawString(String.Format("Data: {0}", DateTime.Now), font, Brushes.Black, New Point(r.Right - 100, r.Bottom - 20), sf)
+        sf.Dispose()
+        font.Dispose()
+    End Sub
+
     Public Function MensagemModeloAberto(ByVal sModelo As String) As Boolean
         MensagemModeloAberto = True
         Dim excelengine As ExcelEngine = New ExcelEngine()

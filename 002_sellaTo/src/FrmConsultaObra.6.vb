@@ -367,7 +367,7 @@ Partial Public Class FrmConsultaObra
 
                 rec = Grid_DespDiv.Table.Records(o)
                 dr("Data") = rec.GetValue("DataRegisto")
-                dr("Tipo") = rec.GetValue("TpDesp")
+                dr("Tipo") = rec.GetValue("TipoDespesa")
                 dr("Nome") = rec.GetValue("Nome")
                 dr("Descritivo") = rec.GetValue("Descritivo")
                 dr("Quant") = rec.GetValue("Quant")
@@ -652,5 +652,102 @@ Partial Public Class FrmConsultaObra
 
     End Sub
 
+
+    ''' <summary>
+    ''' The columns of each sheet in the order GravaExcel imports them from column B.
+    ''' </summary>
+    Sub CriaDataTableExcelVendas(ByRef dt As DataTable)
+        dt.Columns.Add("Data", GetType(System.DateTime))
+        dt.Columns.Add("Doc", GetType(System.String))
+        dt.Columns.Add("Cliente", GetType(System.String))
+        dt.Columns.Add("Descritivo", GetType(System.String))
+        dt.Columns.Add("Valor", GetType(System.Decimal))
+    End Sub
+
+    Sub CriaDataTableExcelDespesas(ByRef dt As DataTable)
+        dt.Columns.Add("Data", GetType(System.DateTime))
+        dt.Columns.Add("Doc", GetType(System.String))
+        dt.Columns.Add("Descritivo", GetType(System.String))
+        dt.Columns.Add("Valor", GetType(System.Decimal))
+    End Sub
+
+    Sub CriaDataTableExcel(ByRef dt As DataTable)
+        dt.Columns.Add("Data", GetType(System.DateTime))
+        dt.Columns.Add("Doc", GetType(System.String))
+        dt.Columns.Add("Artigo", GetType(System.String))
+        dt.Columns.Add("Descritivo", GetType(System.String))
+        dt.Columns.Add("Quant", GetType(System.Decimal))
+        dt.Columns.Add("PrUnit", GetType(System.Decimal))
+        dt.Columns.Add("Valor", GetType(System.Decimal))
+    End Sub
+
+    Sub CriaDataTableExcelArtRes(ByRef dt As DataTable)
+        dt.Columns.Add("Artigo", GetType(System.String))
+        dt.Columns.Add("Descritivo", GetType(System.String))
+        dt.Columns.Add("Quant", GetType(System.Decimal))
+        dt.Columns.Add("VlrMedio", GetType(System.Decimal))
+        dt.Columns.Add("Valor", GetType(System.Decimal))
+    End Sub
+
+    Sub CriaDataTableExcelMO(ByRef dt As DataTable)
+        dt.Columns.Add("Data", GetType(System.String))
+        dt.Columns.Add("Func", GetType(System.String))
+        dt.Columns.Add("Nome", GetType(System.String))
+        dt.Columns.Add("Tipo", GetType(System.String))
+        dt.Columns.Add("Quant", GetType(System.Decimal))
+        dt.Columns.Add("ValorUnit", GetType(System.Decimal))
+        dt.Columns.Add("Total", GetType(System.Decimal))
+    End Sub
+
+    Sub CriaDataTableExcelTp(ByRef dt As DataTable)
+        dt.Columns.Add("Data", GetType(System.DateTime))
+        dt.Columns.Add("Tipo", GetType(System.String))
+        dt.Columns.Add("Nome", GetType(System.String))
+        dt.Columns.Add("Descritivo", GetType(System.String))
+        dt.Columns.Add("Quant", GetType(System.Decimal))
+        dt.Columns.Add("ValorUnit", GetType(System.Decimal))
+        dt.Columns.Add("Total", GetType(System.Decimal))
+    End Sub
+
+    Sub CriaDataTableExcelSubContratos(ByRef dt As DataTable)
+        dt.Columns.Add("Data", GetType(System.DateTime))
+        dt.Columns.Add("Doc", GetType(System.String))
+        dt.Columns.Add("Descritivo", GetType(System.String))
+        dt.Columns.Add("Valor", GetType(System.Decimal))
+    End Sub
+
+    Sub CriaDataTableExcelCI(ByRef dt As DataTable)
+        dt.Columns.Add("Ano", GetType(System.Int32))
+        dt.Columns.Add("Mes", GetType(System.String))
+        dt.Columns.Add("Per", GetType(System.Decimal))
+        dt.Columns.Add("Valor", GetType(System.Decimal))
+    End Sub
+
+    Sub CriaDataTableExcelRet(ByRef dt As DataTable)
+        dt.Columns.Add("Data", GetType(System.DateTime))
+        dt.Columns.Add("Doc", GetType(System.String))
+        dt.Columns.Add("Descritivo", GetType(System.String))
+        dt.Columns.Add("Valor", GetType(System.Decimal))
+    End Sub
+
+    ''' <summary>
+    ''' The labour grid's table, one row per kind of hours (CarregaDados); the date is the text dd-MM-yyyy.
+    ''' </summary>
+    Sub CriaDataTableExcelMaoObra(ByRef dt As DataTable)
+        dt.Columns.Add("DataRegisto", GetType(System.String))
+        dt.Columns.Add("CodFunc", GetType(System.String))
+        dt.Columns.Add("Nome", GetType(System.String))
+        dt.Columns.Add("Tipo", GetType(System.String))
+        dt.Columns.Add("Quant", GetType(System.Decimal))
+        dt.Columns.Add("ValorUnit", GetType(System.Decimal))
+        dt.Columns.Add("Total", GetType(System.Decimal))
+    End Sub
+
+    ''' <summary>
+    ''' The extension of the template's file name (xlsx for Modelo_Resumo_Obra.xlsx).
+    ''' </summary>
+    Sub DeterminaExtensao(ByRef sExt As String, ByVal sModelo As String)
+        sExt = Mid$(IO.Path.GetExtension(sModelo), 2)
+    End Sub
 
 End Class

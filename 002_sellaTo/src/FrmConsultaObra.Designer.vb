@@ -1136,7 +1136,6 @@ Partial Class FrmConsultaObra
         Bt_Imp.TabStop = False
         Bt_Imp.Text = "&Imprimir"
         Bt_Imp.UseVisualStyleBackColor = True
-        Bt_Imp.Visible = False
         ' 
         ' TabPageAdv11
         ' 

@@ -29,6 +29,10 @@ Partial Class FrmMain
         Me.Mnu_Custos = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sistema = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sair = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_ConsultaObra = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_AnaliseObras = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_TotaisObras = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_DefinirOpcoes = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -50,6 +54,7 @@ Partial Class FrmMain
         '
         'Mnu_Analises
         '
+        Me.Mnu_Analises.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_ConsultaObra, Me.Mnu_AnaliseObras, Me.Mnu_TotaisObras})
         Me.Mnu_Analises.Name = "Mnu_Analises"
         Me.Mnu_Analises.Size = New System.Drawing.Size(67, 20)
         Me.Mnu_Analises.Tag = "2"
@@ -64,7 +69,7 @@ Partial Class FrmMain
         '
         'Mnu_Sistema
         '
-        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Sair})
+        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_DefinirOpcoes, Me.Mnu_Sair})
         Me.Mnu_Sistema.Name = "Mnu_Sistema"
         Me.Mnu_Sistema.Size = New System.Drawing.Size(60, 20)
         Me.Mnu_Sistema.Tag = "4"
@@ -75,6 +80,34 @@ Partial Class FrmMain
         Me.Mnu_Sair.Name = "Mnu_Sair"
         Me.Mnu_Sair.Size = New System.Drawing.Size(180, 22)
         Me.Mnu_Sair.Text = "Sai&r"
+        '
+        'Mnu_ConsultaObra
+        '
+        Me.Mnu_ConsultaObra.Name = "Mnu_ConsultaObra"
+        Me.Mnu_ConsultaObra.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_ConsultaObra.Tag = "2.1"
+        Me.Mnu_ConsultaObra.Text = "Consulta de Obra"
+        '
+        'Mnu_AnaliseObras
+        '
+        Me.Mnu_AnaliseObras.Name = "Mnu_AnaliseObras"
+        Me.Mnu_AnaliseObras.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_AnaliseObras.Tag = "2.2"
+        Me.Mnu_AnaliseObras.Text = "Análise de Obras"
+        '
+        'Mnu_TotaisObras
+        '
+        Me.Mnu_TotaisObras.Name = "Mnu_TotaisObras"
+        Me.Mnu_TotaisObras.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_TotaisObras.Tag = "2.3"
+        Me.Mnu_TotaisObras.Text = "Totais de Obras"
+        '
+        'Mnu_DefinirOpcoes
+        '
+        Me.Mnu_DefinirOpcoes.Name = "Mnu_DefinirOpcoes"
+        Me.Mnu_DefinirOpcoes.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_DefinirOpcoes.Tag = "4.3"
+        Me.Mnu_DefinirOpcoes.Text = "Definir Opções"
         '
         'FrmMain
         '
@@ -99,4 +132,8 @@ Partial Class FrmMain
     Friend WithEvents Mnu_Custos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sistema As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sair As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_ConsultaObra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_AnaliseObras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_TotaisObras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_DefinirOpcoes As System.Windows.Forms.ToolStripMenuItem
 End Class

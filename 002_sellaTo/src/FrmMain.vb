@@ -42,6 +42,30 @@ Public Class FrmMain
         End If
     End Sub
 
+    Private Sub Mnu_ConsultaObra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ConsultaObra.Click
+        Dim [oF] As New FrmConsultaObra
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
+    Private Sub Mnu_AnaliseObras_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_AnaliseObras.Click
+        Dim [oF] As New FrmAnaliseObras
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
+    Private Sub Mnu_TotaisObras_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TotaisObras.Click
+        Dim [oF] As New FrmTotaisObras
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
+    Private Sub Mnu_DefinirOpcoes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_DefinirOpcoes.Click
+        Dim [oF] As New FrmDefinirOpcoes
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
     Private Sub Mnu_Sair_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Sair.Click
         Me.Close()
     End Sub
