@@ -29,6 +29,8 @@ Partial Class FrmMain
         Me.Mnu_Custos = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sistema = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sair = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_CustosIndiretos = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Parametros = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -57,6 +59,7 @@ Partial Class FrmMain
         '
         'Mnu_Custos
         '
+        Me.Mnu_Custos.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_CustosIndiretos})
         Me.Mnu_Custos.Name = "Mnu_Custos"
         Me.Mnu_Custos.Size = New System.Drawing.Size(56, 20)
         Me.Mnu_Custos.Tag = "3"
@@ -64,7 +67,7 @@ Partial Class FrmMain
         '
         'Mnu_Sistema
         '
-        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Sair})
+        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Parametros, Me.Mnu_Sair})
         Me.Mnu_Sistema.Name = "Mnu_Sistema"
         Me.Mnu_Sistema.Size = New System.Drawing.Size(60, 20)
         Me.Mnu_Sistema.Tag = "4"
@@ -75,6 +78,20 @@ Partial Class FrmMain
         Me.Mnu_Sair.Name = "Mnu_Sair"
         Me.Mnu_Sair.Size = New System.Drawing.Size(180, 22)
         Me.Mnu_Sair.Text = "Sai&r"
+        '
+        'Mnu_CustosIndiretos
+        '
+        Me.Mnu_CustosIndiretos.Name = "Mnu_CustosIndiretos"
+        Me.Mnu_CustosIndiretos.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_CustosIndiretos.Tag = "3.1"
+        Me.Mnu_CustosIndiretos.Text = "Imputar Custos Indiretos"
+        '
+        'Mnu_Parametros
+        '
+        Me.Mnu_Parametros.Name = "Mnu_Parametros"
+        Me.Mnu_Parametros.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_Parametros.Tag = "4.1"
+        Me.Mnu_Parametros.Text = "Parâmetros"
         '
         'FrmMain
         '
@@ -99,4 +116,6 @@ Partial Class FrmMain
     Friend WithEvents Mnu_Custos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sistema As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sair As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_CustosIndiretos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Parametros As System.Windows.Forms.ToolStripMenuItem
 End Class

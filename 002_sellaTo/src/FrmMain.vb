@@ -42,6 +42,18 @@ Public Class FrmMain
         End If
     End Sub
 
+    Private Sub Mnu_CustosIndiretos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_CustosIndiretos.Click
+        Dim [oF] As New FrmImputarCustosIndiretos
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
+    Private Sub Mnu_Parametros_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Parametros.Click
+        Dim [oF] As New FrmParametros
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
     Private Sub Mnu_Sair_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Sair.Click
         Me.Close()
     End Sub
