@@ -57,7 +57,7 @@ Public Class FrmImputarTemposExcel
                     ' Scans backwards for the last backslash, so only the file name is parsed, not
                     ' the folders.
                     For i As Short = Len(sPath) To 1 Step -1
-                        If (Mid(sPath, i, 1) = "\") Then
+                        If (Mid(sPath, i, 1) = IO.Path.DirectorySeparatorChar) Then
                             CodObra = Mid(sPath, i + 1, Len(sPath) - i)
                             ' The site code is the file name up to two characters before its first
                             ' "-". For example, "123 - Obra.xlsx" has "-" at position 5, so this

@@ -30,6 +30,11 @@ Partial Class FrmMain
         Me.Mnu_Sistema = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sair = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_CustosIndiretos = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_TemposObra = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_TemposData = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_ImportarEquipamentos = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_ImportarDespesas = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_TemposTotais = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Parametros = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
@@ -59,7 +64,7 @@ Partial Class FrmMain
         '
         'Mnu_Custos
         '
-        Me.Mnu_Custos.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_CustosIndiretos})
+        Me.Mnu_Custos.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_CustosIndiretos, Me.Mnu_TemposObra, Me.Mnu_TemposData, Me.Mnu_ImportarEquipamentos, Me.Mnu_ImportarDespesas, Me.Mnu_TemposTotais})
         Me.Mnu_Custos.Name = "Mnu_Custos"
         Me.Mnu_Custos.Size = New System.Drawing.Size(56, 20)
         Me.Mnu_Custos.Tag = "3"
@@ -85,6 +90,41 @@ Partial Class FrmMain
         Me.Mnu_CustosIndiretos.Size = New System.Drawing.Size(220, 22)
         Me.Mnu_CustosIndiretos.Tag = "3.1"
         Me.Mnu_CustosIndiretos.Text = "Imputar Custos Indiretos"
+        '
+        'Mnu_TemposObra
+        '
+        Me.Mnu_TemposObra.Name = "Mnu_TemposObra"
+        Me.Mnu_TemposObra.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_TemposObra.Tag = "3.2"
+        Me.Mnu_TemposObra.Text = "Importar Tempos - Obra"
+        '
+        'Mnu_TemposData
+        '
+        Me.Mnu_TemposData.Name = "Mnu_TemposData"
+        Me.Mnu_TemposData.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_TemposData.Tag = "3.3"
+        Me.Mnu_TemposData.Text = "Importar Tempos - Data"
+        '
+        'Mnu_ImportarEquipamentos
+        '
+        Me.Mnu_ImportarEquipamentos.Name = "Mnu_ImportarEquipamentos"
+        Me.Mnu_ImportarEquipamentos.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_ImportarEquipamentos.Tag = "3.4"
+        Me.Mnu_ImportarEquipamentos.Text = "Importar Equipamentos"
+        '
+        'Mnu_ImportarDespesas
+        '
+        Me.Mnu_ImportarDespesas.Name = "Mnu_ImportarDespesas"
+        Me.Mnu_ImportarDespesas.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_ImportarDespesas.Tag = "3.5"
+        Me.Mnu_ImportarDespesas.Text = "Importar Despesas"
+        '
+        'Mnu_TemposTotais
+        '
+        Me.Mnu_TemposTotais.Name = "Mnu_TemposTotais"
+        Me.Mnu_TemposTotais.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_TemposTotais.Tag = "3.6"
+        Me.Mnu_TemposTotais.Text = "Importar Tempos - Totais"
         '
         'Mnu_Parametros
         '
@@ -117,5 +157,10 @@ Partial Class FrmMain
     Friend WithEvents Mnu_Sistema As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sair As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_CustosIndiretos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_TemposObra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_TemposData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_ImportarEquipamentos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_ImportarDespesas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_TemposTotais As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Parametros As System.Windows.Forms.ToolStripMenuItem
 End Class

@@ -48,6 +48,41 @@ Public Class FrmMain
         [oF] = Nothing
     End Sub
 
+    Private Sub Mnu_TemposObra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposObra.Click
+        Dim [oF] As New FrmImputarTemposExcel
+        [oF].inOp = 0
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
+    Private Sub Mnu_TemposData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposData.Click
+        Dim [oF] As New FrmImputarTemposExcel
+        [oF].inOp = 1
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
+    Private Sub Mnu_ImportarEquipamentos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ImportarEquipamentos.Click
+        Dim [oF] As New FrmImputarTemposExcel
+        [oF].inOp = 2
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
+    Private Sub Mnu_ImportarDespesas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ImportarDespesas.Click
+        Dim [oF] As New FrmImputarTemposExcel
+        [oF].inOp = 3
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
+    Private Sub Mnu_TemposTotais_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposTotais.Click
+        Dim [oF] As New FrmImputarTemposExcel
+        [oF].inOp = 4
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
     Private Sub Mnu_Parametros_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Parametros.Click
         Dim [oF] As New FrmParametros
         [oF].ShowDialog()
