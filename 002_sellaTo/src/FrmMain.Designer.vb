@@ -36,6 +36,7 @@ Partial Class FrmMain
         Me.Mnu_ImportarDespesas = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_TemposTotais = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Parametros = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Utilizadores = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -72,7 +73,7 @@ Partial Class FrmMain
         '
         'Mnu_Sistema
         '
-        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Parametros, Me.Mnu_Sair})
+        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Parametros, Me.Mnu_Utilizadores, Me.Mnu_Sair})
         Me.Mnu_Sistema.Name = "Mnu_Sistema"
         Me.Mnu_Sistema.Size = New System.Drawing.Size(60, 20)
         Me.Mnu_Sistema.Tag = "4"
@@ -133,6 +134,13 @@ Partial Class FrmMain
         Me.Mnu_Parametros.Tag = "4.1"
         Me.Mnu_Parametros.Text = "Parâmetros"
         '
+        'Mnu_Utilizadores
+        '
+        Me.Mnu_Utilizadores.Name = "Mnu_Utilizadores"
+        Me.Mnu_Utilizadores.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_Utilizadores.Tag = "4.2"
+        Me.Mnu_Utilizadores.Text = "Utilizadores"
+        '
         'FrmMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -163,4 +171,5 @@ Partial Class FrmMain
     Friend WithEvents Mnu_ImportarDespesas As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_TemposTotais As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Parametros As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Utilizadores As System.Windows.Forms.ToolStripMenuItem
 End Class

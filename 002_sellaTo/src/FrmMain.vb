@@ -89,6 +89,12 @@ Public Class FrmMain
         [oF] = Nothing
     End Sub
 
+    Private Sub Mnu_Utilizadores_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Utilizadores.Click
+        Dim [oF] As New FrmUtilizadores
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
     Private Sub Mnu_Sair_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Sair.Click
         Me.Close()
     End Sub
