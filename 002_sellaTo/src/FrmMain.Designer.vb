@@ -29,6 +29,18 @@ Partial Class FrmMain
         Me.Mnu_Custos = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sistema = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sair = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_ConsultaObra = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_AnaliseObras = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_TotaisObras = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_DefinirOpcoes = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_CustosIndiretos = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_TemposObra = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_TemposData = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_ImportarEquipamentos = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_ImportarDespesas = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_TemposTotais = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Parametros = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Utilizadores = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -50,6 +62,7 @@ Partial Class FrmMain
         '
         'Mnu_Analises
         '
+        Me.Mnu_Analises.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_ConsultaObra, Me.Mnu_AnaliseObras, Me.Mnu_TotaisObras})
         Me.Mnu_Analises.Name = "Mnu_Analises"
         Me.Mnu_Analises.Size = New System.Drawing.Size(67, 20)
         Me.Mnu_Analises.Tag = "2"
@@ -57,6 +70,7 @@ Partial Class FrmMain
         '
         'Mnu_Custos
         '
+        Me.Mnu_Custos.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_CustosIndiretos, Me.Mnu_TemposObra, Me.Mnu_TemposData, Me.Mnu_ImportarEquipamentos, Me.Mnu_ImportarDespesas, Me.Mnu_TemposTotais})
         Me.Mnu_Custos.Name = "Mnu_Custos"
         Me.Mnu_Custos.Size = New System.Drawing.Size(56, 20)
         Me.Mnu_Custos.Tag = "3"
@@ -64,7 +78,7 @@ Partial Class FrmMain
         '
         'Mnu_Sistema
         '
-        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Sair})
+        Me.Mnu_Sistema.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Parametros, Me.Mnu_Utilizadores, Me.Mnu_DefinirOpcoes, Me.Mnu_Sair})
         Me.Mnu_Sistema.Name = "Mnu_Sistema"
         Me.Mnu_Sistema.Size = New System.Drawing.Size(60, 20)
         Me.Mnu_Sistema.Tag = "4"
@@ -75,6 +89,90 @@ Partial Class FrmMain
         Me.Mnu_Sair.Name = "Mnu_Sair"
         Me.Mnu_Sair.Size = New System.Drawing.Size(180, 22)
         Me.Mnu_Sair.Text = "Sai&r"
+        '
+        'Mnu_ConsultaObra
+        '
+        Me.Mnu_ConsultaObra.Name = "Mnu_ConsultaObra"
+        Me.Mnu_ConsultaObra.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_ConsultaObra.Tag = "2.1"
+        Me.Mnu_ConsultaObra.Text = "Consulta de Obra"
+        '
+        'Mnu_AnaliseObras
+        '
+        Me.Mnu_AnaliseObras.Name = "Mnu_AnaliseObras"
+        Me.Mnu_AnaliseObras.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_AnaliseObras.Tag = "2.2"
+        Me.Mnu_AnaliseObras.Text = "Análise de Obras"
+        '
+        'Mnu_TotaisObras
+        '
+        Me.Mnu_TotaisObras.Name = "Mnu_TotaisObras"
+        Me.Mnu_TotaisObras.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_TotaisObras.Tag = "2.3"
+        Me.Mnu_TotaisObras.Text = "Totais de Obras"
+        '
+        'Mnu_DefinirOpcoes
+        '
+        Me.Mnu_DefinirOpcoes.Name = "Mnu_DefinirOpcoes"
+        Me.Mnu_DefinirOpcoes.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_DefinirOpcoes.Tag = "4.3"
+        Me.Mnu_DefinirOpcoes.Text = "Definir Opções"
+        '
+        'Mnu_CustosIndiretos
+        '
+        Me.Mnu_CustosIndiretos.Name = "Mnu_CustosIndiretos"
+        Me.Mnu_CustosIndiretos.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_CustosIndiretos.Tag = "3.1"
+        Me.Mnu_CustosIndiretos.Text = "Imputar Custos Indiretos"
+        '
+        'Mnu_TemposObra
+        '
+        Me.Mnu_TemposObra.Name = "Mnu_TemposObra"
+        Me.Mnu_TemposObra.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_TemposObra.Tag = "3.2"
+        Me.Mnu_TemposObra.Text = "Importar Tempos - Obra"
+        '
+        'Mnu_TemposData
+        '
+        Me.Mnu_TemposData.Name = "Mnu_TemposData"
+        Me.Mnu_TemposData.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_TemposData.Tag = "3.3"
+        Me.Mnu_TemposData.Text = "Importar Tempos - Data"
+        '
+        'Mnu_ImportarEquipamentos
+        '
+        Me.Mnu_ImportarEquipamentos.Name = "Mnu_ImportarEquipamentos"
+        Me.Mnu_ImportarEquipamentos.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_ImportarEquipamentos.Tag = "3.4"
+        Me.Mnu_ImportarEquipamentos.Text = "Importar Equipamentos"
+        '
+        'Mnu_ImportarDespesas
+        '
+        Me.Mnu_ImportarDespesas.Name = "Mnu_ImportarDespesas"
+        Me.Mnu_ImportarDespesas.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_ImportarDespesas.Tag = "3.5"
+        Me.Mnu_ImportarDespesas.Text = "Importar Despesas"
+        '
+        'Mnu_TemposTotais
+        '
+        Me.Mnu_TemposTotais.Name = "Mnu_TemposTotais"
+        Me.Mnu_TemposTotais.Size = New System.Drawing.Size(220, 22)
+        Me.Mnu_TemposTotais.Tag = "3.6"
+        Me.Mnu_TemposTotais.Text = "Importar Tempos - Totais"
+        '
+        'Mnu_Parametros
+        '
+        Me.Mnu_Parametros.Name = "Mnu_Parametros"
+        Me.Mnu_Parametros.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_Parametros.Tag = "4.1"
+        Me.Mnu_Parametros.Text = "Parâmetros"
+        '
+        'Mnu_Utilizadores
+        '
+        Me.Mnu_Utilizadores.Name = "Mnu_Utilizadores"
+        Me.Mnu_Utilizadores.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_Utilizadores.Tag = "4.2"
+        Me.Mnu_Utilizadores.Text = "Utilizadores"
         '
         'FrmMain
         '
@@ -99,4 +197,16 @@ Partial Class FrmMain
     Friend WithEvents Mnu_Custos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sistema As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sair As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_ConsultaObra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_AnaliseObras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_TotaisObras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_DefinirOpcoes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_CustosIndiretos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_TemposObra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_TemposData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_ImportarEquipamentos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_ImportarDespesas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_TemposTotais As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Parametros As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Utilizadores As System.Windows.Forms.ToolStripMenuItem
 End Class
