@@ -141,10 +141,9 @@ Partial Public Class FrmConsultaObra
                             DRT("Tipo") = "Ext" & CStr(iContMenos - 3 - I)
                         End If
                         DRT("Quant") = Math.Round(Dre(iContMenos), 2)
-                        DRT("ValorUnit") = 0
+                        DRT("ValorUnit") = Dre(iContMenos + 1)
                         ' The total uses the unrounded quantity times the rate, and only then
-                        ' rounds. For example, 7.5 h at 12.40 gives 93.00. ValorUnit stays 0, so
-                        ' the total is not quantity times ValorUnit.
+                        ' rounds. For example, 7.5 h at 12.40 gives 93.00.
                         DRT("Total") = Math.Round(Dre(iContMenos) * Dre(iContMenos + 1), 2)
                         Dt_Temp.Rows.Add(DRT)
                     End If
