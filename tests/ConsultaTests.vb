@@ -245,6 +245,22 @@ Public Class ConsultaTests
     End Sub
 
     <Fact>
+    Public Sub PeriodoSemMovimentosDaMargemZeroEObraInexistenteAvisa()
+        DoMenu(Of FrmConsultaObra)("2.1",
+            Sub(f)
+                Marco(f)
+                f.Dtp_Inicial.Value = New Date(2024, 2, 1)
+                f.Dtp_Final.Value = New Date(2024, 2, 29)
+                f.Bt_Ok.PerformClick()
+                Assert.Equal({0D, 0D, 0D}, {CDec(f.Tb_Custos.Text), CDec(f.Tb_Vendas.Text), CDec(f.Tb_MargP.Text)})
+                Assert.False(f.Grid_Vendas.Visible OrElse f.Grid_Mao.Visible)
+                Assert.Equal({"A Obra indicada não existe!"}, Mensagens(Sub() Escreve(f, "OB9")))
+                Assert.Equal({"OB9", ""}, {f.Tb_Obra.Text, f.Tb_Desc.Text})
+                Assert.False(f.Bt_Excel.Enabled)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CancelarLimpaOEcra()
         DoMenu(Of FrmConsultaObra)("2.1",
             Sub(f)
@@ -358,6 +374,24 @@ Public Class ConsultaTests
                     Assert.Equal("SUM(K7:K9)", ws.Cell("K11").FormulaA1)
                 End Using
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TotaisSoDasObrasNoEstadoEscolhido()
+        Dim o As New cl_Obras
+        Dim dt = o.Ler("OB2")
+        dt.Rows(0)("DataFecho") = New Date(2024, 4, 1)
+        Assert.True(o.Escrever(dt, "OB2"))
+        DoMenu(Of FrmTotaisObras)("2.3",
+            Sub(f)
+                f.dtp_Inicial.Value = New Date(2024, 3, 1)
+                f.dtp_Final.Value = New Date(2024, 3, 31)
+                f.Cb_Estado.SelectedIndex = 2
+                f.bt_Atual.PerformClick()
+                Assert.Equal({"OB2"}, f.Grid.Table.Records.Select(Function(r) r.GetValue("Obra")))
+            End Sub)
+        dt.Rows(0)("DataFecho") = DBNull.Value
+        Assert.True(o.Escrever(dt, "OB2"))
     End Sub
 
     <Fact>
