@@ -29,6 +29,7 @@ Partial Class FrmMain
         Me.Mnu_Custos = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sistema = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sair = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Orcamentos = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_ConsultaObra = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_AnaliseObras = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_TotaisObras = New System.Windows.Forms.ToolStripMenuItem()
@@ -55,6 +56,7 @@ Partial Class FrmMain
         '
         'Mnu_Obras
         '
+        Me.Mnu_Obras.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Orcamentos})
         Me.Mnu_Obras.Name = "Mnu_Obras"
         Me.Mnu_Obras.Size = New System.Drawing.Size(52, 20)
         Me.Mnu_Obras.Tag = "1"
@@ -174,6 +176,13 @@ Partial Class FrmMain
         Me.Mnu_Utilizadores.Tag = "4.2"
         Me.Mnu_Utilizadores.Text = "Utilizadores"
         '
+        'Mnu_Orcamentos
+        '
+        Me.Mnu_Orcamentos.Name = "Mnu_Orcamentos"
+        Me.Mnu_Orcamentos.Size = New System.Drawing.Size(210, 22)
+        Me.Mnu_Orcamentos.Tag = "1.3"
+        Me.Mnu_Orcamentos.Text = "Orçamentos"
+        '
         'FrmMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -197,6 +206,7 @@ Partial Class FrmMain
     Friend WithEvents Mnu_Custos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sistema As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sair As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Orcamentos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_ConsultaObra As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_AnaliseObras As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_TotaisObras As System.Windows.Forms.ToolStripMenuItem
