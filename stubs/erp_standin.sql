@@ -1,7 +1,8 @@
 -- Stand-in for the ERP's and the kernel's tables that sellaTo reads but never creates (SQL Server
 -- in the real suite; MariaDB here, loaded by mariadb.sh). Only the columns the program uses, with
 -- types as its code uses them; plus the seed the suite would hold: the kernel's row for this
--- program (Numero 21, VersaoCatalogo 0 = empty database) and one administrator (ADMIN / admin).
+-- program (Numero 21, VersaoCatalogo 0 = empty database), one administrator (ADMIN / admin) and the
+-- ERP's parameters record with its VAT regime.
 -- The user tables have the definition cl_DataBaseUpdate.CriarTabelas gives them.
 CREATE TABLE IF NOT EXISTS DocGcCab (TpDoc VARCHAR(3) NOT NULL, Ano SMALLINT NOT NULL,
   Serie VARCHAR(10) NOT NULL, NNumdoc INT NOT NULL, Data DATETIME NULL, Processo VARCHAR(15) NULL,
@@ -32,8 +33,12 @@ CREATE TABLE IF NOT EXISTS CodPost (Cod VARCHAR(10) NOT NULL PRIMARY KEY, Descr 
 CREATE TABLE IF NOT EXISTS Paises (Cod VARCHAR(3) NOT NULL PRIMARY KEY, Descr VARCHAR(50) NULL);
 CREATE TABLE IF NOT EXISTS Vendedor (Codigo VARCHAR(6) NOT NULL PRIMARY KEY, Nome VARCHAR(60) NULL);
 CREATE TABLE IF NOT EXISTS Unid (Cod VARCHAR(10) NOT NULL PRIMARY KEY, Descr VARCHAR(30) NULL);
-CREATE TABLE IF NOT EXISTS ParamApl (NumReg INT NOT NULL PRIMARY KEY);
-CREATE TABLE IF NOT EXISTS RgIva (Codigo VARCHAR(10) NOT NULL PRIMARY KEY);
+CREATE TABLE IF NOT EXISTS ParamApl (NumReg INT NOT NULL PRIMARY KEY, RgIva VARCHAR(10) NULL);
+CREATE TABLE IF NOT EXISTS RgIva (Codigo VARCHAR(10) NOT NULL PRIMARY KEY, Taxa1 DECIMAL(19,4) NULL,
+  Taxa2 DECIMAL(19,4) NULL, Taxa3 DECIMAL(19,4) NULL, Taxa4 DECIMAL(19,4) NULL);
+ALTER TABLE ParamApl ADD COLUMN IF NOT EXISTS RgIva VARCHAR(10) NULL;
+ALTER TABLE RgIva ADD COLUMN IF NOT EXISTS Taxa1 DECIMAL(19,4) NULL, ADD COLUMN IF NOT EXISTS Taxa2 DECIMAL(19,4) NULL,
+  ADD COLUMN IF NOT EXISTS Taxa3 DECIMAL(19,4) NULL, ADD COLUMN IF NOT EXISTS Taxa4 DECIMAL(19,4) NULL;
 CREATE TABLE IF NOT EXISTS U_ISI_OBR_OBRAS (CodObra VARCHAR(15) NOT NULL PRIMARY KEY, DescrObra VARCHAR(50) NULL);
 CREATE TABLE IF NOT EXISTS velvovo_sistema (Numero INT NOT NULL PRIMARY KEY, VersaoCatalogo INT NULL);
 CREATE TABLE IF NOT EXISTS isi_Utilizadores (CodUtil VARCHAR(10) NOT NULL, Nome VARCHAR(50) NULL,
@@ -44,3 +49,6 @@ INSERT IGNORE INTO velvovo_sistema (Numero, VersaoCatalogo) VALUES (21, 0);
 -- Password: Geral.Base.Encripta('admin'); Nivel 2 = Administrador (FrmUtilizadores' list).
 INSERT IGNORE INTO isi_Utilizadores (CodUtil, Nome, Password) VALUES ('ADMIN', 'Administrador', 'hnzy"');
 INSERT IGNORE INTO isi_Utilizadores_OBR (CodUtil, Nivel) VALUES ('ADMIN', 2);
+-- The company's parameters (record 1) and its VAT regime: normal, intermediate, reduced and exempt rates.
+INSERT IGNORE INTO RgIva (Codigo, Taxa1, Taxa2, Taxa3, Taxa4) VALUES ('NOR', 23, 13, 6, 0);
+INSERT IGNORE INTO ParamApl (NumReg, RgIva) VALUES (1, 'NOR');

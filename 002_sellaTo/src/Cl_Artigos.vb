@@ -6,7 +6,9 @@ Public Class Cl_Artigos
     Public Function Ler(sCodigo As String) As DataTable
 
         Dim strSql As String = String.Empty
-        strSql = "SELECT * FROM Artigos "
+        ' Cl_Validacoes.Artigos takes these as text: an article without notes or prices gives "" and 0.
+        strSql = "SELECT Codigo, COALESCE(Nome, '') AS Nome, COALESCE(BlNotas, '') AS BlNotas, "
+        strSql = strSql & " COALESCE(PVPSIVA, 0) AS PVPSIVA, COALESCE(PCMPSIVA, 0) AS PCMPSIVA FROM Artigos "
         strSql = strSql & " WHERE (Codigo = N'" & Replace(sCodigo, "'", "''") & "')"
 
         Dim cDados As New Geral.AcessoDados

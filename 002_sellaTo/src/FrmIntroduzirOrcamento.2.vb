@@ -421,4 +421,253 @@ Partial Public Class FrmIntroduzirOrcamento
 
     End Sub
 
+    ''' <summary>
+    ''' The VAT rates of the company's VAT regime (ERP: ParamAPL.RgIva → RgIva.Taxa1..Taxa4), as Decimals so
+    ''' that CarregaDados can select a proposal's IVA. The first one is chosen.
+    ''' </summary>
+    Private Sub LerTaxasIVA()
+        Dim dt As DataTable
+
+        Cb_IVA.Items.Clear()
+        dt = oDados.LerParamAPL()
+        If dt.Rows.Count = 0 Then Exit Sub
+        dt = oDados.LerRegimeIVA(dt.Rows(0).Item("RgIva").ToString)
+        If dt.Rows.Count = 0 Then Exit Sub
+
+        For Each sTaxa As String In {"Taxa1", "Taxa2", "Taxa3", "Taxa4"}
+            Dim dTaxa As Decimal = CDec(TransformaEmDouble(dt.Rows(0).Item(sTaxa)))
+            If Not Cb_IVA.Items.Contains(dTaxa) Then Cb_IVA.Items.Add(dTaxa)
+        Next
+        Cb_IVA.SelectedIndex = 0
+
+    End Sub
+
+    Private Sub Cb_IVA_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cb_IVA.SelectedIndexChanged
+        If inload Then Exit Sub
+        CalcularSubTotais()
+    End Sub
+
+    ''' <summary>
+    ''' The buttons that act on a proposal: off until one is created or loaded (a proposal that became a
+    ''' work's budget only exports).
+    ''' </summary>
+    Private Sub InibirBotoes()
+        Bt_Conf.Enabled = False
+        Bt_Anular.Enabled = False
+        bt_CopVersao.Enabled = False
+        Bt_Excel.Enabled = False
+        Bt_Orc.Enabled = False
+        Bt_Marcar.Enabled = False
+        Bt_Aplicar.Enabled = False
+    End Sub
+
+    Private Sub DesInibirBotoes()
+        Bt_Conf.Enabled = True
+        Bt_Anular.Enabled = True
+        bt_CopVersao.Enabled = True
+        Bt_Excel.Enabled = True
+        Bt_Orc.Enabled = True
+        Bt_Marcar.Enabled = True
+        Bt_Aplicar.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Saves the header and the lines of the Proposta/Versão on screen in one transaction: each is updated
+    ''' when stored, inserted when new (a new proposal or a copied version); removed lines are deleted.
+    ''' </summary>
+    Private Sub Bt_Conf_Click(sender As Object, e As EventArgs) Handles Bt_Conf.Click
+        Dim dt As DataTable
+        Dim bExiste As Boolean
+        Dim sqlLista As New List(Of String)
+        Dim sProp As String = Tb_Proposta.Text
+        Dim sVer As String = Tb_Versao.Text
+        Dim i As Integer
+
+        If sProp = "" Or sVer = "" Then
+            MsgBox("Deve selecionar uma Proposta/Versão", vbInformation, "Controlo de Obras")
+            Exit Sub
+        End If
+
+        dt = oDados.LerProposta(sProp, sVer)
+        bExiste = dt.Rows.Count > 0
+        If Not bExiste Then dt.Rows.Add(dt.NewRow)
+        With dt.Rows(0)
+            .Item("Proposta") = sProp
+            .Item("Versao") = sVer
+            .Item("Referencia") = Tb_Ref.Text
+            .Item("Data") = dtp_Data.Value
+            .Item("Cliente") = Tb_Cliente.Text
+            .Item("Projeto") = Tb_Projeto.Text
+            .Item("Localidade") = Tb_Local.Text
+            .Item("IVA") = TransformaEmDouble(Cb_IVA.SelectedItem)
+            .Item("CodObra") = Tb_Obra.Text
+        End With
+        If bExiste Then
+            oDados.PreparaProposta_Update(dt, sqlLista, sProp, sVer)
+        Else
+            oDados.PreparaProposta_Inserir(dt, sqlLista)
+        End If
+
+        ' Index 0 of RegistosAApagar is never used; a chapter entered again is kept.
+        For i = 1 To UBound(RegistosAApagar)
+            If dtExcelFinal.Select("Capitulo = '" & RegistosAApagar(i) & "'").Length = 0 Then
+                oDados.PreparaApagarLinhaProposta(RegistosAApagar(i), sqlLista, sProp, sVer)
+            End If
+        Next
+
+        For Each dRow As DataRow In dtExcelFinal.Rows
+            dt = oDados.LerLinhaProposta(sProp, sVer, dRow("Capitulo"))
+            bExiste = dt.Rows.Count > 0
+            If Not bExiste Then dt.Rows.Add(dt.NewRow)
+            With dt.Rows(0)
+                .Item("Proposta") = sProp
+                .Item("Versao") = sVer
+                .Item("Capitulo") = dRow("Capitulo")
+                .Item("Artigo") = dRow("ArtOrc")
+                .Item("Trabalho") = Replace(dRow("Descr").ToString, "'", "")
+                .Item("Unidade") = dRow("Un")
+                .Item("Totaliza") = dRow("Totaliza")
+                .Item("Quant") = dRow("Quant")
+                .Item("VlrUnit") = dRow("VlrUnit")
+                .Item("VlrUnitCusto") = dRow("VlrUnitCusto")
+            End With
+            If bExiste Then
+                oDados.PreparaLinhaProposta_Update(dt, sqlLista, sProp, sVer, dRow("Capitulo"))
+            Else
+                oDados.PreparaLinhaProposta_Inserir(dt, sqlLista)
+            End If
+        Next
+
+        If oDados.GravaemTransacao(sqlLista) Then
+            Bt_Cancelar_Click(sender, e)
+        Else
+            MsgBox("Não foi possível gravar a Proposta!", MsgBoxStyle.Critical, "Controlo de Obras")
+        End If
+
+    End Sub
+
+    Private Sub Bt_Cancelar_Click(sender As Object, e As EventArgs) Handles Bt_Cancelar.Click
+        bValidar = False
+        LimpaForm()
+        Tb_Proposta.Text = ""
+        Tb_Obra.Text = ""
+        Tb_Proposta.Select()
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the Proposta/Versão on screen (lines and header).
+    ''' </summary>
+    Private Sub Bt_Anular_Click(sender As Object, e As EventArgs) Handles Bt_Anular.Click
+        Dim sqlLista As New List(Of String)
+
+        If Tb_Proposta.Text = "" Or Tb_Versao.Text = "" Then
+            MsgBox("Deve selecionar uma Proposta/Versão", vbInformation, "Controlo de Obras")
+            Exit Sub
+        End If
+
+        If MsgBox("Confirma a anulação da Proposta/Versão?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, MsgBoxStyle), "Controlo de Obras") = MsgBoxResult.Yes Then
+            oDados.PreparaLinhasProposta_Anular(sqlLista, Tb_Proposta.Text, Tb_Versao.Text)
+            oDados.PreparaProposta_Anular(sqlLista, Tb_Proposta.Text, Tb_Versao.Text)
+            oDados.GravaemTransacao(sqlLista)
+            Bt_Cancelar_Click(sender, e)
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Copy mode: the lines on screen go to a new version of the proposal (typed next; Tb_Versao_Validating
+    ''' accepts only a version that does not exist), saved by Confirmar; the copy is not tied to a work.
+    ''' </summary>
+    Private Sub bt_CopVersao_Click(sender As Object, e As EventArgs) Handles bt_CopVersao.Click
+        If Tb_Proposta.Text = "" Or Tb_Versao.Text = "" Then
+            MsgBox("Deve selecionar uma Proposta/Versão", vbInformation, "Controlo de Obras")
+            Exit Sub
+        End If
+        bCopiar = True
+        Lb_Copia.Visible = True
+        Tb_Versao.Text = ""
+        Tb_Obra.Text = ""
+        DesInibirBotoes()
+        Tb_Versao.Select()
+    End Sub
+
+    ''' <summary>
+    ''' Turns the stored proposal into the main budget (Tipo 0) of a work picked from the list: its lines (not
+    ''' the chapter subtotals) become the budget lines, the work gets ValorOrc, CustoPrevisto, Proposta and
+    ''' Versao, and the proposal the work's code. FrmOrcamento's Anular undoes it.
+    ''' </summary>
+    Private Sub Bt_Orc_Click(sender As Object, e As EventArgs) Handles Bt_Orc.Click
+        Dim oListas As New cl_Listas
+        Dim oObra As New cl_Obras
+        Dim oAuto As New Cl_Autos
+        Dim dt, dtCab As DataTable
+        Dim sObra As String
+        Dim sqlLista As New List(Of String)
+        Dim iLinha As Short = 0
+
+        dtCab = oDados.LerProposta(Tb_Proposta.Text, Tb_Versao.Text)
+        If Tb_Versao.Text = "" Or dtCab.Rows.Count = 0 Then
+            MsgBox("Deve gravar a Proposta/Versão antes de criar o Orçamento!", vbInformation, "Controlo de Obras")
+            Exit Sub
+        End If
+
+        sObra = oListas.ListaObras
+        If sObra = "" Then Exit Sub
+
+        If oAuto.LerOrcamentoInicial(sObra, 0).Rows.Count > 0 Then
+            MsgBox("A Obra " & sObra & " já tem Orçamento!", vbInformation, "Controlo de Obras")
+            Exit Sub
+        End If
+        If MsgBox("Confirma a criação do Orçamento da Obra " & sObra & "?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, MsgBoxStyle), "Controlo de Obras") <> MsgBoxResult.Yes Then
+            Exit Sub
+        End If
+
+        dt = oAuto.LerLinhaOrcamento(sObra, 0, 0)
+        For Each dRow As DataRow In dtExcelFinal.DefaultView.ToTable.Rows
+            If dRow("Totaliza") = 0 Then
+                iLinha += 1
+                Dim row As DataRow = dt.NewRow
+                row("CodObra") = sObra
+                row("NumLinha") = iLinha
+                row("ArtOrc") = dRow("ArtOrc")
+                row("Descr") = Replace(dRow("Descr").ToString, "'", "")
+                row("Un") = dRow("Un")
+                row("QuantOrc") = dRow("Quant")
+                row("PUnitOrc") = dRow("VlrUnit")
+                row("TotalOrc") = dRow("Total")
+                row("QuantFat") = 0
+                row("TotalFat") = 0
+                row("Tipo") = 0
+                dt.Rows.Add(row)
+            End If
+        Next
+        oAuto.EscreverLinhaOrcamento(dt, False, 0)
+
+        dt = oObra.Ler(sObra)
+        dt.Rows(0)("ValorOrc") = TransformaEmDouble(dtExcelFinal.Compute("Sum(Total)", "Totaliza = 0"))
+        dt.Rows(0)("CustoPrevisto") = TransformaEmDouble(dtExcelFinal.Compute("Sum(TotalCusto)", "Totaliza = 0"))
+        dt.Rows(0)("Proposta") = Tb_Proposta.Text
+        dt.Rows(0)("Versao") = Tb_Versao.Text
+        oObra.Escrever(dt, sObra)
+
+        dtCab.Rows(0)("CodObra") = sObra
+        oDados.PreparaProposta_Update(dtCab, sqlLista, Tb_Proposta.Text, Tb_Versao.Text)
+        oDados.GravaemTransacao(sqlLista)
+
+        Tb_Obra.Text = sObra
+        InibirBotoes()
+        Bt_Excel.Enabled = True
+
+    End Sub
+
+    Private Sub Bt_sair_Click(sender As Object, e As EventArgs) Handles Bt_sair.Click
+        bValidar = False
+        Close()
+    End Sub
+
+    Private Sub FrmIntroduzirOrcamento_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        bValidar = False
+        e.Cancel = False
+    End Sub
+
 End Class

@@ -96,6 +96,58 @@ Partial Public Class FrmIntroduzirOrcamento
             End If
         End If
     End Sub
+    Private Sub Tb_Per_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Tb_Per.KeyPress
+        If Char.IsPunctuation(e.KeyChar) And e.KeyChar.ToString <> DecimalSeparator Or Char.IsLetter(e.KeyChar) Or Char.IsSymbol(e.KeyChar) Then
+            e.Handled = True
+        End If
+        If DecimalSeparator = "," Then
+            If e.KeyChar.ToString = "." Then e.KeyChar = DecimalSeparator : e.Handled = False
+        Else
+            If e.KeyChar.ToString = "," Then e.KeyChar = DecimalSeparator : e.Handled = False
+        End If
+    End Sub
+    Private Sub Tb_Per_LostFocus(sender As Object, e As EventArgs) Handles Tb_Per.LostFocus
+        Dim dValor As Decimal
+        dValor = TransformaEmDouble(Tb_Per.Text.ToString())
+        Tb_Per.Text = dValor.ToString("n2")
+    End Sub
+    Private Sub Tb_Per_TextChanged(sender As Object, e As EventArgs) Handles Tb_Per.TextChanged
+        If Tb_Per.Text.Contains(DecimalSeparator) Then
+            Dim pos As Integer = Tb_Per.Text.IndexOf(DecimalSeparator)
+            Dim last_pos As Integer = Tb_Per.Text.LastIndexOf(DecimalSeparator)
+            If pos <> last_pos Then
+                Dim i As Integer = Tb_Per.SelectionStart - 1
+                Tb_Per.Text = Tb_Per.Text.Remove(Tb_Per.SelectionStart - 1, 1)
+                Tb_Per.SelectionStart = i
+            End If
+        End If
+    End Sub
+    Private Sub Tb_Valor_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Tb_Valor.KeyPress
+        If Char.IsPunctuation(e.KeyChar) And e.KeyChar.ToString <> DecimalSeparator Or Char.IsLetter(e.KeyChar) Or Char.IsSymbol(e.KeyChar) Then
+            e.Handled = True
+        End If
+        If DecimalSeparator = "," Then
+            If e.KeyChar.ToString = "." Then e.KeyChar = DecimalSeparator : e.Handled = False
+        Else
+            If e.KeyChar.ToString = "," Then e.KeyChar = DecimalSeparator : e.Handled = False
+        End If
+    End Sub
+    Private Sub Tb_Valor_LostFocus(sender As Object, e As EventArgs) Handles Tb_Valor.LostFocus
+        Dim dValor As Decimal
+        dValor = TransformaEmDouble(Tb_Valor.Text.ToString())
+        Tb_Valor.Text = dValor.ToString("n2")
+    End Sub
+    Private Sub Tb_Valor_TextChanged(sender As Object, e As EventArgs) Handles Tb_Valor.TextChanged
+        If Tb_Valor.Text.Contains(DecimalSeparator) Then
+            Dim pos As Integer = Tb_Valor.Text.IndexOf(DecimalSeparator)
+            Dim last_pos As Integer = Tb_Valor.Text.LastIndexOf(DecimalSeparator)
+            If pos <> last_pos Then
+                Dim i As Integer = Tb_Valor.SelectionStart - 1
+                Tb_Valor.Text = Tb_Valor.Text.Remove(Tb_Valor.SelectionStart - 1, 1)
+                Tb_Valor.SelectionStart = i
+            End If
+        End If
+    End Sub
 #End Region
 
 #Region "Seleção Proposta/Versão"
@@ -506,5 +558,103 @@ Partial Public Class FrmIntroduzirOrcamento
         End Select
     End Sub
 
+    ''' <summary>
+    ''' The item's margin: Margem(€) = Total - Total Custo; Margem(%) is that over the Total.
+    ''' </summary>
+    Private Sub CalculaTotaisItem()
+        Dim dTotal, dCusto, dMargem As Decimal
+
+        dTotal = TransformaEmDouble(Tb_Total.Text)
+        dCusto = TransformaEmDouble(Tb_TotalCusto.Text)
+        dMargem = dTotal - dCusto
+        Tb_MrgV.Text = dMargem.ToString("n2")
+        If dTotal <> 0 Then
+            Tb_MrgP.Text = Math.Round(dMargem / dTotal * 100, 2).ToString("n2")
+        Else
+            Tb_MrgP.Text = 0.ToString("n2")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Marks (Inc) every line, or clears the marks when all are marked already.
+    ''' </summary>
+    Private Sub Bt_Marcar_Click(sender As Object, e As EventArgs) Handles Bt_Marcar.Click
+        Dim bMarca As Boolean = dtExcelFinal.Select("Inc = False Or Inc Is Null").Length > 0
+
+        For Each dRow As DataRow In dtExcelFinal.Rows
+            dRow("Inc") = bMarca
+        Next
+        ActGrelha(False, True, True)
+        ActGrelhaCampos(dtExcelFinal)
+    End Sub
+
+    ''' <summary>
+    ''' Adjusts the unit price of the marked lines by the Ajuste: % (Tb_Per), or a Valor (Tb_Valor) spread over
+    ''' them in proportion to their totals (the same % of each). Subtotal rows then follow.
+    ''' </summary>
+    Private Sub Bt_Aplicar_Click(sender As Object, e As EventArgs) Handles Bt_Aplicar.Click
+        Dim dPer As Decimal = TransformaEmDouble(Tb_Per.Text)
+        Dim dValor As Decimal = TransformaEmDouble(Tb_Valor.Text)
+        Dim dMarcado As Decimal
+
+        If dPer = 0 And dValor <> 0 Then
+            dMarcado = TransformaEmDouble(dtExcelFinal.Compute("Sum(Total)", "Inc = True And Totaliza = 0"))
+            If dMarcado <> 0 Then dPer = dValor / dMarcado * 100
+        End If
+        If dPer = 0 Then Exit Sub
+
+        For Each dRow As DataRow In dtExcelFinal.Select("Inc = True And Totaliza = 0")
+            dRow("VlrUnit") = Math.Round(dRow("VlrUnit") * (1 + dPer / 100), 4)
+            dRow("Total") = Math.Round(dRow("Quant") * dRow("VlrUnit"), 2)
+        Next
+        CalcularSubTotais()
+        ActGrelha(False, True, True)
+        ActGrelhaCampos(dtExcelFinal)
+    End Sub
+
+    ''' <summary>
+    ''' A quantity or price typed in the grid: the line's totals and the subtotals follow ("." or "," is the
+    ''' decimal mark; an emptied cell is 0).
+    ''' </summary>
+    Private Sub GridExcel_TableControlCurrentCellValidating(sender As Object, e As Grid.Grouping.GridTableControlCancelEventArgs) Handles GridExcel.TableControlCurrentCellValidating
+        Dim c As Grid.GridCurrentCell = GridExcel.TableControl.CurrentCell
+        Dim Rec As Record = GridExcel.Table.CurrentRecord
+        Dim cInfo As Grid.Grouping.GridTableCellStyleInfo = e.TableControl.GetTableViewStyleInfo(c.RowIndex, c.ColIndex)
+        Dim dValor, dQuant, dVenda, dCusto As Decimal
+
+        If Rec Is Nothing OrElse cInfo.TableCellIdentity.Column Is Nothing Then Exit Sub
+
+        Select Case cInfo.TableCellIdentity.Column.Name
+            Case "Quant", "VlrUnit", "VlrUnitCusto"
+                If Trim(c.Renderer.ControlText) = "" Then c.Renderer.ControlText = 0
+                If DecimalSeparator = "," Then
+                    c.Renderer.ControlText = Replace(c.Renderer.ControlText, ".", ",")
+                Else
+                    c.Renderer.ControlText = Replace(c.Renderer.ControlText, ",", ".")
+                End If
+                dValor = TransformaEmDouble(c.Renderer.ControlText)
+
+                dQuant = If(cInfo.TableCellIdentity.Column.Name = "Quant", dValor, TransformaEmDouble(Rec.GetValue("Quant")))
+                dVenda = If(cInfo.TableCellIdentity.Column.Name = "VlrUnit", dValor, TransformaEmDouble(Rec.GetValue("VlrUnit")))
+                dCusto = If(cInfo.TableCellIdentity.Column.Name = "VlrUnitCusto", dValor, TransformaEmDouble(Rec.GetValue("VlrUnitCusto")))
+                Rec.SetValue("Total", Math.Round(dQuant * dVenda, 2))
+                Rec.SetValue("TotalCusto", Math.Round(dQuant * dCusto, 2))
+                CalcularSubTotais()
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' A line removed in the grid: its chapter is queued for Confirmar to delete; the totals follow once it
+    ''' has left the table.
+    ''' </summary>
+    Private Sub GridExcel_RecordDeleting(sender As Object, e As RecordEventArgs) Handles GridExcel.RecordDeleting
+        Dim Rec As Record = GridExcel.Table.CurrentRecord
+        Dim y As Integer
+
+        y = RegistosAApagar.Length
+        ReDim Preserve RegistosAApagar(y)
+        RegistosAApagar(y) = Rec.GetValue("Capitulo").ToString
+        BeginInvoke(New MethodInvoker(AddressOf CalcularSubTotais))
+    End Sub
 
 End Class

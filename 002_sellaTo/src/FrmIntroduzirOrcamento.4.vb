@@ -84,4 +84,43 @@ Partial Public Class FrmIntroduzirOrcamento
         Return bRet
     End Function
 
+    ''' <summary>
+    ''' Exports the proposal on screen to Proposta_<PROP>_Versao_<VER>.xlsx in the parameters' PastaAutos, from
+    ''' the template Mapas\Modelo_Proposta.xlsx (its columns B..H: Capítulo, Art., Descrição, Un, Quant.,
+    ''' Pr.Unit., Total; the TOTAL row is the net total of the lines), then opens it.
+    ''' </summary>
+    Private Sub Bt_Excel_Click(sender As Object, e As EventArgs) Handles Bt_Excel.Click
+        Dim oAuto As New Cl_Autos
+        Dim dtParam As DataTable
+        Dim dtExcel As DataTable
+        Dim sModelo As String
+        Dim sPasta As String = String.Empty
+        Dim sFicheiro As String = String.Empty
+        Dim bPode As Boolean = True
+
+        sModelo = Application.StartupPath & "\Mapas\Modelo_Proposta.xlsx"
+
+        dtParam = oAuto.LerParametros(1)
+        If dtParam.Rows.Count > 0 Then
+            sPasta = CStr(dtParam.Rows(0).Item("PastaAutos"))
+            If Mid$(sPasta, Len(sPasta), 1) <> "\" Then
+                sPasta = sPasta & "\"
+            End If
+        Else
+            MsgBox("Parâmetros da Aplicação não estão definidos!", MsgBoxStyle.Information, "Controlo de Obras")
+            Exit Sub
+        End If
+
+        If Not MensagemModeloAberto(sModelo) Then
+            Exit Sub
+        End If
+
+        dtExcel = dtExcelFinal.DefaultView.ToTable(False, "Capitulo", "ArtOrc", "Descr", "Un", "Quant", "VlrUnit", "Total")
+        GravaExcel(dtExcel, sModelo, sFicheiro, sPasta, TransformaEmDouble(dtExcelFinal.Compute("Sum(Total)", "Totaliza = 0")), bPode)
+
+        If bPode Then
+            System.Diagnostics.Process.Start(sFicheiro)
+        End If
+    End Sub
+
 End Class

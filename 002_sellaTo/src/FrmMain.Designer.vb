@@ -29,6 +29,7 @@ Partial Class FrmMain
         Me.Mnu_Custos = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sistema = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sair = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_Propostas = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Orcamentos = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_ConsultaObra = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_AnaliseObras = New System.Windows.Forms.ToolStripMenuItem()
@@ -56,7 +57,7 @@ Partial Class FrmMain
         '
         'Mnu_Obras
         '
-        Me.Mnu_Obras.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Orcamentos})
+        Me.Mnu_Obras.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Propostas, Me.Mnu_Orcamentos})
         Me.Mnu_Obras.Name = "Mnu_Obras"
         Me.Mnu_Obras.Size = New System.Drawing.Size(52, 20)
         Me.Mnu_Obras.Tag = "1"
@@ -176,6 +177,13 @@ Partial Class FrmMain
         Me.Mnu_Utilizadores.Tag = "4.2"
         Me.Mnu_Utilizadores.Text = "Utilizadores"
         '
+        'Mnu_Propostas
+        '
+        Me.Mnu_Propostas.Name = "Mnu_Propostas"
+        Me.Mnu_Propostas.Size = New System.Drawing.Size(210, 22)
+        Me.Mnu_Propostas.Tag = "1.2"
+        Me.Mnu_Propostas.Text = "Propostas de Orçamento"
+        '
         'Mnu_Orcamentos
         '
         Me.Mnu_Orcamentos.Name = "Mnu_Orcamentos"
@@ -206,6 +214,7 @@ Partial Class FrmMain
     Friend WithEvents Mnu_Custos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sistema As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sair As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_Propostas As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Orcamentos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_ConsultaObra As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_AnaliseObras As System.Windows.Forms.ToolStripMenuItem

@@ -42,6 +42,12 @@ Public Class FrmMain
         End If
     End Sub
 
+    Private Sub Mnu_Propostas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Propostas.Click
+        Dim [oF] As New FrmIntroduzirOrcamento
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
     Private Sub Mnu_Orcamentos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Orcamentos.Click
         Dim [oF] As New FrmOrcamento
         [oF].ShowDialog()
