@@ -20,7 +20,7 @@ Public Class OrcamentosTests
             "INSERT INTO Artigos (Codigo, Nome, BlNotas, PVPSIVA, PCMPSIVA, Inactivo) VALUES ('BET', 'Betão C25/30', 'Betão em sapatas', 100, 80, 0), ('FER', 'Aço A500', NULL, 2, 1.5, 0);" & vbLf &
             "INSERT INTO Unid (Cod, Descr) VALUES ('M3', 'Metro cúbico'), ('KG', 'Quilograma');" & vbLf &
             "INSERT INTO isi_OBR_Parametros (Numero, PastaAutos) VALUES (1, '" & pasta & "');" & vbLf &
-            "INSERT IGNORE INTO Clientes (Codigo, Nome) VALUES ('C1', 'Construtora Lda')")
+            "INSERT IGNORE INTO Clientes (Codigo, Nome, Morada, Local, CDPostal) VALUES ('C1', 'Construtora Lda', 'Rua Nova 1', 'Braga', '4700-001')")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -62,7 +62,7 @@ Public Class OrcamentosTests
                 Try : acao(f) : Catch ex As Exception : falha = ex : End Try
                 ' Mono's Close validates every field (.NET only the focused one): those messages are not the job's.
                 fechando = True
-                f.Close()
+                If f.Visible Then f.Close()
             End Sub
         AddHandler tDial.Tick,
             Sub()
@@ -78,7 +78,7 @@ Public Class OrcamentosTests
                         feitos.Add(f)
                         n += 1
                         Try : dialogos(n - 1)(f) : Catch ex As Exception : falha = ex : End Try
-                        If f.Visible Then f.Close()
+                        If f.Visible AndAlso f.DialogResult = DialogResult.None Then f.Close()
                     End If
                 Next
             End Sub
@@ -374,13 +374,10 @@ Public Class OrcamentosTests
         PeloMenu(Of FrmIntroduzirOrcamento)("1.2",
             Sub(f)
                 Carrega(f, "P10", "1")
-                Try
-                    Clica(f.Bt_Excel)
-                Catch ex As System.ComponentModel.Win32Exception
-                    ' Mono 6.8 can't shell-open the saved workbook (see ConsultaTests).
-                End Try
+                Clica(f.Bt_Excel)
             End Sub)
-        Assert.Empty(msgs)
+        ' Mono 6.8 can't shell-open the saved workbook ("Access denied"): the program says where it is.
+        Assert.StartsWith("Ficheiro gravado em " & pasta, msgs.Single())
         Using wb As New XLWorkbook(IO.Path.Combine(pasta, "Proposta_P10_Versao_1.xlsx"))
             Dim ws = wb.Worksheet(1)
             Assert.Equal({"Construtora Lda", "Moradia", "Braga", "P10 / 1", "Ref P10"}, {"C3", "C4", "C5", "C6", "C7"}.Select(Function(c) ws.Cell(c).GetString()).ToArray())
@@ -423,7 +420,148 @@ Public Class OrcamentosTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub SairFechaSemValidarOsCampos()
+        PeloMenu(Of FrmIntroduzirOrcamento)("1.2",
+            Sub(f)
+                Clica(f.Bt_sair)
+                Assert.Equal(DialogResult.Cancel, f.DialogResult)
+            End Sub)
+        Assert.Empty(msgs)
+    End Sub
+
     ' ---- a work's budget (FrmOrcamento) ----
+
+    ''' <summary>A work of client C1 and its budget lines of Tipo iTipo: "numlinha|artigo|quant|preço|quant faturada".</summary>
+    Private Sub Obra(sObra As String, iTipo As Integer, ParamArray linhas As String())
+        Dim sql = "INSERT IGNORE INTO isi_OBR_Obras (CodObra, DescrObra, CodCliente, NoOrcamento) VALUES ('" & sObra & "', 'Armazém', 'C1', 'ORC-7')"
+        For Each l In linhas
+            Dim p = l.Split("|"c)
+            sql &= ";" & vbLf & "INSERT INTO isi_OBR_Orcamentos (CodObra, NumLinha, ArtOrc, Descr, Un, QuantOrc, PUnitOrc, TotalOrc, QuantFat, TotalFat, Tipo) VALUES ('" &
+                sObra & "', " & p(0) & ", '" & p(1) & "', 'Linha " & p(0) & "', 'M3', " & p(2) & ", " & p(3) & ", " & p(2) & "*" & p(3) & ", " & p(4) & ", " & p(4) & "*" & p(3) & ", " & iTipo & ")"
+        Next
+        BaseDadosTeste.Executa(fx.Nome, sql)
+    End Sub
+
+    <Fact>
+    Public Sub OrcamentoCarregaOPrincipalEODeUmTrabalhoAMais()
+        Obra("OB2", 0, "10|BET|10|100|0", "20|FER|5|20|0")
+        Obra("OB2", 1, "10|TIJ|3|100|0")
+        BaseDadosTeste.Executa(fx.Nome, "INSERT INTO isi_OBR_TrabAMais (CodObra, IdTrab, DataTrab, Descr, Valor) VALUES ('OB2', 1, '2025-03-01', 'Muro', 300)")
+        PeloMenu(Of FrmOrcamento)("1.3",
+            Sub(f)
+                Escreve(f.Tb_Obra, "OB2", f.Bt_Conf)
+                Assert.Equal({"Armazém", "Construtora Lda", "ORC-7"}, {f.Tb_Desc.Text, f.Tb_Nome.Text, f.Tb_Orc.Text})
+                Assert.Equal({"BET", "FER"}, f.GridExcel.Table.Records.Select(Function(r) r.GetValue("ArtOrc")).ToArray())
+                Assert.True(f.Bt_Anula_Orc.Enabled)
+                Clica(f.Bt_Trabalhos)
+                Assert.Equal("Muro", f.Lb_TextoTrabalho.Text)
+                Assert.Equal({"TIJ"}, f.GridExcel.Table.Records.Select(Function(r) r.GetValue("ArtOrc")).ToArray())
+            End Sub,
+            Sub(d)
+                Dim g As DataGridView = CType(d, FrmTrabalhosAMais).Grid.TableControl
+                g.CurrentCell = g.Rows(0).Cells(0)
+                GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(0, 0)})
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OrcamentoImportaLinhasDoExcel()
+        Obra("OB3", 0)
+        Dim sFicheiro = IO.Path.Combine(pasta, "orcamento.xlsx")
+        Using wb As New XLWorkbook
+            Dim ws = wb.Worksheets.Add("Orçamento")
+            ws.Cell("A1").Value = "Orçamento OB3"
+            ws.Cell("B13").Value = "Art."
+            Dim Poe = Sub(iLinha As Integer, v As Object()) ws.Cell(iLinha, 2).InsertData({v})
+            Poe(14, {"BET", "Sapatas", "M3", 10, 100, 1000})
+            Poe(15, {"FER", "Armaduras", "KG", 50, 2, 100})
+            ws.Cell("F16").Value = "Total"
+            Poe(17, {"X", "depois do total", "UN", 1, 1, 1})
+            wb.SaveAs(sFicheiro)
+        End Using
+        PeloMenu(Of FrmOrcamento)("1.3",
+            Sub(f)
+                Escreve(f.Tb_Obra, "OB3", f.Bt_Conf)
+                Assert.True(f.Bt_Fix.Visible)
+                Clica(f.Bt_Fix)
+                Assert.Equal(sFicheiro, f.Tb_Fix.Text)
+                Assert.Equal({"Sapatas", "Armaduras"}, f.GridExcel.Table.Records.Select(Function(r) r.GetValue("Descr")).ToArray())
+                Clica(f.Bt_Conf)
+            End Sub,
+            Sub(d)
+                d.Controls.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFicheiro
+                d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+            End Sub)
+        Dim l = Le("SELECT * FROM isi_OBR_Orcamentos WHERE CodObra='OB3' ORDER BY NumLinha")
+        Assert.Equal({"BET", "Sapatas", "M3", 10.0, 100.0, 1000.0, 0S}, Valores(l(0), "ArtOrc", "Descr", "Un", "QuantOrc", "PUnitOrc", "TotalOrc", "Tipo"))
+        Assert.Equal({"FER", 100.0}, Valores(l(1), "ArtOrc", "TotalOrc"))
+        Assert.Equal(1100D, CDec(Le("SELECT ValorOrc FROM isi_OBR_Obras WHERE CodObra='OB3'").Single()(0)))
+    End Sub
+
+    <Fact>
+    Public Sub OrcamentoEditaAcrescentaApagaEConfirma()
+        Obra("OB4", 0, "10|BET|10|100|0", "20|FER|5|20|0", "30|TIJ|1|50|0")
+        PeloMenu(Of FrmOrcamento)("1.3",
+            Sub(f)
+                Escreve(f.Tb_Obra, "OB4", f.Tb_Desc)
+                ' Locked as FrmOrcamento_Shown locks it for a given work: under Xvfb (no window manager) Mono hands the focus
+                ' back to the form's first field when the grid's editor closes, and Tb_Obra's Validating would reload.
+                f.Tb_Obra.Enabled = False
+                Dim g As DataGridView = f.GridExcel.TableControl
+                Dim Edita = Sub(iLinha As Integer, sCol As String, s As String)
+                                g.CurrentCell = g.Rows(iLinha).Cells(sCol)
+                                g.BeginEdit(True)
+                                g.EditingControl.Text = s
+                                g.CurrentCell = g.Rows(iLinha).Cells("Descr")
+                            End Sub
+                Edita(0, "QuantOrc", "12")
+                Assert.Equal(1200D, CDec(f.GridExcel.Table.Records(0).GetValue("TotalOrc")))
+                g.CurrentCell = g.Rows(2).Cells("ArtOrc")
+                Tecla(g, Keys.Delete)
+                Edita(2, "ArtOrc", "NOV")
+                Edita(2, "QuantOrc", "2")
+                Edita(2, "PUnitOrc", "10")
+                Assert.Equal(20D, CDec(f.GridExcel.Table.Records(2).GetValue("TotalOrc")))
+                Clica(f.Bt_Conf)
+            End Sub)
+        Assert.Equal({"10 BET 1200", "20 FER 100", "41 NOV 20"}, Le("SELECT * FROM isi_OBR_Orcamentos WHERE CodObra='OB4' ORDER BY NumLinha").
+                     Select(Function(r) r("NumLinha") & " " & r("ArtOrc") & " " & CDec(r("TotalOrc")).ToString("0")).ToArray())
+        Assert.Equal(1320D, CDec(Le("SELECT ValorOrc FROM isi_OBR_Obras WHERE CodObra='OB4'").Single()(0)))
+    End Sub
+
+    <Fact>
+    Public Sub OrcamentoAnuladoDesligaAProposta()
+        Obra("OB5", 0, "1|BET|10|100|0", "2|FER|5|20|0")
+        Proposta("P20", "1", 23, "OB5", "1.1|BET|10|100|80")
+        BaseDadosTeste.Executa(fx.Nome, "UPDATE isi_OBR_Obras SET ValorOrc=1100, CustoPrevisto=875, Proposta='P20', Versao='1' WHERE CodObra='OB5'")
+        PeloMenu(Of FrmOrcamento)("1.3",
+            Sub(f)
+                Escreve(f.Tb_Obra, "OB5", f.Bt_Conf)
+                Clica(f.Bt_Anula_Orc)
+                Assert.Equal("", f.Tb_Obra.Text)
+            End Sub)
+        Assert.Equal({"Confirma a anulação do Orçamento? "}, msgs)
+        Assert.Empty(Le("SELECT * FROM isi_OBR_Orcamentos WHERE CodObra='OB5'"))
+        Assert.Equal({0.0, 0.0, "", "0"}, Valores(Le("SELECT * FROM isi_OBR_Obras WHERE CodObra='OB5'").Single(), "ValorOrc", "CustoPrevisto", "Proposta", "Versao"))
+        Assert.Equal("", Le("SELECT CodObra FROM isi_OBR_Propostas_Cab WHERE Proposta='P20'").Single()(0))
+    End Sub
+
+    <Fact>
+    Public Sub OrcamentoComAutosNaoSeAnula()
+        Obra("OB6", 0, "1|BET|10|100|2")
+        BaseDadosTeste.Executa(fx.Nome, "INSERT INTO isi_OBR_Autos (CodObra, NoAuto, Tipo) VALUES ('OB6', 1, 0)")
+        PeloMenu(Of FrmOrcamento)("1.3",
+            Sub(f)
+                Escreve(f.Tb_Obra, "OB6", f.Bt_Conf)
+                Assert.False(f.Bt_Anula_Orc.Enabled)
+                Dim g As DataGridView = f.GridExcel.TableControl
+                g.CurrentCell = g.Rows(0).Cells("QuantOrc")
+                Tecla(g, Keys.Delete)
+                Assert.Equal(1, f.GridExcel.Table.Records.Count)
+            End Sub)
+        Assert.Equal({"Impossível retirar esta linha." & vbCrLf & "Já existe(m) Auto(s) associado(s)!"}, msgs)
+    End Sub
 
     <Fact>
     Public Sub OrcamentoF1MostraAAjuda()

@@ -662,7 +662,9 @@ Partial Public Class FrmIntroduzirOrcamento
 
     Private Sub Bt_sair_Click(sender As Object, e As EventArgs) Handles Bt_sair.Click
         bValidar = False
-        Close()
+        ' Ends the dialog (FrmMain shows it modally) as Close would, without Mono's Close validating every field
+        ' (an empty Versão would say it does not exist).
+        DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub FrmIntroduzirOrcamento_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

@@ -87,7 +87,7 @@ Partial Public Class FrmIntroduzirOrcamento
     ''' <summary>
     ''' Exports the proposal on screen to Proposta_<PROP>_Versao_<VER>.xlsx in the parameters' PastaAutos, from
     ''' the template Mapas\Modelo_Proposta.xlsx (its columns B..H: Capítulo, Art., Descrição, Un, Quant.,
-    ''' Pr.Unit., Total; the TOTAL row is the net total of the lines), then opens it.
+    ''' Pr.Unit., Total; the TOTAL row is the net total of the lines), then opens it (or says where it is).
     ''' </summary>
     Private Sub Bt_Excel_Click(sender As Object, e As EventArgs) Handles Bt_Excel.Click
         Dim oAuto As New Cl_Autos
@@ -119,7 +119,12 @@ Partial Public Class FrmIntroduzirOrcamento
         GravaExcel(dtExcel, sModelo, sFicheiro, sPasta, TransformaEmDouble(dtExcelFinal.Compute("Sum(Total)", "Totaliza = 0")), bPode)
 
         If bPode Then
-            System.Diagnostics.Process.Start(sFicheiro)
+            Try
+                System.Diagnostics.Process.Start(sFicheiro)
+            Catch ex As Exception
+                ' No program opens the workbook (Mono refuses to open documents): it stays where it was saved.
+                MsgBox("Ficheiro gravado em " & sFicheiro & vbCrLf & ex.Message, MsgBoxStyle.Information, "Controlo de Obras")
+            End Try
         End If
     End Sub
 

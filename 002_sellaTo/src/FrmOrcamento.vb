@@ -970,6 +970,7 @@ Public Class FrmOrcamento
     ''' </summary>
     Private Sub FrmOrcamento_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
+        FrmOrcamento_Resize(sender, e)
         If inCodObra > "" Then
             Tb_Obra.Text = inCodObra.ToString
             Tb_Obra.Select()

@@ -47,7 +47,10 @@ Namespace Syncfusion.Grouping
             Return Linha(fieldName)
         End Function
 
+        ''' <summary>A field the bound table lacks has nothing to hold it and is left out (FrmOrcamento sets
+        ''' Tipo on its budget lines, whose table has no such column).</summary>
         Public Sub SetValue(fieldName As String, value As Object)
+            If Not Linha.Table.Columns.Contains(fieldName) Then Return
             Linha(fieldName) = If(value, DBNull.Value)
             g.RefreshRow(Linha)
         End Sub
