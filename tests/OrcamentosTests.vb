@@ -51,12 +51,14 @@ Public Class OrcamentosTests
                 If TypeOf i Is ToolStripMenuItem Then CType(i, ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem).ToList().ForEach(junta)
             End Sub
         main.MenuStrip1.Items.Cast(Of ToolStripItem).ToList().ForEach(junta)
-        Dim falha As Exception = Nothing, feitos As New HashSet(Of Form), n = 0, fechando = False
+        ' Windows already open (left by other tests) are not this job's.
+        Dim antes = Application.OpenForms.Cast(Of Form).ToList(), feitos As New HashSet(Of Form)(antes)
+        Dim falha As Exception = Nothing, n = 0, fechando = False
         ' Two timers: a tick is not re-entered while the form's action runs (and opens dialogs).
         Dim tForm As New Timer With {.Interval = 100}, tDial As New Timer With {.Interval = 100}
         AddHandler tForm.Tick,
             Sub()
-                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
+                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso Not antes.Contains(x))
                 If f Is Nothing Then Return
                 tForm.Stop()
                 Try : acao(f) : Catch ex As Exception : falha = ex : End Try
