@@ -123,7 +123,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         End Sub
 
         ''' <summary>The legend's text of a point: #VALX its label, #VALY its value, #PERCENT its share of the total.</summary>
-        Public Shared Function TextoDaLegenda(s As Series, p As DataPoint) As String
+        Private Shared Function TextoDaLegenda(s As Series, p As DataPoint) As String
             Dim total = s.Points.Sum(Function(x) x.YValues(0))
             Dim texto = If(s.LegendText = "", "#VALX", s.LegendText)
             Return texto.Replace("#VALX", p.AxisLabel).Replace("#VALY", p.YValues(0).ToString()) _

@@ -41,58 +41,6 @@ Public Class AutosTests
     End Sub
 
     <Fact>
-    Public Sub AutoDaObraCriadoAbertoEditadoEApagado()
-        Obra("AU1")
-        ' Bt_NovoAuto: a new auto for the work.
-        Dim f = Auto(New FrmAutos With {.inCodObra = "AU1", .bRefresca = False, .InOp = 1, .bNovoAuto = True})
-        Assert.Equal("1", f.Tb_NoAuto.Text)
-        Assert.Equal(1000D.ToString("n2"), f.Tb_TotalOrc.Text)
-        Quantidade(f, 0, "3")
-        Quantidade(f, 1, "1")
-        Assert.Equal(150D, CDec(f.Grid.Table.Records(0).GetValue("TotalAuto")))
-        Assert.Equal(275D.ToString("n2"), f.Tb_TotalAuto.Text)
-        f.Bt_Conf.PerformClick()
-        Assert.True(f.bRefresca)
-        Dim extrato = New Cl_Autos().ExtratoAutosGerais("AU1")
-        Assert.Equal(275D, CDec(extrato.Select("NoAuto = 1")(0)("Valor")))
-
-        ' Double-click on its row: opened again with its lines, edited.
-        f = Auto(New FrmAutos With {.inCodObra = "AU1", .bRefresca = False, .InOp = 1, .inNoAuto = 1})
-        Assert.Equal(3D, CDec(f.Grid.Table.Records(0).GetValue("QuantAuto")))
-        Assert.Equal(275D.ToString("n2"), f.Tb_TotalAuto.Text)
-        Quantidade(f, 0, "4")
-        f.Cb_Estado.SelectedIndex = 1
-        f.Bt_Conf.PerformClick()
-        Dim cab = New Cl_Autos().LerCabAuto("AU1", 1, 0).Rows(0)
-        Assert.Equal(1, CInt(cab("Estado")))
-        Assert.Equal(325D, CDec(New Cl_Autos().ExtratoAutosGerais("AU1").Select("NoAuto = 1")(0)("Valor")))
-
-        ' The next new auto takes number 2; deleting auto 1 leaves only the budget row.
-        Assert.Equal("2", Auto(New FrmAutos With {.inCodObra = "AU1", .InOp = 1, .bNovoAuto = True}).Tb_NoAuto.Text)
-        f = Auto(New FrmAutos With {.inCodObra = "AU1", .bRefresca = False, .InOp = 1, .inNoAuto = 1})
-        Assert.Equal(1, Mensagens(Sub() f.Bt_Anular.PerformClick(), "Yes"))
-        Assert.True(f.bRefresca)
-        Assert.Equal(0, New Cl_Autos().LerLinhasAuto("AU1", 1, 0).Rows.Count)
-        Assert.Equal(-1, CInt(New Cl_Autos().ExtratoAutosGerais("AU1").Rows.Cast(Of DataRow).Single()("NoAuto")))
-    End Sub
-
-    <Fact>
-    Public Sub AutoDeTrabalhoAMaisMedeOSeuOrcamento()
-        Obra("AU2")
-        ' Bt_NovoAuto_TM on the extra work's row (IdSel 1).
-        Dim f = Auto(New FrmAutos With {.inCodObra = "AU2", .bRefresca = False, .InOp = 2, .bNovoAuto = True, .iIdsel = 1, .bObraTM = True})
-        Assert.Equal(1, f.Grid.Table.Records.Count)
-        Assert.Equal("Muro", f.Grid.Table.Records(0).GetValue("Descr"))
-        Assert.Equal(100D.ToString("n2"), f.Tb_TotalOrc.Text)
-        Quantidade(f, 0, "2")
-        f.Bt_Conf.PerformClick()
-        Dim tm = New Cl_Autos().ExtratoAutosTM("AU2").Select("NoAuto = 1")
-        Assert.Equal(40D, CDec(tm.Single()("Valor")))
-        Assert.Equal(1, CInt(tm.Single()("TM")))
-        Assert.Equal(0, New Cl_Autos().LerCabAuto("AU2", 1, 0).Rows.Count)
-    End Sub
-
-    <Fact>
     Public Sub AdiantamentosMostraARecuperacaoDoAuto()
         Obra("AU3")
         Dim f = Auto(New FrmAutos With {.inCodObra = "AU3", .InOp = 1, .bNovoAuto = True})

@@ -26,8 +26,13 @@ Public Class BaseDadosTeste
         Return "Data Source=127.0.0.1;Initial Catalog=" & sBase & ";User ID=sellato;Password=sellato"
     End Function
 
-    ''' <summary>Points mySession at this class's database (or at sBase), as FrmLogin would after ADMIN logs in.</summary>
+    ''' <summary>Points mySession at this class's database (or at sBase), as FrmLogin would after ADMIN logs in;
+    ''' first closes the windows a previous test left open.</summary>
     Public Sub Usa(Optional sBase As String = Nothing)
+        ' A window a previous test left open would take this test's dialogs.
+        For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
+            f.Dispose()
+        Next
         sBase = If(sBase, Nome)
         sellaTo.mySession = New sellaTo.cl_sessao With {.Servidor = "127.0.0.1", .NomeBaseDados = sBase,
             .SqlUser = "sellato", .SqlPassword = "sellato", .ConnectionString = Ligacao(sBase), .User_Id = "ADMIN"}

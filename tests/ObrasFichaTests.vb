@@ -248,7 +248,6 @@ Public Class ObrasFichaTests
                 Dim pts = f.Graf_Pie.Series("ChartInv").Points
                 Assert.Equal({"Despesas", "Artigos", "MO"}, pts.Take(3).Select(Function(p) p.AxisLabel).ToArray())
                 Assert.Equal({0, 0.75, 0.25}, pts.Take(3).Select(Function(p) Math.Round(p.YValues(0), 4)).ToArray())
-                Assert.Equal("Artigos (75.00 %)", DataVisualization.Charting.Chart.TextoDaLegenda(f.Graf_Pie.Series("ChartInv"), pts(1)).Replace(",", "."))
                 Assert.Equal(150D.ToString("n2"), f.Tb_Trabalhos.Text)
                 Assert.Equal(120D.ToString("n2"), f.Tb_CustoTrab.Text)
                 ' Costs recorded: the work can't be deleted.

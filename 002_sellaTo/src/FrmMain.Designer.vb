@@ -25,6 +25,7 @@ Partial Class FrmMain
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmMain))
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.Mnu_Obras = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Mnu_FichaObras = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Analises = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Custos = New System.Windows.Forms.ToolStripMenuItem()
         Me.Mnu_Sistema = New System.Windows.Forms.ToolStripMenuItem()
@@ -56,11 +57,18 @@ Partial Class FrmMain
         '
         'Mnu_Obras
         '
-        Me.Mnu_Obras.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_Orcamentos})
+        Me.Mnu_Obras.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Mnu_FichaObras, Me.Mnu_Orcamentos})
         Me.Mnu_Obras.Name = "Mnu_Obras"
         Me.Mnu_Obras.Size = New System.Drawing.Size(52, 20)
         Me.Mnu_Obras.Tag = "1"
         Me.Mnu_Obras.Text = "&Obras"
+        '
+        'Mnu_FichaObras
+        '
+        Me.Mnu_FichaObras.Name = "Mnu_FichaObras"
+        Me.Mnu_FichaObras.Size = New System.Drawing.Size(180, 22)
+        Me.Mnu_FichaObras.Tag = "1.1"
+        Me.Mnu_FichaObras.Text = "Obras"
         '
         'Mnu_Analises
         '
@@ -202,6 +210,7 @@ Partial Class FrmMain
     End Sub
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents Mnu_Obras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Mnu_FichaObras As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Analises As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Custos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Mnu_Sistema As System.Windows.Forms.ToolStripMenuItem

@@ -125,6 +125,12 @@ Public Class FrmMain
         [oF] = Nothing
     End Sub
 
+    Private Sub Mnu_FichaObras_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_FichaObras.Click
+        Dim [oF] As New FrmNewObras
+        [oF].ShowDialog()
+        [oF] = Nothing
+    End Sub
+
     Private Sub Mnu_Sair_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Sair.Click
         Me.Close()
     End Sub

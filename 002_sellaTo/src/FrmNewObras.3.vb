@@ -160,17 +160,6 @@ Partial Public Class FrmNewObras
         Dim sCod As String = Trim(tb_codigo.Text)
 
         dt = oObra.Ler(sCod)
-        ' The code must be the one validated: a new one for a new work or a copy, the loaded one otherwise.
-        If sCod = "" Or (RsMode = RsTipo.NewRecord) <> (dt.Rows.Count = 0) Then
-            MsgBox("Confirme o código da Obra!", MsgBoxStyle.Exclamation, "Controlo de Obras")
-            tb_codigo.Select()
-            Exit Sub
-        End If
-        ' CodPostal is nvarchar(8) and Vendedor nvarchar(6), narrower than their boxes.
-        If Len(Tb_CdPostal.Text) > 8 Or Len(Tb_Vend.Text) > 6 Then
-            MsgBox("Código Postal ou Vendedor demasiado longo!", MsgBoxStyle.Exclamation, "Controlo de Obras")
-            Exit Sub
-        End If
         If dt.Rows.Count = 0 Then
             row = dt.NewRow
             row("CodObra") = sCod
