@@ -87,31 +87,6 @@ Public Class ConsultaTests
         Assert.True(d.EscreverImputar(Linha(d.LerImputacao(2024, 3, "OB1"), "Ano", 2024, "Mes", 3, "Obra", "OB1", "Valor", 90D, "Per", 10D), 2024, 3, "OB1"))
     End Sub
 
-    ''' <summary>Clicks the menu item with sTag of a new FrmMain; once the form T is up, runs acao on it, then closes it.</summary>
-    Private Shared Sub DoMenu(Of T As Form)(sTag As String, acao As Action(Of T))
-        Dim main As New FrmMain
-        main.Show()
-        Dim item = main.MenuStrip1.Items.Cast(Of ToolStripMenuItem).SelectMany(Function(m) m.DropDownItems.Cast(Of ToolStripItem)).Single(Function(i) CStr(i.Tag) = sTag)
-        Dim falha As Exception = Nothing
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
-                                If f Is Nothing Then Exit Sub
-                                tm.Stop()
-                                Try
-                                    acao(f)
-                                Catch ex As Exception
-                                    falha = ex
-                                End Try
-                                f.Close()
-                            End Sub
-        tm.Start()
-        item.PerformClick()
-        tm.Dispose()
-        main.Close()
-        If falha IsNot Nothing Then Throw New Exception(falha.ToString(), falha)
-    End Sub
-
     ''' <summary>Runs accao; closes the message boxes it shows and returns their texts.</summary>
     Private Shared Function Mensagens(accao As Action) As List(Of String)
         Dim textos As New List(Of String)
@@ -224,7 +199,7 @@ Public Class ConsultaTests
 
     <Fact>
     Public Sub ConsultaAObraNoPeriodoEscrito()
-        DoMenu(Of FrmConsultaObra)("2.1",
+        PeloMenu(Of FrmConsultaObra)("2.1",
             Sub(f)
                 Escreve(f, "OB1")
                 Assert.Equal({"Moradia OB1", "Construtora Lda", "Braga"}, {f.Tb_Desc.Text, f.Tb_Nome.Text, f.Tb_DescCP.Text})
@@ -246,7 +221,7 @@ Public Class ConsultaTests
 
     <Fact>
     Public Sub PeriodoSemMovimentosDaMargemZeroEObraInexistenteAvisa()
-        DoMenu(Of FrmConsultaObra)("2.1",
+        PeloMenu(Of FrmConsultaObra)("2.1",
             Sub(f)
                 Marco(f)
                 f.Dtp_Inicial.Value = New Date(2024, 2, 1)
@@ -262,7 +237,7 @@ Public Class ConsultaTests
 
     <Fact>
     Public Sub CancelarLimpaOEcra()
-        DoMenu(Of FrmConsultaObra)("2.1",
+        PeloMenu(Of FrmConsultaObra)("2.1",
             Sub(f)
                 Marco(f)
                 f.Bt_Cancelar.PerformClick()
@@ -274,7 +249,7 @@ Public Class ConsultaTests
 
     <Fact>
     Public Sub ImprimeOSeparadorNoEcra()
-        DoMenu(Of FrmConsultaObra)("2.1",
+        PeloMenu(Of FrmConsultaObra)("2.1",
             Sub(f)
                 Marco(f)
                 Assert.True(f.Bt_Imp.Visible)
@@ -285,7 +260,7 @@ Public Class ConsultaTests
 
     <Fact>
     Public Sub ExportaParaOModelo()
-        DoMenu(Of FrmConsultaObra)("2.1",
+        PeloMenu(Of FrmConsultaObra)("2.1",
             Sub(f)
                 Marco(f)
                 ' As Bt_Excel does, with the template shipped in Mapas (Application.StartupPath is the test host's).
@@ -308,7 +283,7 @@ Public Class ConsultaTests
 
     <Fact>
     Public Sub DocumentoAbreNoERP()
-        DoMenu(Of FrmConsultaObra)("2.1",
+        PeloMenu(Of FrmConsultaObra)("2.1",
             Sub(f)
                 Marco(f)
                 Janela(Of ERP.JanelaDocumento)(Sub() DuploClique(f.Grid_Despesas, f.Grid_Despesas.Table.Records(0)),
@@ -322,7 +297,7 @@ Public Class ConsultaTests
 
     <Fact>
     Public Sub AnaliseAgrupadaPorObraAbreAConsulta()
-        DoMenu(Of FrmAnaliseObras)("2.2",
+        PeloMenu(Of FrmAnaliseObras)("2.2",
             Sub(f)
                 f.dtp_PrData.Value = New Date(2024, 3, 1)
                 f.dtp_UltData.Value = New Date(2024, 3, 31)
@@ -357,7 +332,7 @@ Public Class ConsultaTests
 
     <Fact>
     Public Sub TotaisPorObraImpressosEExportados()
-        DoMenu(Of FrmTotaisObras)("2.3",
+        PeloMenu(Of FrmTotaisObras)("2.3",
             Sub(f)
                 f.dtp_Inicial.Value = New Date(2024, 3, 1)
                 f.dtp_Final.Value = New Date(2024, 3, 31)
@@ -382,7 +357,7 @@ Public Class ConsultaTests
         Dim dt = o.Ler("OB2")
         dt.Rows(0)("DataFecho") = New Date(2024, 4, 1)
         Assert.True(o.Escrever(dt, "OB2"))
-        DoMenu(Of FrmTotaisObras)("2.3",
+        PeloMenu(Of FrmTotaisObras)("2.3",
             Sub(f)
                 f.dtp_Inicial.Value = New Date(2024, 3, 1)
                 f.dtp_Final.Value = New Date(2024, 3, 31)
@@ -402,7 +377,7 @@ Public Class ConsultaTests
             dt.Rows.Add(c, "Operador " & c, "x", 1)
             Assert.True(u.Escrever(dt, c))
         Next
-        DoMenu(Of FrmDefinirOpcoes)("4.3",
+        PeloMenu(Of FrmDefinirOpcoes)("4.3",
             Sub(f)
                 Dim g As DataGridView = f.Grid.TableControl
                 Dim Utilizador = Sub(c As String)

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 ' What the user does on the windows a job opens on its own (message boxes, dialogs): a timer hands each
-' new window to the test while the job waits on it. Shared by ObrasTests and AutosTests.
+' new window to the test while the job waits on it. Shared by the works', autos' and consultation's tests.
 Friend Module Ecra
     ''' <summary>Runs accao; each window it opens (other than those already open) goes to trata once.</summary>
     Sub Durante(accao As Action, trata As Action(Of Form))
