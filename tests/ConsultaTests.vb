@@ -190,15 +190,15 @@ Public Class ConsultaTests
     End Sub
 
     ''' <summary>The pages of the print preview that accao opens.</summary>
-    Private Shared Function Paginas(accao As Action) As Integer
-        Dim n = 0
+    Private Shared Function Paginas(accao As Action) As Drawing.Printing.PreviewPageInfo()
+        Dim p As Drawing.Printing.PreviewPageInfo() = Nothing
         Janela(Of PrintPreviewDialog)(accao, Sub(d)
                                                  Dim pc As New Drawing.Printing.PreviewPrintController
                                                  d.Document.PrintController = pc
                                                  d.Document.Print()
-                                                 n = pc.GetPreviewPageInfo().Length
+                                                 p = pc.GetPreviewPageInfo()
                                              End Sub)
-        Return n
+        Return p
     End Function
 
     ''' <summary>Double-clicks the grid's row of record r, as the user does.</summary>
@@ -278,8 +278,10 @@ Public Class ConsultaTests
             Sub(f)
                 Marco(f)
                 Assert.True(f.Bt_Imp.Visible)
-                f.Painel.SelectedIndex = 4
-                Assert.Equal(1, Paginas(AddressOf f.Bt_Imp.PerformClick))
+                f.Painel.SelectedIndex = 9
+                Dim b = DirectCast(Assert.Single(Paginas(AddressOf f.Bt_Imp.PerformClick)).Image, Drawing.Bitmap)
+                ' The records of the tab's grid below the heading.
+                Assert.Contains(Enumerable.Range(130, 60), Function(y) Enumerable.Range(30, 300).Any(Function(x) b.GetPixel(x, y).GetBrightness() < 0.5))
             End Sub)
     End Sub
 
@@ -336,7 +338,7 @@ Public Class ConsultaTests
                 f.Bt_Expand.PerformClick()
                 Application.DoEvents()
                 Assert.Equal(2, g.Rows.Count)
-                Assert.Equal(1, Paginas(AddressOf f.Bt_Imp.PerformClick))
+                Assert.Single(Paginas(AddressOf f.Bt_Imp.PerformClick))
                 Assert.Equal(2, g.Rows.Count)
                 Dim r = f.Grid.Table.Records.First(Function(x) x.GetValue("CodObra").ToString() = "OB1")
                 Janela(Of FrmConsultaObra)(Sub() DuploClique(f.Grid, r),
@@ -364,7 +366,7 @@ Public Class ConsultaTests
                 f.Cb_Estado.SelectedIndex = 3
                 f.bt_Atual.PerformClick()
                 Assert.Equal({"OB1", 400D, 1446D, 10500D, 2000D, 554D, 50D}, Valores(f.Grid.Table.Records(0), "Obra", "Artigos", "TotCustos", "Adjudicado", "Venda", "Margem", "Reter"))
-                Assert.Equal(1, Paginas(AddressOf f.Bt_Imp.PerformClick))
+                Assert.Single(Paginas(AddressOf f.Bt_Imp.PerformClick))
                 Dim sXls = IO.Path.Combine(pasta, "totais.xlsx")
                 Assert.Empty(Exporta(f.Bt_Excel, sXls))
                 Using wb As New XLWorkbook(sXls)

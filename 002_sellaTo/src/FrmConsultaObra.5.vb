@@ -133,7 +133,7 @@ Partial Public Class FrmConsultaObra
     ''' </summary>
     Private Sub Bt_Imp_Click(sender As Object, e As EventArgs) Handles Bt_Imp.Click
         Dim Grid As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl
-        Grid = Painel.SelectedTab.Controls.OfType(Of Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl).FirstOrDefault(Function(g) g.Visible)
+        Grid = Painel.SelectedTab.Controls.OfType(Of Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl).FirstOrDefault(Function(g) g.Visible AndAlso g IsNot GridGroupingControl1)
         If Grid Is Nothing Then
             MsgBox("Não existem dados para imprimir!", MsgBoxStyle.Information, "Controlo de Obras")
             Exit Sub
