@@ -96,56 +96,20 @@ Partial Public Class FrmIntroduzirOrcamento
             End If
         End If
     End Sub
-    Private Sub Tb_Per_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Tb_Per.KeyPress
-        If Char.IsPunctuation(e.KeyChar) And e.KeyChar.ToString <> DecimalSeparator Or Char.IsLetter(e.KeyChar) Or Char.IsSymbol(e.KeyChar) Then
-            e.Handled = True
-        End If
-        If DecimalSeparator = "," Then
-            If e.KeyChar.ToString = "." Then e.KeyChar = DecimalSeparator : e.Handled = False
-        Else
-            If e.KeyChar.ToString = "," Then e.KeyChar = DecimalSeparator : e.Handled = False
-        End If
+    ''' <summary>The adjustment's % and value take numbers as Tb_Quant does.</summary>
+    Private Sub Tb_Ajuste_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Tb_Per.KeyPress, Tb_Valor.KeyPress
+        Tb_Quant_KeyPress(sender, e)
     End Sub
-    Private Sub Tb_Per_LostFocus(sender As Object, e As EventArgs) Handles Tb_Per.LostFocus
-        Dim dValor As Decimal
-        dValor = TransformaEmDouble(Tb_Per.Text.ToString())
-        Tb_Per.Text = dValor.ToString("n2")
+    Private Sub Tb_Ajuste_LostFocus(sender As Object, e As EventArgs) Handles Tb_Per.LostFocus, Tb_Valor.LostFocus
+        Dim Tb As TextBox = CType(sender, TextBox)
+        Tb.Text = CDec(TransformaEmDouble(Tb.Text.ToString())).ToString("n2")
     End Sub
-    Private Sub Tb_Per_TextChanged(sender As Object, e As EventArgs) Handles Tb_Per.TextChanged
-        If Tb_Per.Text.Contains(DecimalSeparator) Then
-            Dim pos As Integer = Tb_Per.Text.IndexOf(DecimalSeparator)
-            Dim last_pos As Integer = Tb_Per.Text.LastIndexOf(DecimalSeparator)
-            If pos <> last_pos Then
-                Dim i As Integer = Tb_Per.SelectionStart - 1
-                Tb_Per.Text = Tb_Per.Text.Remove(Tb_Per.SelectionStart - 1, 1)
-                Tb_Per.SelectionStart = i
-            End If
-        End If
-    End Sub
-    Private Sub Tb_Valor_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Tb_Valor.KeyPress
-        If Char.IsPunctuation(e.KeyChar) And e.KeyChar.ToString <> DecimalSeparator Or Char.IsLetter(e.KeyChar) Or Char.IsSymbol(e.KeyChar) Then
-            e.Handled = True
-        End If
-        If DecimalSeparator = "," Then
-            If e.KeyChar.ToString = "." Then e.KeyChar = DecimalSeparator : e.Handled = False
-        Else
-            If e.KeyChar.ToString = "," Then e.KeyChar = DecimalSeparator : e.Handled = False
-        End If
-    End Sub
-    Private Sub Tb_Valor_LostFocus(sender As Object, e As EventArgs) Handles Tb_Valor.LostFocus
-        Dim dValor As Decimal
-        dValor = TransformaEmDouble(Tb_Valor.Text.ToString())
-        Tb_Valor.Text = dValor.ToString("n2")
-    End Sub
-    Private Sub Tb_Valor_TextChanged(sender As Object, e As EventArgs) Handles Tb_Valor.TextChanged
-        If Tb_Valor.Text.Contains(DecimalSeparator) Then
-            Dim pos As Integer = Tb_Valor.Text.IndexOf(DecimalSeparator)
-            Dim last_pos As Integer = Tb_Valor.Text.LastIndexOf(DecimalSeparator)
-            If pos <> last_pos Then
-                Dim i As Integer = Tb_Valor.SelectionStart - 1
-                Tb_Valor.Text = Tb_Valor.Text.Remove(Tb_Valor.SelectionStart - 1, 1)
-                Tb_Valor.SelectionStart = i
-            End If
+    Private Sub Tb_Ajuste_TextChanged(sender As Object, e As EventArgs) Handles Tb_Per.TextChanged, Tb_Valor.TextChanged
+        Dim Tb As TextBox = CType(sender, TextBox)
+        If Tb.Text.IndexOf(DecimalSeparator) <> Tb.Text.LastIndexOf(DecimalSeparator) Then
+            Dim i As Integer = Tb.SelectionStart - 1
+            Tb.Text = Tb.Text.Remove(Tb.SelectionStart - 1, 1)
+            Tb.SelectionStart = i
         End If
     End Sub
 #End Region

@@ -81,223 +81,99 @@ Partial Public Class FrmNewObras
         ' The gate is closed on every path, so the next focus change does not validate again.
         bValidar = False
     End Sub
-    Private Sub bt_lista_Click(sender As System.Object, e As System.EventArgs) Handles bt_lista.Click
-        Dim oLista As New cl_Listas
-        Dim SwR As String
-
-        SwR = oLista.ListaObras()
+    ''' <summary>
+    ''' The code picked from a list goes to Tb and Tab has it validated, as bt_Pais_Click does; with no pick
+    ''' the focus only goes back to Tb.
+    ''' </summary>
+    Private Sub EscolheDaLista(ByVal Tb As TextBox, ByVal SwR As String)
         If SwR > "" Then
-            tb_codigo.Text = SwR.ToString
-            tb_codigo.Select()
+            Tb.Text = SwR
+            Tb.Select()
             bValidar = True
             SendKeys.Send("{TAB}")
         Else
-            tb_codigo.Select()
+            Tb.Select()
         End If
-        oLista = Nothing
+    End Sub
+    ''' <summary>
+    ''' Checks the code in Tb with fValida when the gate is open, as Tb_Pais_Validating does: a blank code is
+    ''' accepted; an unknown one is refused with sMensagem. Gives the validator's answer for a known code.
+    ''' </summary>
+    Private Function ValidaCodigo(ByVal Tb As TextBox, ByVal Desc As Control, ByVal fValida As Func(Of String, List(Of String)), ByVal sMensagem As String, ByVal e As CancelEventArgs) As List(Of String)
+        Dim S As List(Of String) = Nothing
+        If Not bValidar Then Return Nothing
+        If Trim(Tb.Text) = "" Then
+            Tb.Text = "" : Desc.Text = ""
+        Else
+            S = fValida(Tb.Text)
+            If S.Item(0) = "0" Then
+                e.Cancel = True
+                MsgBox(sMensagem, MsgBoxStyle.Critical, "Controlo de Obras")
+                Desc.Text = "" : S = Nothing
+            Else
+                Desc.Text = S(1)
+            End If
+        End If
+        bValidar = False
+        Return S
+    End Function
+    Private Sub bt_lista_Click(sender As System.Object, e As System.EventArgs) Handles bt_lista.Click
+        EscolheDaLista(tb_codigo, New cl_Listas().ListaObras())
     End Sub
     Private Sub tb_codigo_KeyUp(sender As Object, e As KeyEventArgs) Handles tb_codigo.KeyUp
         ' Ctrl+L opens the list.
         If e.KeyCode = Keys.L AndAlso e.Control Then bt_lista_Click(sender, e)
     End Sub
     Private Sub Bt_TpObra_Click(sender As System.Object, e As System.EventArgs) Handles Bt_TpObra.Click
-        Dim oLista As New cl_Listas
-        Dim SwR As String
-
-        SwR = oLista.TiposObra()
-        If SwR > "" Then
-            Tb_TpObra.Text = SwR.ToString
-            Tb_TpObra.Select()
-            bValidar = True
-            SendKeys.Send("{TAB}")
-        Else
-            Tb_TpObra.Select()
-        End If
-        oLista = Nothing
+        EscolheDaLista(Tb_TpObra, New cl_Listas().TiposObra())
     End Sub
     Private Sub Tb_TpObra_KeyUp(sender As Object, e As KeyEventArgs) Handles Tb_TpObra.KeyUp
-        ' Ctrl+L opens the list.
         If e.KeyCode = Keys.L AndAlso e.Control Then Bt_TpObra_Click(sender, e)
     End Sub
     Private Sub Tb_TpObra_Validating(sender As Object, e As CancelEventArgs) Handles Tb_TpObra.Validating
-        If Not bValidar Then Exit Sub
-        If Trim(Tb_TpObra.Text) = "" Then
-            Tb_TpObra.Text = "" : Desc_TpObra.Text = ""
-            bValidar = False
-            Exit Sub
-        End If
-        Dim S As List(Of String)
-        Dim V As New Cl_Validacoes
-        S = V.TpObra(Tb_TpObra.Text)
-        If S.Item(0) = "0" Then
-            e.Cancel = True
-            MsgBox("O Tipo de Obra indicado não existe!", MsgBoxStyle.Critical, "Controlo de Obras")
-            Desc_TpObra.Text = ""
-        Else
-            Desc_TpObra.Text = S(1)
-            e.Cancel = False
-        End If
-        bValidar = False
+        ValidaCodigo(Tb_TpObra, Desc_TpObra, AddressOf New Cl_Validacoes().TpObra, "O Tipo de Obra indicado não existe!", e)
     End Sub
     Private Sub Bt_CdPostal_Click(sender As System.Object, e As System.EventArgs) Handles Bt_CdPostal.Click
-        Dim oLista As New cl_Listas
-        Dim SwR As String
-
-        SwR = oLista.CPostais()
-        If SwR > "" Then
-            Tb_CdPostal.Text = SwR.ToString
-            Tb_CdPostal.Select()
-            bValidar = True
-            SendKeys.Send("{TAB}")
-        Else
-            Tb_CdPostal.Select()
-        End If
-        oLista = Nothing
+        EscolheDaLista(Tb_CdPostal, New cl_Listas().CPostais())
     End Sub
     Private Sub Tb_CdPostal_KeyUp(sender As Object, e As KeyEventArgs) Handles Tb_CdPostal.KeyUp
-        ' Ctrl+L opens the list.
         If e.KeyCode = Keys.L AndAlso e.Control Then Bt_CdPostal_Click(sender, e)
     End Sub
     Private Sub Tb_CdPostal_Validating(sender As Object, e As CancelEventArgs) Handles Tb_CdPostal.Validating
-        If Not bValidar Then Exit Sub
-        If Trim(Tb_CdPostal.Text) = "" Then
-            Tb_CdPostal.Text = "" : Desc_CPostal.Text = ""
-            bValidar = False
-            Exit Sub
-        End If
-        Dim S As List(Of String)
-        Dim V As New Cl_Validacoes
-        S = V.CPostal(Tb_CdPostal.Text)
-        If S.Item(0) = "0" Then
-            e.Cancel = True
-            MsgBox("O Código Postal indicado não existe!", MsgBoxStyle.Critical, "Controlo de Obras")
-            Desc_CPostal.Text = ""
-        Else
-            Desc_CPostal.Text = S(1)
-            e.Cancel = False
-        End If
-        bValidar = False
+        ValidaCodigo(Tb_CdPostal, Desc_CPostal, AddressOf New Cl_Validacoes().CPostal, "O Código Postal indicado não existe!", e)
     End Sub
     Private Sub Bt_Resp_Click(sender As System.Object, e As System.EventArgs) Handles Bt_Resp.Click
-        Dim oLista As New cl_Listas
-        Dim SwR As String
-
-        SwR = oLista.Func()
-        If SwR > "" Then
-            Tb_Resp.Text = SwR.ToString
-            Tb_Resp.Select()
-            bValidar = True
-            SendKeys.Send("{TAB}")
-        Else
-            Tb_Resp.Select()
-        End If
-        oLista = Nothing
+        EscolheDaLista(Tb_Resp, New cl_Listas().Func())
     End Sub
     Private Sub Tb_Resp_KeyUp(sender As Object, e As KeyEventArgs) Handles Tb_Resp.KeyUp
-        ' Ctrl+L opens the list.
         If e.KeyCode = Keys.L AndAlso e.Control Then Bt_Resp_Click(sender, e)
     End Sub
     Private Sub Tb_Resp_Validating(sender As Object, e As CancelEventArgs) Handles Tb_Resp.Validating
-        If Not bValidar Then Exit Sub
-        If Trim(Tb_Resp.Text) = "" Then
-            Tb_Resp.Text = "" : Desc_Resp.Text = ""
-            bValidar = False
-            Exit Sub
-        End If
-        Dim S As List(Of String)
-        Dim V As New Cl_Validacoes
-        S = V.Func(Tb_Resp.Text)
-        If S.Item(0) = "0" Then
-            e.Cancel = True
-            MsgBox("O Responsável indicado não existe!", MsgBoxStyle.Critical, "Controlo de Obras")
-            Desc_Resp.Text = ""
-        Else
-            Desc_Resp.Text = S(1)
-            e.Cancel = False
-        End If
-        bValidar = False
+        ValidaCodigo(Tb_Resp, Desc_Resp, AddressOf New Cl_Validacoes().Func, "O Responsável indicado não existe!", e)
     End Sub
     Private Sub Bt_Cli_Click(sender As System.Object, e As System.EventArgs) Handles Bt_Cli.Click
-        Dim oLista As New cl_Listas
-        Dim SwR As String
-
-        SwR = oLista.ListaClientes()
-        If SwR > "" Then
-            Tb_Cli.Text = SwR.ToString
-            Tb_Cli.Select()
-            bValidar = True
-            SendKeys.Send("{TAB}")
-        Else
-            Tb_Cli.Select()
-        End If
-        oLista = Nothing
+        EscolheDaLista(Tb_Cli, New cl_Listas().ListaClientes())
     End Sub
     Private Sub Tb_Cli_KeyUp(sender As Object, e As KeyEventArgs) Handles Tb_Cli.KeyUp
-        ' Ctrl+L opens the list.
         If e.KeyCode = Keys.L AndAlso e.Control Then Bt_Cli_Click(sender, e)
     End Sub
     Private Sub Tb_Cli_Validating(sender As Object, e As CancelEventArgs) Handles Tb_Cli.Validating
-        If Not bValidar Then Exit Sub
-        If Trim(Tb_Cli.Text) = "" Then
-            Tb_Cli.Text = "" : Tb_NomeCli.Text = ""
-            bValidar = False
-            Exit Sub
-        End If
-        Dim S As List(Of String)
         Dim V As New Cl_Validacoes
-        S = V.Cliente(Tb_Cli.Text)
-        If S.Item(0) = "0" Then
-            e.Cancel = True
-            MsgBox("O Cliente indicado não existe!", MsgBoxStyle.Critical, "Controlo de Obras")
-            Tb_NomeCli.Text = ""
-        Else
-            Tb_NomeCli.Text = S(1)
-            ' The client brings its mail, contact, phone and seller.
-            Tb_Mail.Text = S(2) : Tb_ContCli.Text = S(3) : Tb_Vend.Text = S(4) : Tb_Tel.Text = S(5)
-            S = V.Vendedor(Tb_Vend.Text)
-            If S.Item(0) = "1" Then Desc_Vend.Text = S(1) Else Desc_Vend.Text = ""
-            e.Cancel = False
-        End If
-        bValidar = False
+        Dim S As List(Of String) = ValidaCodigo(Tb_Cli, Tb_NomeCli, AddressOf V.Cliente, "O Cliente indicado não existe!", e)
+        If S Is Nothing Then Exit Sub
+        ' The client brings its mail, contact, phone and seller.
+        Tb_Mail.Text = S(2) : Tb_ContCli.Text = S(3) : Tb_Vend.Text = S(4) : Tb_Tel.Text = S(5)
+        S = V.Vendedor(Tb_Vend.Text)
+        If S.Item(0) = "1" Then Desc_Vend.Text = S(1) Else Desc_Vend.Text = ""
     End Sub
     Private Sub Bt_Vend_Click(sender As System.Object, e As System.EventArgs) Handles Bt_Vend.Click
-        Dim oLista As New cl_Listas
-        Dim SwR As String
-
-        SwR = oLista.ListaVendedores()
-        If SwR > "" Then
-            Tb_Vend.Text = SwR.ToString
-            Tb_Vend.Select()
-            bValidar = True
-            SendKeys.Send("{TAB}")
-        Else
-            Tb_Vend.Select()
-        End If
-        oLista = Nothing
+        EscolheDaLista(Tb_Vend, New cl_Listas().ListaVendedores())
     End Sub
     Private Sub Tb_Vend_KeyUp(sender As Object, e As KeyEventArgs) Handles Tb_Vend.KeyUp
-        ' Ctrl+L opens the list.
         If e.KeyCode = Keys.L AndAlso e.Control Then Bt_Vend_Click(sender, e)
     End Sub
     Private Sub Tb_Vend_Validating(sender As Object, e As CancelEventArgs) Handles Tb_Vend.Validating
-        If Not bValidar Then Exit Sub
-        If Trim(Tb_Vend.Text) = "" Then
-            Tb_Vend.Text = "" : Desc_Vend.Text = ""
-            bValidar = False
-            Exit Sub
-        End If
-        Dim S As List(Of String)
-        Dim V As New Cl_Validacoes
-        S = V.Vendedor(Tb_Vend.Text)
-        If S.Item(0) = "0" Then
-            e.Cancel = True
-            MsgBox("O Vendedor indicado não existe!", MsgBoxStyle.Critical, "Controlo de Obras")
-            Desc_Vend.Text = ""
-        Else
-            Desc_Vend.Text = S(1)
-            e.Cancel = False
-        End If
-        bValidar = False
+        ValidaCodigo(Tb_Vend, Desc_Vend, AddressOf New Cl_Validacoes().Vendedor, "O Vendedor indicado não existe!", e)
     End Sub
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         Dim [oF] As New FrmTrabalhosAMais

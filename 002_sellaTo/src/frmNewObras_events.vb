@@ -29,19 +29,7 @@ Partial Public Class FrmNewObras
         bValidar = False
     End Sub
     Private Sub Bt_ObraRel_Click(sender As System.Object, e As System.EventArgs) Handles Bt_ObraRel.Click
-        Dim oLista As New cl_Listas
-        Dim SwR As String
-
-        SwR = oLista.ListaObras()
-        If SwR > "" Then
-            Tb_ObraRel.Text = SwR.ToString
-            Tb_ObraRel.Select()
-            bValidar = True
-            SendKeys.Send("{TAB}")
-        Else
-            Tb_ObraRel.Select()
-        End If
-        oLista = Nothing
+        EscolheDaLista(Tb_ObraRel, New cl_Listas().ListaObras())
     End Sub
     Private Sub Tb_ObraRel_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Tb_ObraRel.KeyUp
         ' Ctrl+L opens the list.
