@@ -42,99 +42,69 @@ Public Class FrmMain
         End If
     End Sub
 
-    Private Sub Mnu_Propostas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Propostas.Click
-        Dim [oF] As New FrmIntroduzirOrcamento
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_Orcamentos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Orcamentos.Click
-        Dim [oF] As New FrmOrcamento
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_ConsultaObra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ConsultaObra.Click
-        Dim [oF] As New FrmConsultaObra
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_AnaliseObras_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_AnaliseObras.Click
-        Dim [oF] As New FrmAnaliseObras
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_TotaisObras_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TotaisObras.Click
-        Dim [oF] As New FrmTotaisObras
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_DefinirOpcoes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_DefinirOpcoes.Click
-        Dim [oF] As New FrmDefinirOpcoes
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_CustosIndiretos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_CustosIndiretos.Click
-        Dim [oF] As New FrmImputarCustosIndiretos
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_TemposObra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposObra.Click
-        Dim [oF] As New FrmImputarTemposExcel
-        [oF].inOp = 0
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_TemposData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposData.Click
-        Dim [oF] As New FrmImputarTemposExcel
-        [oF].inOp = 1
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_ImportarEquipamentos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ImportarEquipamentos.Click
-        Dim [oF] As New FrmImputarTemposExcel
-        [oF].inOp = 2
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_ImportarDespesas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ImportarDespesas.Click
-        Dim [oF] As New FrmImputarTemposExcel
-        [oF].inOp = 3
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_TemposTotais_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposTotais.Click
-        Dim [oF] As New FrmImputarTemposExcel
-        [oF].inOp = 4
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_Parametros_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Parametros.Click
-        Dim [oF] As New FrmParametros
-        [oF].ShowDialog()
-        [oF] = Nothing
-    End Sub
-
-    Private Sub Mnu_Utilizadores_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Utilizadores.Click
-        Dim [oF] As New FrmUtilizadores
-        [oF].ShowDialog()
-        [oF] = Nothing
+    ''' <summary>Each menu item opens its form modally, as the forms expect (Sair closes it).</summary>
+    Private Sub Abre(ByVal frm As Form)
+        frm.ShowDialog()
     End Sub
 
     Private Sub Mnu_FichaObras_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_FichaObras.Click
-        Dim [oF] As New FrmNewObras
-        [oF].ShowDialog()
-        [oF] = Nothing
+        Abre(New FrmNewObras)
+    End Sub
+
+    Private Sub Mnu_Propostas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Propostas.Click
+        Abre(New FrmIntroduzirOrcamento)
+    End Sub
+
+    Private Sub Mnu_Orcamentos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Orcamentos.Click
+        Abre(New FrmOrcamento)
+    End Sub
+
+    Private Sub Mnu_ConsultaObra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ConsultaObra.Click
+        Abre(New FrmConsultaObra)
+    End Sub
+
+    Private Sub Mnu_AnaliseObras_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_AnaliseObras.Click
+        Abre(New FrmAnaliseObras)
+    End Sub
+
+    Private Sub Mnu_TotaisObras_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TotaisObras.Click
+        Abre(New FrmTotaisObras)
+    End Sub
+
+    Private Sub Mnu_CustosIndiretos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_CustosIndiretos.Click
+        Abre(New FrmImputarCustosIndiretos)
+    End Sub
+
+    Private Sub Mnu_TemposObra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposObra.Click
+        Abre(New FrmImputarTemposExcel With {.inOp = 0})
+    End Sub
+
+    Private Sub Mnu_TemposData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposData.Click
+        Abre(New FrmImputarTemposExcel With {.inOp = 1})
+    End Sub
+
+    Private Sub Mnu_ImportarEquipamentos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ImportarEquipamentos.Click
+        Abre(New FrmImputarTemposExcel With {.inOp = 2})
+    End Sub
+
+    Private Sub Mnu_ImportarDespesas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_ImportarDespesas.Click
+        Abre(New FrmImputarTemposExcel With {.inOp = 3})
+    End Sub
+
+    Private Sub Mnu_TemposTotais_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_TemposTotais.Click
+        Abre(New FrmImputarTemposExcel With {.inOp = 4})
+    End Sub
+
+    Private Sub Mnu_Parametros_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Parametros.Click
+        Abre(New FrmParametros)
+    End Sub
+
+    Private Sub Mnu_Utilizadores_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Utilizadores.Click
+        Abre(New FrmUtilizadores)
+    End Sub
+
+    Private Sub Mnu_DefinirOpcoes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_DefinirOpcoes.Click
+        Abre(New FrmDefinirOpcoes)
     End Sub
 
     Private Sub Mnu_Sair_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_Sair.Click
