@@ -3,6 +3,7 @@
 # (<repo>/.mariadb), creates the program's database `sellato` and the login sellato/sellato when
 # missing, and loads the stand-in schema and seed of the ERP's and kernel's tables (erp_standin.sql).
 # A server already answering on the port is reused, so running this twice leaves one server.
+# Divisions add no decimals (div-precision-increment 0): money / money keeps money's 4, as on SQL Server.
 set -euo pipefail
 REPO="$(cd "$(dirname "$0")/.." && pwd)"
 D="$REPO/.mariadb"
@@ -22,7 +23,7 @@ if ! ping_tcp && ! "${CLI[@]}" -e 'select 1' >/dev/null 2>&1; then
   setsid mariadbd "${OPTS[@]}" --user="$ME" --datadir="$D/data" --socket="$SOCK" \
     --pid-file="$D/mariadbd.pid" --log-error="$D/error.log" --port=3306 --bind-address=127.0.0.1 \
     --sql-mode='MSSQL,NO_BACKSLASH_ESCAPES' --character-set-server=utf8mb4 \
-    --collation-server=utf8mb4_uca1400_as_ci --skip-name-resolve </dev/null >/dev/null 2>&1 &
+    --collation-server=utf8mb4_uca1400_as_ci --div-precision-increment=0 --skip-name-resolve </dev/null >/dev/null 2>&1 &
   for _ in $(seq 1 60); do "${CLI[@]}" -e 'select 1' >/dev/null 2>&1 && break; sleep 0.5; done
 fi
 

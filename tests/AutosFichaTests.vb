@@ -19,8 +19,9 @@ Public Class AutosFichaTests
         IO.File.Delete(ini)
     End Sub
 
-    ''' <summary>Runs accao; fills the FrmAutos it opens with quantities (line, text) and confirms, or deletes it.</summary>
-    Private Shared Sub NoAuto(accao As Action, quantidades As String(), Optional bAnula As Boolean = False)
+    ''' <summary>Runs accao; fills the FrmAutos it opens with quantities (line, text) and confirms, or deletes it.
+    ''' With adiantamentos, its Adiantamentos are looked at before confirming: each advance's Descr|ValorReg.</summary>
+    Private Shared Sub NoAuto(accao As Action, quantidades As String(), Optional bAnula As Boolean = False, Optional adiantamentos As List(Of String) = Nothing)
         Durante(accao, Sub(j)
                            Dim a = TryCast(j, FrmAutos)
                            If a Is Nothing Then Return
@@ -35,6 +36,15 @@ Public Class AutosFichaTests
                                g.EditingControl.Text = quantidades(i)
                                g.CurrentCell = g.Rows(i).Cells("Descr")
                            Next
+                           If adiantamentos IsNot Nothing Then
+                               Durante(Sub() a.Bt_Adiantamentos.PerformClick(),
+                                       Sub(j2)
+                                           Dim ad = TryCast(j2, FrmAdiantamentos)
+                                           If ad Is Nothing Then Return
+                                           For Each r In ad.Grid_Ad.Table.Records : adiantamentos.Add(r.GetValue("Descr") & "|" & r.GetValue("ValorReg").ToString().Replace(",", ".")) : Next
+                                           ad.Bt_sair.PerformClick()
+                                       End Sub)
+                           End If
                            a.Bt_Conf.PerformClick()
                        End Sub)
     End Sub
@@ -51,6 +61,15 @@ Public Class AutosFichaTests
         Return grid.Table.Records.Select(Function(r) r.GetValue("NoAuto").ToString() & "|" & r.GetValue("Tipo").ToString() & "|" & If(IsDBNull(r.GetValue("ValorAuto")), "", CDec(r.GetValue("ValorAuto")).ToString("0.00", Globalization.CultureInfo.InvariantCulture))).ToArray()
     End Function
 
+    ''' <summary>Loads the work by its code: typed, then Enter.</summary>
+    Private Shared Sub Carrega(f As FrmNewObras, sObra As String)
+        f.tb_codigo.Text = sObra
+        Dim args As Object() = {Message.Create(f.tb_codigo.Handle, &H100, New IntPtr(CInt(Keys.Enter)), IntPtr.Zero)}
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.tb_codigo, args)
+        f.Tb_Desc.Focus()
+        Application.DoEvents()
+    End Sub
+
     <Fact>
     Public Sub AutosDaObraEDoTrabalhoAMaisPelaFicha()
         BaseDadosTeste.Executa(fx.Nome,
@@ -60,11 +79,7 @@ Public Class AutosFichaTests
             "INSERT INTO isi_OBR_TrabAMais (CodObra, IdTrab, DataTrab, Descr, Valor, CustoPrevisto, ValorFat) VALUES ('AF1', 1, '2025-02-01', 'Muro', 100, 80, 0)")
         PeloMenu(Of FrmNewObras)("1.1",
             Sub(f)
-                f.tb_codigo.Text = "AF1"
-                Dim args As Object() = {Message.Create(f.tb_codigo.Handle, &H100, New IntPtr(CInt(Keys.Enter)), IntPtr.Zero)}
-                GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.tb_codigo, args)
-                f.Tb_Desc.Focus()
-                Application.DoEvents()
+                Carrega(f, "AF1")
                 ' Auto: a new auto of the work, in the autos statement.
                 NoAuto(Sub() f.Bt_NovoAuto.PerformClick(), {"3", "1"})
                 f.Painel.SelectedIndex = 4
@@ -86,5 +101,26 @@ Public Class AutosFichaTests
                 NoAuto(Sub() DuploClique(f.Grid_AutosObra, "NoAuto", "1"), {}, True)
                 Assert.Equal({"|Orc|"}, Valores(f.Grid_AutosObra))
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutoTMRecuperaOsAdiantamentosPeloOrcamentoDaObra()
+        BaseDadosTeste.Executa(fx.Nome,
+            "INSERT INTO isi_OBR_Obras (CodObra, DescrObra, ValorOrc, ValorFat, DataCriacao) VALUES ('AF2', 'Moradia', 1000, 0, '2025-01-10');" & vbLf &
+            "INSERT INTO isi_OBR_Orcamentos (CodObra, NumLinha, ArtOrc, Descr, Un, QuantOrc, PUnitOrc, TotalOrc, QuantFat, TotalFat, Tipo) VALUES " &
+            "('AF2', 1, 'PAREDE', 'Parede', 'M2', 20, 50, 1000, 0, 0, 0), ('AF2', 1, 'MURO', 'Muro', 'M', 5, 20, 100, 0, 0, 1);" & vbLf &
+            "INSERT INTO isi_OBR_TrabAMais (CodObra, IdTrab, DataTrab, Descr, Valor, CustoPrevisto, ValorFat) VALUES ('AF2', 1, '2025-02-01', 'Muro', 100, 80, 0);" & vbLf &
+            "INSERT INTO isi_OBR_Adiantamentos (CodObra, Data, Descr, ValorAd, ValorReg, Inc_Autos) VALUES ('AF2', '2025-01-15', 'Sinal', 200, 0, 1), ('AF2', '2025-01-20', 'Outro', 100, 0, 0)")
+        Dim adiantamentos As New List(Of String)
+        PeloMenu(Of FrmNewObras)("1.1",
+            Sub(f)
+                Carrega(f, "AF2")
+                f.Painel.SelectedIndex = 5
+                Application.DoEvents()
+                f.Grid_AutosTM.Table.Records(0).SetCurrent()
+                NoAuto(Sub() f.Bt_NovoAuto_TM.PerformClick(), {"2"}, adiantamentos:=adiantamentos)
+            End Sub)
+        ' The work's advances (300) at the rate of the work's budget (1000), not the extra work's (100): 0.3 of the auto's 40.
+        Assert.Equal({"Sinal|12.00", "Outro|"}, adiantamentos)
     End Sub
 End Class

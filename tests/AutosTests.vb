@@ -15,13 +15,13 @@ Public Class AutosTests
 
     Private Sub Obra(sObra As String)
         BaseDadosTeste.Executa(fx.Nome,
-            "INSERT INTO isi_OBR_Obras (CodObra, DescrObra, ValorOrc, DataCriacao) VALUES ('" & sObra & "', 'Moradia', 1000, '2025-01-10');" & vbLf &
+            "INSERT INTO isi_OBR_Obras (CodObra, DescrObra, ValorOrc, DataCriacao) VALUES (@Obra, 'Moradia', 1000, '2025-01-10');" & vbLf &
             "INSERT INTO isi_OBR_Orcamentos (CodObra, NumLinha, ArtOrc, Descr, Un, QuantOrc, PUnitOrc, TotalOrc, QuantFat, TotalFat, Tipo) VALUES " &
-            "('" & sObra & "', 1, 'PAREDE', 'Parede', 'M2', 10, 50, 500, 0, 0, 0), ('" & sObra & "', 2, 'PORTA', 'Porta', 'UN', 4, 125, 500, 0, 0, 0), " &
-            "('" & sObra & "', 1, 'MURO', 'Muro', 'M', 5, 20, 100, 0, 0, 1);" & vbLf &
-            "INSERT INTO isi_OBR_TrabAMais (CodObra, IdTrab, DataTrab, Descr, Valor, CustoPrevisto, ValorFat) VALUES ('" & sObra & "', 1, '2025-02-01', 'Muro', 100, 80, 0);" & vbLf &
+            "(@Obra, 1, 'PAREDE', 'Parede', 'M2', 10, 50, 500, 0, 0, 0), (@Obra, 2, 'PORTA', 'Porta', 'UN', 4, 125, 500, 0, 0, 0), " &
+            "(@Obra, 1, 'MURO', 'Muro', 'M', 5, 20, 100, 0, 0, 1);" & vbLf &
+            "INSERT INTO isi_OBR_TrabAMais (CodObra, IdTrab, DataTrab, Descr, Valor, CustoPrevisto, ValorFat) VALUES (@Obra, 1, '2025-02-01', 'Muro', 100, 80, 0);" & vbLf &
             "INSERT INTO isi_OBR_Adiantamentos (CodObra, Data, Descr, ValorAd, ValorReg, Inc_Autos) VALUES " &
-            "('" & sObra & "', '2025-01-15', 'Sinal', 200, 0, 1), ('" & sObra & "', '2025-01-20', 'Outro', 100, 0, 0)")
+            "(@Obra, '2025-01-15', 'Sinal', 200, 0, 1), (@Obra, '2025-01-20', 'Outro', 100, 0, 0)", New Dictionary(Of String, Object) From {{"@Obra", sObra}})
     End Sub
 
     Private Shared Function Auto(f As FrmAutos) As FrmAutos

@@ -49,12 +49,15 @@ Public Class BaseDadosTeste
         Return sBase
     End Function
 
-    ''' <summary>Runs plain MariaDB statements (separated by ";" at line ends) on a database.</summary>
-    Public Shared Sub Executa(sBase As String, sql As String)
+    ''' <summary>Runs plain MariaDB statements (separated by ";" at line ends) on a database; values as @parameters.</summary>
+    Public Shared Sub Executa(sBase As String, sql As String, Optional parametros As Dictionary(Of String, Object) = Nothing)
         Using cn As New MySqlConnection(Ligacao(sBase) & ";SslMode=None")
             cn.Open()
             For Each s In sql.Split({";" & vbLf, ";" & vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(x) x.Trim() <> "")
-                Using cmd As New MySqlCommand(s, cn) : cmd.ExecuteNonQuery() : End Using
+                Using cmd As New MySqlCommand(s, cn)
+                    For Each p In If(parametros, New Dictionary(Of String, Object)) : cmd.Parameters.AddWithValue(p.Key, p.Value) : Next
+                    cmd.ExecuteNonQuery()
+                End Using
             Next
         End Using
     End Sub

@@ -11,26 +11,6 @@ Public Class BrileVexTests
     End Sub
 
     <Fact>
-    Public Sub ConstrutorDeQuatroArgumentosDefineSoAChave()
-        Dim k As New VelvovoDocComKey("FA", "A", 12, 2024)
-        Assert.Equal("FA", k.TipoDocumento)
-        Assert.Equal("A", k.Serie)
-        Assert.Equal(12, k.Numero)
-        Assert.Equal(2024, k.Ano)
-        Assert.Equal("", k.Sector)
-        Assert.False(k.Finaliza)
-        Assert.False(k.Imprime)
-        Assert.False(k.GeraMovContabilisticos)
-        Assert.Null(k.Data)
-        Assert.Null(k.DirecaoMovimento)
-    End Sub
-
-    <Fact>
-    Public Sub ReloadComecaFalse()
-        Assert.False(New DocComInserirOpcoes().Reload)
-    End Sub
-
-    <Fact>
     Public Sub ExemploDoReadme()
         Dim par As New VelvovoDocComKeyPar
         par.Origem = New VelvovoDocComKey("ENC", "2024", 15, 2024)

@@ -241,7 +241,7 @@ Public Class ConsultaTests
             Sub(f)
                 Marco(f)
                 f.Bt_Cancelar.PerformClick()
-                Assert.Equal({"", "", "", ""}, {f.Tb_Obra.Text, f.Tb_Desc.Text, f.Tb_Vendas.Text, f.Tb_Custos.Text})
+                Assert.Equal({"", "", "", "", "", ""}, {f.Tb_Obra.Text, f.Tb_Desc.Text, f.Tb_Vendas.Text, f.Tb_Custos.Text, f.Tb_Adiant.Text, f.Tb_Reg.Text})
                 Assert.False(f.Grid_Vendas.Visible)
                 Assert.False(f.Bt_Excel.Enabled OrElse f.Bt_Imp.Enabled)
             End Sub)

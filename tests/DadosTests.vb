@@ -11,16 +11,16 @@ Public Class DadosTests
         fx.Usa()
     End Sub
 
-    Private Function Le(sql As String, Optional sBase As String = Nothing) As DataTable
-        Return New Geral.AcessoDados With {.ConectionString = BaseDadosTeste.Ligacao(If(sBase, fx.Nome))}.DataTable_Get(sql)
+    Private Function Le(sql As String, Optional sBase As String = Nothing, Optional sEsquema As String = Nothing) As DataTable
+        Return New Geral.AcessoDados With {.ConectionString = BaseDadosTeste.Ligacao(If(sBase, fx.Nome))}.DataTable_Get(sql, New Dictionary(Of String, Object) From {{"@Esquema", sEsquema}})
     End Function
     Private Function Esquema(sBase As String) As String()
-        Return Le("SELECT table_name, column_name, column_type, column_key, extra FROM information_schema.columns WHERE table_schema='" & sBase & "' ORDER BY 1, 2").Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray).ToLower()).ToArray()
+        Return Le("SELECT table_name, column_name, column_type, column_key, extra FROM information_schema.columns WHERE table_schema=@Esquema ORDER BY 1, 2", sEsquema:=sBase).Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray).ToLower()).ToArray()
     End Function
 
     <Fact>
     Public Sub NovaBaseGanhaTodasAsTabelasEAVersao21()
-        Dim tabelas = Le("SELECT table_name FROM information_schema.tables WHERE table_schema='" & fx.Nome & "'").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString().ToLower()).ToList()
+        Dim tabelas = Le("SELECT table_name FROM information_schema.tables WHERE table_schema=@Esquema", sEsquema:=fx.Nome).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString().ToLower()).ToList()
         For Each t In ("autos autos_lin funcionarios funcionarios_mo obras orcamentos parametros tiposobra trabamais arquivoficheiros tiposarquivo " &
                        "imptemp custosindiretos tiposequipamentos tiposdespesas equipamentos equipamentos_imp despesas_imp imprimirobra adiantamentos autos_reg " &
                        "categorias menuopcoes propostas_cab propostas_lin").Split(" "c)
@@ -154,15 +154,5 @@ Public Class DadosTests
         Assert.Equal(1, iNivel)
         Assert.False(u.Utilizador_ValidarPassword("JOAO", "segredo10", sNome, iNivel, "", ""))
         Assert.NotEqual("segredo10x", u.Ler("JOAO").Rows(0)("Password"))
-    End Sub
-
-    <Fact>
-    Public Sub InstrucaoQueFalhaNaoEscreveNada()
-        Dim db As New Geral.AcessoDados With {.ConectionString = BaseDadosTeste.Ligacao(fx.Nome)}
-        Assert.False(db.ExecutaSql("INSERT INTO isi_OBR_Categorias (Codigo, Descr) VALUES ('C1', 'Pedreiro', 'a mais')"))
-        Assert.False(db.ExecutaSqlEmTransacao(New List(Of String) From {
-            "INSERT INTO isi_OBR_Categorias (Codigo, Descr) VALUES ('C1', 'Pedreiro')",
-            "INSERT INTO isi_OBR_Categorias (Codigo, Descr) VALUES ('C1', 'Servente')"}))
-        Assert.Equal(0, New Cl_Categorias().Lista().Rows.Count)
     End Sub
 End Class

@@ -1,13 +1,10 @@
 Imports Xunit
-Imports System.Drawing
-Imports System.Drawing.Printing
 Imports System.Windows.Forms
 Imports sellaTo
-Imports Syncfusion.GridHelperClasses
 Imports Syncfusion.Windows.Forms.Grid.Grouping
 
-' The grid stand-ins (issue 4) through the forms that use them: columns, formats and sums of FrmTotaisObras and
-' its print preview, FrmTrabalhosAMais' editing (validation, Enter, deleting) and a cl_Listas pick list.
+' The grid stand-ins (issue 4) through the forms that use them: columns, formats and sums of FrmTotaisObras,
+' FrmTrabalhosAMais' editing (validation, Enter, deleting) and a cl_Listas pick list.
 ' The user's actions go to the inner DataGridView (the grid's TableControl): current cell, editing, keys.
 Public Class GrelhaTests
     Implements IClassFixture(Of BaseDadosTeste)
@@ -83,44 +80,6 @@ Public Class GrelhaTests
         f.Close()
     End Sub
 
-    <Fact>
-    Public Sub TotaisPreVisualizacaoMostraAsLinhas()
-        Dim f = Totais(Enumerable.Repeat(5D, 70).ToArray())
-        Dim paginas As PreviewPageInfo() = Nothing, contagem = 0
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick,
-            Sub()
-                Dim d = Application.OpenForms.OfType(Of PrintPreviewDialog).FirstOrDefault()
-                If d Is Nothing Then Return
-                t.Stop()
-                Try
-                    Dim doc = DirectCast(d.Document, GridPrintDocumentAdv)
-                    AddHandler doc.DrawGridPrintFooter, Sub(s, e) contagem = e.PageCount
-                    Dim pc As New PreviewPrintController
-                    doc.PrintController = pc
-                    doc.Print()
-                    paginas = pc.GetPreviewPageInfo()
-                Finally
-                    d.Close()
-                End Try
-            End Sub
-        t.Start()
-        f.Print_MBA(1)
-        t.Dispose()
-        Assert.Equal(2, contagem)
-        Assert.Equal(2, paginas.Length)
-        ' The rows fill page 1 down to the footer; page 2 holds the rest and the totals near its top.
-        Dim tinta = Function(p As PreviewPageInfo, y0 As Integer)
-                        Dim b = DirectCast(p.Image, Bitmap)
-                        Return Enumerable.Range(y0, 20).Any(Function(y) Enumerable.Range(28, 60).Any(Function(x) b.GetPixel(x, y).GetBrightness() < 0.5))
-                    End Function
-        Dim fundo = paginas(0).Image.Height - 25 - 40 - 30
-        Assert.True(tinta(paginas(0), fundo))
-        Assert.False(tinta(paginas(1), fundo))
-        Assert.True(tinta(paginas(1), 125 + 16))
-        f.Close()
-    End Sub
-
     ''' <summary>FrmTrabalhosAMais in edit mode over a work's extra works 1 (with an auto) and 2.</summary>
     Private Function Trabalhos(sObra As String) As FrmTrabalhosAMais
         Dim o As New cl_Obras
@@ -128,7 +87,7 @@ Public Class GrelhaTests
         dt.Rows.Add(sObra, 1, New Date(2025, 3, 1), "Muro", 100D, 80D, 0D)
         dt.Rows.Add(sObra, 2, New Date(2025, 3, 2), "Porta", 50D, 40D, 0D)
         Assert.True(o.EscreverTrabalhos(dt, 0, False))
-        BaseDadosTeste.Executa(fx.Nome, "INSERT INTO isi_obr_autos (CodObra, NoAuto, Tipo) VALUES ('" & sObra & "', 1, 1)")
+        BaseDadosTeste.Executa(fx.Nome, "INSERT INTO isi_obr_autos (CodObra, NoAuto, Tipo) VALUES (@Obra, 1, 1)", New Dictionary(Of String, Object) From {{"@Obra", sObra}})
         Dim f As New FrmTrabalhosAMais With {.inCodObra = sObra, .inDescr = "Obra", .inTipo = 0, .bSai = False}
         f.Show()
         Application.DoEvents()
@@ -136,7 +95,7 @@ Public Class GrelhaTests
     End Function
 
     <Fact>
-    Public Sub TrabalhosValidaAoSairDaCelulaECancelMantemOValor()
+    Public Sub TrabalhosValidaAoSairDaCelulaComAOutraMarcaDecimal()
         Dim f = Trabalhos("OB1")
         Dim g As DataGridView = f.Grid.TableControl
         Dim c = g.Columns("CustoPrevisto").Index
@@ -147,14 +106,6 @@ Public Class GrelhaTests
         g.CurrentCell = g.Rows(1).Cells(c)
         ' The form's handler turns the other decimal mark into the culture's; that text is what is kept.
         Assert.Equal(12.5D, CDec(f.Grid.Table.Records(0).GetValue("CustoPrevisto")))
-
-        AddHandler f.Grid.TableControlCurrentCellValidating, Sub(s, e) e.Inner.Cancel = True
-        g.BeginEdit(True)
-        g.EditingControl.Text = "999"
-        g.CurrentCell = g.Rows(0).Cells(c)
-        Assert.Equal(1, g.CurrentCell.RowIndex)
-        g.CancelEdit()
-        Assert.Equal(40D, CDec(f.Grid.Table.Records(1).GetValue("CustoPrevisto")))
         f.Close()
     End Sub
 

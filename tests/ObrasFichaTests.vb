@@ -59,15 +59,24 @@ Public Class ObrasFichaTests
     Private Sub Obra(sObra As String)
         BaseDadosTeste.Executa(fx.Nome,
             "INSERT INTO isi_OBR_Obras (CodObra, DescrObra, TipoObra, CodCliente, Vendedor, CodPostal, RespObra, ValorOrc, CustoPrevisto, ValorFat, Retencao, DataCriacao, DataInicio, DataPrevFim, DataFim, DataFecho) " &
-            "VALUES ('" & sObra & "', 'Moradia Silva', 'T1', 'C1', 'V1', '1000-001', 'F1', 1000, 800, 0, 0, '2025-01-10', '2025-02-01', '1900-01-01', '1900-01-01', '1900-01-01');" & vbLf &
-            "INSERT INTO U_ISI_OBR_OBRAS VALUES ('" & sObra & "', 'Moradia Silva');" & vbLf &
-            "INSERT INTO isi_OBR_Adiantamentos (CodObra, Data, Descr, ValorAd, ValorReg, Inc_Autos) VALUES ('" & sObra & "', '2025-01-15', 'Sinal', 200, 0, 1)")
+            "VALUES (@Obra, 'Moradia Silva', 'T1', 'C1', 'V1', '1000-001', 'F1', 1000, 800, 0, 0, '2025-01-10', '2025-02-01', '1900-01-01', '1900-01-01', '1900-01-01');" & vbLf &
+            "INSERT INTO U_ISI_OBR_OBRAS VALUES (@Obra, 'Moradia Silva');" & vbLf &
+            "INSERT INTO isi_OBR_Adiantamentos (CodObra, Data, Descr, ValorAd, ValorReg, Inc_Autos) VALUES (@Obra, '2025-01-15', 'Sinal', 200, 0, 1)",
+            New Dictionary(Of String, Object) From {{"@Obra", sObra}})
     End Sub
 
     ''' <summary>Loads the work by its code: typed, then Enter.</summary>
     Private Shared Sub Carrega(f As FrmNewObras, sObra As String)
         f.tb_codigo.Text = sObra
         Sai(f.tb_codigo, f.Tb_Desc)
+    End Sub
+
+    ''' <summary>Loads the work again by its code: its autos statement holds only the budget row, of 0 (no budget, no autos).</summary>
+    Private Shared Sub AbreSemOrcamento(f As FrmNewObras, sObra As String)
+        Carrega(f, sObra)
+        Assert.Equal(sObra, f.tb_codigo.Text)
+        Dim r = f.Grid_AutosObra.Table.Records.Single()
+        Assert.Equal({0D, 0D}, {CDec(r.GetValue("ValorOrc")), CDec(r.GetValue("Saldo"))})
     End Sub
 
     <Fact>
@@ -110,6 +119,7 @@ Public Class ObrasFichaTests
                 f.Bt_Conf.PerformClick()
                 Assert.Equal("", f.tb_codigo.Text)
                 Assert.True(f.bRefresca)
+                AbreSemOrcamento(f, "NOVA1")
             End Sub)
         Dim r = Le("SELECT * FROM isi_OBR_Obras WHERE CodObra = 'NOVA1'").Rows(0)
         Assert.Equal({"Armazém Norte", "T2", "4000-001", "F1", "C1", "V2"}, {r("DescrObra"), r("TipoObra"), r("CodPostal"), r("RespObra"), r("CodCliente"), r("Vendedor")})
@@ -162,6 +172,7 @@ Public Class ObrasFichaTests
                 Carrega(f, "CP2")
                 Assert.Equal("Moradia Silva", f.Tb_Desc.Text)
                 f.Bt_Conf.PerformClick()
+                AbreSemOrcamento(f, "CP2")
             End Sub)
         Dim r = Le("SELECT * FROM isi_OBR_Obras WHERE CodObra = 'CP2'").Rows(0)
         Assert.Equal({"Moradia Silva", "T1", "C1", "V1"}, {r("DescrObra"), r("TipoObra"), r("CodCliente"), r("Vendedor")})

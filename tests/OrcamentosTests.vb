@@ -19,8 +19,9 @@ Public Class OrcamentosTests
         BaseDadosTeste.Executa(fx.Nome, "DELETE FROM Artigos; DELETE FROM Unid; DELETE FROM isi_OBR_Parametros;" & vbLf &
             "INSERT INTO Artigos (Codigo, Nome, BlNotas, PVPSIVA, PCMPSIVA, Inactivo) VALUES ('BET', 'Betão C25/30', 'Betão em sapatas', 100, 80, 0), ('FER', 'Aço A500', NULL, 2, 1.5, 0);" & vbLf &
             "INSERT INTO Unid (Cod, Descr) VALUES ('M3', 'Metro cúbico'), ('KG', 'Quilograma');" & vbLf &
-            "INSERT INTO isi_OBR_Parametros (Numero, PastaAutos) VALUES (1, '" & pasta & "');" & vbLf &
-            "INSERT IGNORE INTO Clientes (Codigo, Nome, Morada, Local, CDPostal) VALUES ('C1', 'Construtora Lda', 'Rua Nova 1', 'Braga', '4700-001')")
+            "INSERT INTO isi_OBR_Parametros (Numero, PastaAutos) VALUES (1, @Pasta);" & vbLf &
+            "INSERT IGNORE INTO Clientes (Codigo, Nome, Morada, Local, CDPostal) VALUES ('C1', 'Construtora Lda', 'Rua Nova 1', 'Braga', '4700-001')",
+            New Dictionary(Of String, Object) From {{"@Pasta", pasta}})
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -151,14 +152,17 @@ Public Class OrcamentosTests
 
     ''' <summary>A stored proposal version: its lines are "cap|artigo|quant|venda|custo" (quant empty: a subtotal row).</summary>
     Private Sub Proposta(sProp As String, sVer As String, iIva As Integer, sObra As String, ParamArray linhas As String())
-        Dim sql = "INSERT INTO isi_OBR_Propostas_Cab (Proposta, Versao, Referencia, Data, Cliente, Projeto, Localidade, IVA, CodObra) VALUES ('" &
-            sProp & "', '" & sVer & "', 'Ref " & sProp & "', '2025-03-01', 'Construtora Lda', 'Moradia', 'Braga', " & iIva & ", '" & sObra & "')"
+        BaseDadosTeste.Executa(fx.Nome, "INSERT INTO isi_OBR_Propostas_Cab (Proposta, Versao, Referencia, Data, Cliente, Projeto, Localidade, IVA, CodObra) " &
+            "VALUES (@Prop, @Ver, CONCAT('Ref ', @Prop), '2025-03-01', 'Construtora Lda', 'Moradia', 'Braga', @Iva, @Obra)",
+            New Dictionary(Of String, Object) From {{"@Prop", sProp}, {"@Ver", sVer}, {"@Iva", iIva}, {"@Obra", sObra}})
         For Each l In linhas
             Dim p = l.Split("|"c)
-            sql &= ";" & vbLf & "INSERT INTO isi_OBR_Propostas_Lin (Proposta, Versao, Capitulo, Artigo, Trabalho, Unidade, Quant, VlrUnit, Desconto, VlrUnitCusto, Totaliza) VALUES ('" &
-                sProp & "', '" & sVer & "', '" & p(0) & "', '" & p(1) & "', 'Trabalho " & p(0) & "', 'M3', " & If(p(2) = "", "0, 0, 0, 0, -1", p(2) & ", " & p(3) & ", 0, " & p(4) & ", 0") & ")"
+            Dim bTotal = p(2) = ""
+            BaseDadosTeste.Executa(fx.Nome, "INSERT INTO isi_OBR_Propostas_Lin (Proposta, Versao, Capitulo, Artigo, Trabalho, Unidade, Quant, VlrUnit, Desconto, VlrUnitCusto, Totaliza) " &
+                "VALUES (@Prop, @Ver, @Cap, @Art, CONCAT('Trabalho ', @Cap), 'M3', @Quant, @Venda, 0, @Custo, @Totaliza)",
+                New Dictionary(Of String, Object) From {{"@Prop", sProp}, {"@Ver", sVer}, {"@Cap", p(0)}, {"@Art", p(1)},
+                    {"@Quant", If(bTotal, "0", p(2))}, {"@Venda", If(bTotal, "0", p(3))}, {"@Custo", If(bTotal, "0", p(4))}, {"@Totaliza", If(bTotal, -1, 0)}})
         Next
-        BaseDadosTeste.Executa(fx.Nome, sql)
     End Sub
 
     ''' <summary>Loads a stored version by typing its proposal and version.</summary>
@@ -436,13 +440,15 @@ Public Class OrcamentosTests
 
     ''' <summary>A work of client C1 and its budget lines of Tipo iTipo: "numlinha|artigo|quant|preço|quant faturada".</summary>
     Private Sub Obra(sObra As String, iTipo As Integer, ParamArray linhas As String())
-        Dim sql = "INSERT IGNORE INTO isi_OBR_Obras (CodObra, DescrObra, CodCliente, NoOrcamento) VALUES ('" & sObra & "', 'Armazém', 'C1', 'ORC-7')"
+        BaseDadosTeste.Executa(fx.Nome, "INSERT IGNORE INTO isi_OBR_Obras (CodObra, DescrObra, CodCliente, NoOrcamento) VALUES (@Obra, 'Armazém', 'C1', 'ORC-7')",
+            New Dictionary(Of String, Object) From {{"@Obra", sObra}})
         For Each l In linhas
             Dim p = l.Split("|"c)
-            sql &= ";" & vbLf & "INSERT INTO isi_OBR_Orcamentos (CodObra, NumLinha, ArtOrc, Descr, Un, QuantOrc, PUnitOrc, TotalOrc, QuantFat, TotalFat, Tipo) VALUES ('" &
-                sObra & "', " & p(0) & ", '" & p(1) & "', 'Linha " & p(0) & "', 'M3', " & p(2) & ", " & p(3) & ", " & p(2) & "*" & p(3) & ", " & p(4) & ", " & p(4) & "*" & p(3) & ", " & iTipo & ")"
+            BaseDadosTeste.Executa(fx.Nome, "INSERT INTO isi_OBR_Orcamentos (CodObra, NumLinha, ArtOrc, Descr, Un, QuantOrc, PUnitOrc, TotalOrc, QuantFat, TotalFat, Tipo) " &
+                "VALUES (@Obra, @Linha, @Art, CONCAT('Linha ', @Linha), 'M3', @Quant, @Preco, @Quant*@Preco, @QuantFat, @QuantFat*@Preco, @Tipo)",
+                New Dictionary(Of String, Object) From {{"@Obra", sObra}, {"@Linha", p(0)}, {"@Art", p(1)}, {"@Quant", p(2)},
+                    {"@Preco", p(3)}, {"@QuantFat", p(4)}, {"@Tipo", iTipo}})
         Next
-        BaseDadosTeste.Executa(fx.Nome, sql)
     End Sub
 
     <Fact>

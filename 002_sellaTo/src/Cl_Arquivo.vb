@@ -16,12 +16,13 @@ Public Class Cl_Arquivo
         strSql = strSql & " FROM isi_OBR_ArquivoFicheiros AS a "
         strSql = strSql & " LEFT OUTER JOIN isi_OBR_TiposArquivo AS t ON t.Codigo = a.TipoArquivo "
         strSql = strSql & " LEFT OUTER JOIN velvovo_ArquivoDigital AS d ON d.Id = a.FicheiroNumero "
-        strSql = strSql & " WHERE (a.CodEntidade = N'" & Replace(sCodEntidade, "'", "''") & "' AND a.TipoEntidade = " & iTipoEntidade & ")"
+        strSql = strSql & " WHERE (a.CodEntidade = @CodEntidade AND a.TipoEntidade = @TipoEntidade)"
         strSql = strSql & " ORDER BY a.Data, a.FicheiroNumero "
 
         Dim cDados As New Geral.AcessoDados
         cDados.ConectionString = mySession.ConnectionString.ToString
-        Dim dt As DataTable = cDados.DataTable_Get(strSql)
+        Dim dt As DataTable = cDados.DataTable_Get(strSql, New Dictionary(Of String, Object) From {
+            {"@CodEntidade", sCodEntidade}, {"@TipoEntidade", iTipoEntidade}})
         cDados = Nothing
         Return dt
 
@@ -34,19 +35,19 @@ Public Class Cl_Arquivo
 
         Dim cDados As New Geral.AcessoDados
         cDados.ConectionString = mySession.ConnectionString.ToString
-        Dim dt As DataTable = cDados.DataTable_Get(SqlArquivo(sCodEntidade, iTipoEntidade, lFicheiroNumero, sTipoArquivo))
+        Dim dt As DataTable = cDados.DataTable_Get(SqlArquivo, ParametrosArquivo(sCodEntidade, iTipoEntidade, lFicheiroNumero, sTipoArquivo))
         cDados = Nothing
         Return dt
 
     End Function
 
-    Private Function SqlArquivo(sCodEntidade As String, iTipoEntidade As Short, lFicheiroNumero As Long, sTipoArquivo As String) As String
-        Dim strSql As String = String.Empty
-        strSql = "SELECT CodEntidade, TipoEntidade, FicheiroNumero, TipoArquivo, Descricao, Data "
-        strSql = strSql & " FROM isi_OBR_ArquivoFicheiros "
-        strSql = strSql & " WHERE (CodEntidade = N'" & Replace(sCodEntidade, "'", "''") & "' AND TipoEntidade = " & iTipoEntidade
-        strSql = strSql & " AND FicheiroNumero = " & lFicheiroNumero & " AND TipoArquivo = N'" & Replace(sTipoArquivo, "'", "''") & "')"
-        Return strSql
+    Private Const SqlArquivo As String = "SELECT CodEntidade, TipoEntidade, FicheiroNumero, TipoArquivo, Descricao, Data " &
+        " FROM isi_OBR_ArquivoFicheiros " &
+        " WHERE (CodEntidade = @CodEntidade AND TipoEntidade = @TipoEntidade AND FicheiroNumero = @FicheiroNumero AND TipoArquivo = @TipoArquivo)"
+
+    Private Function ParametrosArquivo(sCodEntidade As String, iTipoEntidade As Short, lFicheiroNumero As Long, sTipoArquivo As String) As Dictionary(Of String, Object)
+        Return New Dictionary(Of String, Object) From {{"@CodEntidade", sCodEntidade}, {"@TipoEntidade", iTipoEntidade},
+            {"@FicheiroNumero", lFicheiroNumero}, {"@TipoArquivo", sTipoArquivo}}
     End Function
 
     ''' <summary>
@@ -59,7 +60,7 @@ Public Class Cl_Arquivo
 
         Dim cDados As New Geral.AcessoDados
         cDados.ConectionString = mySession.ConnectionString.ToString
-        lsucesso = cDados.DataTable_Set(dtIn, SqlArquivo(rw("CodEntidade"), rw("TipoEntidade"), rw("FicheiroNumero"), rw("TipoArquivo")))
+        lsucesso = cDados.DataTable_Set(dtIn, SqlArquivo, ParametrosArquivo(rw("CodEntidade"), rw("TipoEntidade"), rw("FicheiroNumero"), rw("TipoArquivo")))
         cDados = Nothing
         Return lsucesso
 
@@ -73,12 +74,12 @@ Public Class Cl_Arquivo
         Dim sqls As New List(Of String)
         Dim lSucesso As Boolean = False
 
-        sqls.Add("DELETE FROM isi_OBR_ArquivoFicheiros WHERE (FicheiroNumero = " & lFicheiroNumero & ")")
-        sqls.Add("DELETE FROM velvovo_ArquivoDigital WHERE (Id = " & lFicheiroNumero & ")")
+        sqls.Add("DELETE FROM isi_OBR_ArquivoFicheiros WHERE (FicheiroNumero = @FicheiroNumero)")
+        sqls.Add("DELETE FROM velvovo_ArquivoDigital WHERE (Id = @FicheiroNumero)")
 
         Dim cDados As New Geral.AcessoDados
         cDados.ConectionString = mySession.ConnectionString.ToString
-        lSucesso = cDados.ExecutaSqlEmTransacao(sqls)
+        lSucesso = cDados.ExecutaSqlEmTransacao(sqls, New Dictionary(Of String, Object) From {{"@FicheiroNumero", lFicheiroNumero}})
         cDados = Nothing
         Return lSucesso
 

@@ -9,11 +9,11 @@ Public Class Cl_Artigos
         ' Cl_Validacoes.Artigos takes these as text: an article without notes or prices gives "" and 0.
         strSql = "SELECT Codigo, COALESCE(Nome, '') AS Nome, COALESCE(BlNotas, '') AS BlNotas, "
         strSql = strSql & " COALESCE(PVPSIVA, 0) AS PVPSIVA, COALESCE(PCMPSIVA, 0) AS PCMPSIVA FROM Artigos "
-        strSql = strSql & " WHERE (Codigo = N'" & Replace(sCodigo, "'", "''") & "')"
+        strSql = strSql & " WHERE (Codigo = @Codigo)"
 
         Dim cDados As New Geral.AcessoDados
         cDados.ConectionString = mySession.ConnectionString.ToString
-        Dim dt As DataTable = cDados.DataTable_Get(strSql)
+        Dim dt As DataTable = cDados.DataTable_Get(strSql, New Dictionary(Of String, Object) From {{"@Codigo", sCodigo}})
         cDados = Nothing
         Return dt
 

@@ -21,6 +21,7 @@ Public Class FrmAutos
     Dim lNoAuto As Long
     Dim bExiste As Boolean
     Dim dValorOrc As Decimal
+    Dim dValorOrcObra As Decimal
     Dim dTotalAuto As Decimal
     Private WithEvents dtLinhas As DataTable
 
@@ -35,6 +36,7 @@ Public Class FrmAutos
         Dim dt As DataTable = oObra.Ler(inCodObra)
         Lb_Obra.Text = "Obra - " & inCodObra
         If dt.Rows.Count > 0 Then Lb_Obra.Text = Lb_Obra.Text & "  Descrição - " & dt.Rows(0)("DescrObra").ToString
+        If dt.Rows.Count > 0 Then dValorOrcObra = Valor(dt.Rows(0)("ValorOrc"))
         If IdSel > 0 Then
             dt = oObra.LerTrab(inCodObra, IdSel)
             If dt.Rows.Count > 0 Then Lb_Obra.Text = Lb_Obra.Text & "  Trabalho a Mais - " & dt.Rows(0)("Descr").ToString
@@ -205,17 +207,18 @@ Public Class FrmAutos
     End Sub
 
     ''' <summary>
-    ''' The advances this auto recovers: their share of the auto's total, at the rate advances/budget.
+    ''' The advances this auto recovers: their share of the auto's total, at the rate advances/budget. The
+    ''' advances and the budget are the work's (ValorOrc), whatever the auto's Tipo.
     ''' </summary>
     Private Sub Bt_Adiantamentos_Click(sender As Object, e As EventArgs) Handles Bt_Adiantamentos.Click
-        If dValorOrc = 0 Then
+        If dValorOrcObra = 0 Then
             MsgBox("Sem orçamento não há recuperação de adiantamentos!", MsgBoxStyle.Exclamation, "Controlo de Obras")
             Exit Sub
         End If
         Dim objForm As New FrmAdiantamentos
         objForm.inObra = inCodObra
         objForm.inAuto = lNoAuto
-        objForm.inValorOrc = dValorOrc
+        objForm.inValorOrc = dValorOrcObra
         objForm.inValorAuto = dTotalAuto
         objForm.inEstado = Cb_Estado.SelectedIndex
         objForm.ShowDialog()

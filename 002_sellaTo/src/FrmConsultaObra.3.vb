@@ -100,6 +100,8 @@ Partial Public Class FrmConsultaObra
         Tb_DespDiv.Text = ""
         Tb_SubContratos.Text = ""
         Tb_Consumos.Text = ""
+        Tb_Adiant.Text = ""
+        Tb_Reg.Text = ""
 
         '-> Na limpeza do Form limpam-se os FILTROS defenidos
         bLimpaFiltros_Vendas = True

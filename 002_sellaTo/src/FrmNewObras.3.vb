@@ -151,8 +151,8 @@ Partial Public Class FrmNewObras
     ''' Saves the work: the header from the controls (cl_Obras.Escrever), its row in the ERP-side table
     ''' and the advances grid. A new work or a copy (RsMode NewRecord) is added under the code typed; an
     ''' existing one is updated. The budget fields (ValorOrc, Proposta, Versao) and ValorFat belong to
-    ''' FrmOrcamento and the autos and are left as stored. A copy does not take the advances on screen,
-    ''' which stay with the work they belong to.
+    ''' FrmOrcamento and the autos and are left as stored (a new work or copy starts them at 0). A copy
+    ''' does not take the advances on screen, which stay with the work they belong to.
     ''' </summary>
     Private Sub Bt_Conf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bt_Conf.Click
         Dim dt As DataTable
@@ -165,6 +165,7 @@ Partial Public Class FrmNewObras
             row("CodObra") = sCod
             row("DataCriacao") = dtp_DtCria.Value
             row("OperaNovo") = mySession.User_Id : row("OperaDataNovo") = Now
+            row("ValorOrc") = 0 : row("ValorFat") = 0
             dt.Rows.Add(row)
         Else
             row = dt.Rows(0)

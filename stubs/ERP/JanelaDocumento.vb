@@ -18,8 +18,8 @@ Namespace ERP
         ''' <summary>Shows the document TpDoc/Ano/Serie/Numero of the database sLigacao until the user closes it.</summary>
         Public Shared Sub Mostrar(sLigacao As String, sTpDoc As String, sSerie As String, lNumero As Integer, iAno As Integer)
             Dim oDados As New Geral.AcessoDados With {.ConectionString = sLigacao}
-            Dim sChave = "'" & sTpDoc.Replace("'", "''") & "' AND Ano=" & iAno & " AND Serie='" & sSerie.Replace("'", "''") & "' AND NNumdoc=" & lNumero
-            Dim dtCab = oDados.DataTable_Get("SELECT Data, Terceiro, Processo, TotDoc FROM DocGcCab WHERE TpDoc=" & sChave)
+            Dim chave As New Dictionary(Of String, Object) From {{"@TpDoc", sTpDoc}, {"@Ano", iAno}, {"@Serie", sSerie}, {"@Numero", lNumero}}
+            Dim dtCab = oDados.DataTable_Get("SELECT Data, Terceiro, Processo, TotDoc FROM DocGcCab WHERE TpDoc=@TpDoc AND Ano=@Ano AND Serie=@Serie AND NNumdoc=@Numero", chave)
             Using f As New JanelaDocumento
                 f.Text = "Documento " & sTpDoc & " " & iAno & "/" & sSerie & "/" & lNumero
                 f.Size = New Size(800, 400)
@@ -30,7 +30,7 @@ Namespace ERP
                     f.Cabecalho.Text = "Data: " & Format(c("Data"), "dd-MM-yyyy") & "    Terceiro: " & c("Terceiro").ToString &
                         vbCrLf & "Processo: " & c("Processo").ToString & "    Total: " & Format(c("TotDoc"), "#,##0.00")
                 End If
-                f.Linhas.DataSource = oDados.DataTable_Get("SELECT NumLinha, Artigo, Descr, Quant, Valor FROM DocGcLin WHERE TpDocum=" & sChave & " ORDER BY NumLinha")
+                f.Linhas.DataSource = oDados.DataTable_Get("SELECT NumLinha, Artigo, Descr, Quant, Valor FROM DocGcLin WHERE TpDocum=@TpDoc AND Ano=@Ano AND Serie=@Serie AND NNumdoc=@Numero ORDER BY NumLinha", chave)
                 f.Controls.Add(f.Linhas)
                 f.Controls.Add(f.Cabecalho)
                 f.ShowDialog()

@@ -1,7 +1,8 @@
 ' Stand-in for the maker's Geral.AcessoDados (data access over the ERP's SQL Server), which can't be
 ' had here. MariaDB stands in for SQL Server: the program's T-SQL goes through TSql.Reescreve and is
 ' handed to MySqlConnector. The connection string is the program's own (Data Source, Initial Catalog,
-' User ID, Password); the options MySqlConnector needs are added to it.
+' User ID, Password); the options MySqlConnector needs are added to it. Values go in as named parameters
+' (@Nome in the text, "@Nome" → value in parametros), handed to MySqlConnector after the rewrite.
 Imports MySqlConnector
 
 Namespace Geral
@@ -16,10 +17,18 @@ Namespace Geral
             Return cn
         End Function
 
+        Private Shared Function Comando(sql As String, cn As MySqlConnection, parametros As Dictionary(Of String, Object), Optional tr As MySqlTransaction = Nothing) As MySqlCommand
+            Dim cmd As New MySqlCommand(TSql.Reescreve(sql), cn, tr)
+            If parametros IsNot Nothing Then
+                For Each p In parametros : cmd.Parameters.AddWithValue(p.Key, p.Value) : Next
+            End If
+            Return cmd
+        End Function
+
         ''' <summary>Rows of a query. Integer results that MariaDB gives as BIGINT (COUNT, MAX()+1) come back as Int32, as from SQL Server.</summary>
-        Public Function DataTable_Get(sql As String) As DataTable
+        Public Function DataTable_Get(sql As String, Optional parametros As Dictionary(Of String, Object) = Nothing) As DataTable
             Dim dt As New DataTable
-            Using cn = Abre(), da As New MySqlDataAdapter(TSql.Reescreve(sql), cn)
+            Using cn = Abre(), da As New MySqlDataAdapter(Comando(sql, cn, parametros))
                 da.Fill(dt)
             End Using
             If Not dt.Columns.Cast(Of DataColumn).Any(Function(c) c.DataType Is GetType(Long)) Then Return dt
@@ -40,11 +49,11 @@ Namespace Geral
         End Function
 
         ''' <summary>Runs the statements in one transaction: all or nothing.</summary>
-        Public Function ExecutaSqlEmTransacao(sqls As List(Of String)) As Boolean
+        Public Function ExecutaSqlEmTransacao(sqls As List(Of String), Optional parametros As Dictionary(Of String, Object) = Nothing) As Boolean
             Using cn = Abre(), tr = cn.BeginTransaction()
                 Try
                     For Each s In sqls
-                        Using cmd As New MySqlCommand(TSql.Reescreve(s), cn, tr)
+                        Using cmd = Comando(s, cn, parametros, tr)
                             cmd.ExecuteNonQuery()
                         End Using
                     Next
@@ -59,9 +68,9 @@ Namespace Geral
         End Function
 
         ''' <summary>Writes the added, changed and deleted rows of dt to the table of the select (by its key).</summary>
-        Public Function DataTable_Set(dt As DataTable, sql As String) As Boolean
+        Public Function DataTable_Set(dt As DataTable, sql As String, Optional parametros As Dictionary(Of String, Object) = Nothing) As Boolean
             Try
-                Using cn = Abre(), da As New MySqlDataAdapter(TSql.Reescreve(sql), cn), cb As New MySqlCommandBuilder(da)
+                Using cn = Abre(), da As New MySqlDataAdapter(Comando(sql, cn, parametros)), cb As New MySqlCommandBuilder(da)
                     cb.ConflictOption = ConflictOption.OverwriteChanges
                     da.Update(dt)
                 End Using
