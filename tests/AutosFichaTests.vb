@@ -61,15 +61,6 @@ Public Class AutosFichaTests
         Return grid.Table.Records.Select(Function(r) r.GetValue("NoAuto").ToString() & "|" & r.GetValue("Tipo").ToString() & "|" & If(IsDBNull(r.GetValue("ValorAuto")), "", CDec(r.GetValue("ValorAuto")).ToString("0.00", Globalization.CultureInfo.InvariantCulture))).ToArray()
     End Function
 
-    ''' <summary>Loads the work by its code: typed, then Enter.</summary>
-    Private Shared Sub Carrega(f As FrmNewObras, sObra As String)
-        f.tb_codigo.Text = sObra
-        Dim args As Object() = {Message.Create(f.tb_codigo.Handle, &H100, New IntPtr(CInt(Keys.Enter)), IntPtr.Zero)}
-        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.tb_codigo, args)
-        f.Tb_Desc.Focus()
-        Application.DoEvents()
-    End Sub
-
     <Fact>
     Public Sub AutosDaObraEDoTrabalhoAMaisPelaFicha()
         BaseDadosTeste.Executa(fx.Nome,
@@ -79,7 +70,7 @@ Public Class AutosFichaTests
             "INSERT INTO isi_OBR_TrabAMais (CodObra, IdTrab, DataTrab, Descr, Valor, CustoPrevisto, ValorFat) VALUES ('AF1', 1, '2025-02-01', 'Muro', 100, 80, 0)")
         PeloMenu(Of FrmNewObras)("1.1",
             Sub(f)
-                Carrega(f, "AF1")
+                ObrasFichaTests.Carrega(f, "AF1")
                 ' Auto: a new auto of the work, in the autos statement.
                 NoAuto(Sub() f.Bt_NovoAuto.PerformClick(), {"3", "1"})
                 f.Painel.SelectedIndex = 4
@@ -114,7 +105,7 @@ Public Class AutosFichaTests
         Dim adiantamentos As New List(Of String)
         PeloMenu(Of FrmNewObras)("1.1",
             Sub(f)
-                Carrega(f, "AF2")
+                ObrasFichaTests.Carrega(f, "AF2")
                 f.Painel.SelectedIndex = 5
                 Application.DoEvents()
                 f.Grid_AutosTM.Table.Records(0).SetCurrent()

@@ -65,8 +65,8 @@ Public Class ObrasFichaTests
             New Dictionary(Of String, Object) From {{"@Obra", sObra}})
     End Sub
 
-    ''' <summary>Loads the work by its code: typed, then Enter.</summary>
-    Private Shared Sub Carrega(f As FrmNewObras, sObra As String)
+    ''' <summary>Loads the work by its code: typed, then Enter (also for the autos' tests).</summary>
+    Friend Shared Sub Carrega(f As FrmNewObras, sObra As String)
         f.tb_codigo.Text = sObra
         Sai(f.tb_codigo, f.Tb_Desc)
     End Sub

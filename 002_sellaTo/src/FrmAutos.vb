@@ -20,7 +20,6 @@ Public Class FrmAutos
     Dim IdSel As Short
     Dim lNoAuto As Long
     Dim bExiste As Boolean
-    Dim dValorOrc As Decimal
     Dim dValorOrcObra As Decimal
     Dim dTotalAuto As Decimal
     Private WithEvents dtLinhas As DataTable
@@ -35,8 +34,10 @@ Public Class FrmAutos
         Dim oObra As New cl_Obras
         Dim dt As DataTable = oObra.Ler(inCodObra)
         Lb_Obra.Text = "Obra - " & inCodObra
-        If dt.Rows.Count > 0 Then Lb_Obra.Text = Lb_Obra.Text & "  Descrição - " & dt.Rows(0)("DescrObra").ToString
-        If dt.Rows.Count > 0 Then dValorOrcObra = Valor(dt.Rows(0)("ValorOrc"))
+        If dt.Rows.Count > 0 Then
+            Lb_Obra.Text = Lb_Obra.Text & "  Descrição - " & dt.Rows(0)("DescrObra").ToString
+            dValorOrcObra = Valor(dt.Rows(0)("ValorOrc"))
+        End If
         If IdSel > 0 Then
             dt = oObra.LerTrab(inCodObra, IdSel)
             If dt.Rows.Count > 0 Then Lb_Obra.Text = Lb_Obra.Text & "  Trabalho a Mais - " & dt.Rows(0)("Descr").ToString
@@ -64,8 +65,7 @@ Public Class FrmAutos
         Bt_Anular.Enabled = bExiste
 
         dt = oAuto.LerTotaisOrcamento(inCodObra, IdSel)
-        dValorOrc = Valor(dt.Rows(0)("TotalOrc"))
-        Tb_TotalOrc.Text = dValorOrc.ToString("n2")
+        Tb_TotalOrc.Text = Valor(dt.Rows(0)("TotalOrc")).ToString("n2")
         Tb_TotalFat.Text = Valor(dt.Rows(0)("TotalFat")).ToString("n2")
         CarregaLinhas()
     End Sub
