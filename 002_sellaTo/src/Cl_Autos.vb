@@ -281,7 +281,7 @@ Public Class Cl_Autos
         cmdExec.ConectionString = mySession.ConnectionString.ToString
         okExec = cmdExec.ExecutaSql(sSql)
         cmdExec = Nothing
-        AnularOrc = True
+        AnularOrc = okExec
     End Function
 
     ''' <summary>
@@ -413,7 +413,7 @@ Public Class Cl_Autos
         cmdExec.ConectionString = mySession.ConnectionString.ToString
         okExec = cmdExec.ExecutaSql(sSql)
         cmdExec = Nothing
-        AnularAutoLinhas = True
+        AnularAutoLinhas = okExec
     End Function
     ''' <summary>
     ''' Apagar o cabecalho dos Autos
@@ -429,7 +429,7 @@ Public Class Cl_Autos
         cmdExec.ConectionString = mySession.ConnectionString.ToString
         okExec = cmdExec.ExecutaSql(sSql)
         cmdExec = Nothing
-        AnularAutoCab = True
+        AnularAutoCab = okExec
     End Function
     ''' <summary>
     ''' Ler os parâmetros
@@ -462,7 +462,7 @@ Public Class Cl_Autos
         cmdExec.ConectionString = mySession.ConnectionString.ToString
         okExec = cmdExec.ExecutaSql(sSql)
         cmdExec = Nothing
-        ApagarParametros = True
+        ApagarParametros = okExec
     End Function
 
     ''' <summary>
@@ -731,7 +731,7 @@ Public Class Cl_Autos
         cmdExec.ConectionString = mySession.ConnectionString.ToString
         okExec = cmdExec.ExecutaSql(sSql)
         cmdExec = Nothing
-        ApagarLinhaOrc = True
+        ApagarLinhaOrc = okExec
     End Function
     Public Function LerMaxLinhaOrc(ByVal sObra As String, ByVal idSel As Short) As DataTable
         Dim sSql As String = String.Empty
