@@ -66,7 +66,7 @@ Public Class cl_CPostais
         bRes = objDB.ExecutaSql(sSql)
         objDB = Nothing
 
-        Return True
+        Return bRes
     End Function
 
     ''' <summary>
