@@ -65,7 +65,7 @@ Public Class Cl_Categorias
         bRes = objDB.ExecutaSql(sSql)
         objDB = Nothing
 
-        Return True
+        Return bRes
 
     End Function
 
