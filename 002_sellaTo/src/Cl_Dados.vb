@@ -477,7 +477,7 @@ Public Class Cl_Dados
         cupdate = " Select  CodObra as Obra,Year(DataRegisto) as Ano,Month(DataRegisto) as Mes, "
         cupdate += " sum(QtdHoraNor * VlrHorNor)+sum(QtdHorExt1*VlrHorExt1)+sum(QtdHorExt2*VlrHorExt2)+sum(QtdHorExt3*VlrHorExt3)+sum(QtdHorExt4*VlrHorExt4)+sum(QtdHorExt5*VlrHorExt5) as Valor "
         cupdate += " From isi_OBR_Funcionarios_MO "
-        cupdate += " where Year(DataRegisto)>=" & iAno & " and month(DataRegisto)>=" & iMes & "  and CodObra='" & sObra & "' "
+        cupdate += " where (Year(DataRegisto)>" & iAno & " or (Year(DataRegisto)=" & iAno & " and month(DataRegisto)>=" & iMes & "))  and CodObra='" & sObra & "' "
         cupdate += " Group By Year(DataRegisto), Month(dataRegisto), CodObra "
         cupdate += " Order By CodObra, Year(DataRegisto), Month(dataRegisto) "
 
@@ -502,7 +502,7 @@ Public Class Cl_Dados
         Else
             cupdate += " where a.ARTOUDES=-1 "
         End If
-        cupdate += " and Year(c.Data)>=" & iAno & " and month(c.Data)>=" & iMes & " "
+        cupdate += " and (Year(c.Data)>" & iAno & " or (Year(c.Data)=" & iAno & " and month(c.Data)>=" & iMes & ")) "
         cupdate += " And (" & sWCompras & ")"
         cupdate += " And c.nvias <> -1 And l.Quant > 0 and u.Obra='" & sObra & "' "
         cupdate += " group by Year(c.Data),month(c.data),u.Obra "
@@ -530,14 +530,14 @@ Public Class Cl_Dados
         Else
             cupdate += " where a.ARTOUDES=-1 "
         End If
-        cupdate += " and Year(c.Data)>=" & iAno & " and month(c.Data)>=" & iMes & " "
+        cupdate += " and (Year(c.Data)>" & iAno & " or (Year(c.Data)=" & iAno & " and month(c.Data)>=" & iMes & ")) "
         cupdate += " And (" & sWCompras & ")"
         cupdate += " And c.nvias <> -1 And l.Quant > 0 and u.Obra='" & sObra & "' "
         cupdate += " group by Year(c.Data),month(c.data),u.Obra "
         cupdate += " Union all"
         cupdate += " Select  d.CodObra As Obra,YEAR(d.DataRegisto) As Ano, MONTH(d.DataRegisto) As Mes, sum(d.Quant*d.ValorUnit) As Valor"
         cupdate += " From isi_OBR_Despesas_Imp As d"
-        cupdate += " where year(d.DataRegisto)>=" & iAno & " and month(d.DataRegisto)>=" & iMes & " and d.CodObra='" & sObra & "' "
+        cupdate += " where (year(d.DataRegisto)>" & iAno & " or (year(d.DataRegisto)=" & iAno & " and month(d.DataRegisto)>=" & iMes & ")) and d.CodObra='" & sObra & "' "
         cupdate += " group by Year(d.DataRegisto),month(d.DataRegisto ),d.codObra  "
         cupdate += " Order by u.Obra, Year(c.Data), Month(c.Data) "
 
@@ -565,7 +565,7 @@ Public Class Cl_Dados
             cupdate += " where a.ARTOUDES=0 "
         End If
         cupdate += " And ( " & sWCompras & ")"
-        cupdate += " And c.nvias <> -1 And l.Quant > 0  and u.Obra='" & sObra & "' and year(c.Data)>=" & iAno & " and month(c.Data)>=" & iMes & " "
+        cupdate += " And c.nvias <> -1 And l.Quant > 0  and u.Obra='" & sObra & "' and (year(c.Data)>" & iAno & " or (year(c.Data)=" & iAno & " and month(c.Data)>=" & iMes & ")) "
         cupdate += " group by u.Obra, Year(c.Data), Month(c.Data) "
         cupdate += " union all "
         cupdate += " Select  u.Obra as Obra, year(c.Data) as Ano,Month(c.Data) as Mes, "
@@ -583,7 +583,7 @@ Public Class Cl_Dados
             cupdate += " where a.ARTOUDES=0 "
         End If
         cupdate += "  And ( " & sWTransp & ")"
-        cupdate += " And c.nvias <> -1 And l.Quant > 0  And u.OBRA='" & sObra & "' and year(c.Data)>=" & iAno & " and month(c.Data)>=" & iMes & " "
+        cupdate += " And c.nvias <> -1 And l.Quant > 0  And u.OBRA='" & sObra & "' and (year(c.Data)>" & iAno & " or (year(c.Data)=" & iAno & " and month(c.Data)>=" & iMes & ")) "
         cupdate += " group by u.Obra, Year(c.Data), Month(c.Data) "
         cupdate += " order by u.Obra, Year(c.Data), Month(c.Data)"
 
@@ -602,7 +602,7 @@ Public Class Cl_Dados
         cupdate = " Select  CodObra as Obra,Year(DataRegisto) as Ano,Month(DataRegisto) as Mes, "
         cupdate += " sum(Quant * ValorUnit) as Valor "
         cupdate += " From isi_OBR_Equipamentos_Imp "
-        cupdate += " where Year(DataRegisto)>=" & iAno & " and month(DataRegisto)>=" & iMes & "  and CodObra='" & sObra & "' "
+        cupdate += " where (Year(DataRegisto)>" & iAno & " or (Year(DataRegisto)=" & iAno & " and month(DataRegisto)>=" & iMes & "))  and CodObra='" & sObra & "' "
         cupdate += " Group By Year(DataRegisto), Month(dataRegisto), CodObra "
         cupdate += " Order By CodObra, Year(DataRegisto), Month(dataRegisto) "
 
@@ -620,7 +620,7 @@ Public Class Cl_Dados
         cupdate = " Select  CodObra as Obra,Year(DataRegisto) as Ano,Month(DataRegisto) as Mes, "
         cupdate += " sum(Quant * ValorUnit) as Valor "
         cupdate += " From isi_OBR_Despesas_Imp "
-        cupdate += " where Year(DataRegisto)>=" & iAno & " and month(DataRegisto)>=" & iMes & "  and CodObra='" & sObra & "' "
+        cupdate += " where (Year(DataRegisto)>" & iAno & " or (Year(DataRegisto)=" & iAno & " and month(DataRegisto)>=" & iMes & "))  and CodObra='" & sObra & "' "
         cupdate += " Group By Year(DataRegisto), Month(dataRegisto), CodObra "
         cupdate += " Order By CodObra, Year(DataRegisto), Month(dataRegisto) "
 
@@ -660,19 +660,19 @@ Public Class Cl_Dados
         }
         bResultado = objdados.ExecutaSql(cupdate)
         objdados = Nothing
-        Return True
+        Return bResultado
     End Function
     Public Function ApagaRegistosCustos(ByVal iAno As Short, iMes As Short) As Boolean
         Dim cupdate As String = String.Empty
         Dim bResultado As Boolean = False
 
-        cupdate = "DELETE FROM isi_OBR_CustosIndiretos where Ano>=" & iAno & " and Mes>=" & iMes & " "
+        cupdate = "DELETE FROM isi_OBR_CustosIndiretos where (Ano>" & iAno & " or (Ano=" & iAno & " and Mes>=" & iMes & ")) "
         Dim objdados As Geral.AcessoDados = New Geral.AcessoDados With {
             .ConectionString = mySession.ConnectionString.ToString()
         }
         bResultado = objdados.ExecutaSql(cupdate)
         objdados = Nothing
-        Return True
+        Return bResultado
     End Function
     Public Function EscreveImptemp(dtIn As DataTable) As Boolean
         Dim cupdate As String = String.Empty
@@ -802,7 +802,7 @@ Public Class Cl_Dados
         Dim cupdate As String = String.Empty
         Dim dt As DataTable
 
-        cupdate = " Select  c.Data,c.tpdoc+'/'+CAST(c.Ano AS nvarchar(4))+'/'+c.Serie+'/'+CAST(c.NNumdoc AS nvarchar(10)) as Doc, l.Descr as Descritivo,sum(c.TotDoc) as Valor "
+        cupdate = " Select  c.Data,c.tpdoc+'/'+CAST(c.Ano AS nvarchar(4))+'/'+c.Serie+'/'+CAST(c.NNumdoc AS nvarchar(10)) as Doc, l.Descr as Descritivo,max(c.TotDoc) as Valor "
         cupdate += " From DocGcCab As c "
         cupdate += " inner Join DocGcLin as l ON l.TpDocum=c.TpDoc And l.Ano=c.Ano And l.Serie=c.Serie And l.NNumdoc=c.NNumdoc "
         cupdate += " WHERE (c.Processo = N'" & sObra & "' and c.Processo <> N'" & sObr & "') "
@@ -865,7 +865,7 @@ Public Class Cl_Dados
                 cupdate += " SET DataRegisto = '" & Format(Linha("DataRegisto"), "yyyy-MM-dd") & "' ,"
                 cupdate += " CodObra = '" & Linha("CodObra") & "' ,"
                 cupdate += " CodEquip = '" & Linha("CodEquip") & "' ,"
-                cupdate += " Descr = '" & Linha("Descr") & "' ,"
+                cupdate += " Descr = '" & Replace(Linha("Descr").ToString(), "'", "''") & "' ,"
                 cupdate += " Quant = " & Replace(Linha("Quant"), ",", ".") & " ,"
                 cupdate += " ValorUnit = " & Replace(Linha("ValorUnit"), ",", ".") & ", "
                 cupdate += " OperaUp = '" & Linha("OperaUp") & "' ,"
@@ -878,7 +878,7 @@ Public Class Cl_Dados
                 cupdate += "('" & Format(Linha("DataRegisto"), "yyyy-MM-dd") & "' ,"
                 cupdate += "'" & Linha("CodObra") & "' ,"
                 cupdate += "'" & Linha("CodEquip") & "' ,"
-                cupdate += "'" & Linha("Descr") & "' ,"
+                cupdate += "'" & Replace(Linha("Descr").ToString(), "'", "''") & "' ,"
                 cupdate += "'" & Replace(Linha("Quant"), ",", ".") & "' ,"
                 cupdate += "'" & Replace(Linha("ValorUnit"), ",", ".") & "' ,"
                 cupdate += "'" & Linha("OperaNovo") & "' ,"
@@ -906,7 +906,7 @@ Public Class Cl_Dados
         }
         bResultado = objdados.ExecutaSql(cupdate)
         objdados = Nothing
-        Return True
+        Return bResultado
     End Function
     Public Function LerImputEquipamento(ByVal sEq As String) As DataTable
         Dim cupdate As String = String.Empty
@@ -968,7 +968,7 @@ Public Class Cl_Dados
                 cupdate += " SET DataRegisto = '" & Format(Linha("DataRegisto"), "yyyy-MM-dd") & "' ,"
                 cupdate += " CodObra = '" & Linha("CodObra") & "' ,"
                 cupdate += " TipoDespesa = '" & Linha("TipoDespesa") & "' ,"
-                cupdate += " Descr = '" & Linha("Descr") & "' ,"
+                cupdate += " Descr = '" & Replace(Linha("Descr").ToString(), "'", "''") & "' ,"
                 cupdate += " Quant = " & Replace(Linha("Quant"), ",", ".") & " ,"
                 cupdate += " ValorUnit = " & Replace(Linha("ValorUnit"), ",", ".") & ", "
                 cupdate += " OperaUp = '" & Linha("OperaUp") & "' ,"
@@ -981,7 +981,7 @@ Public Class Cl_Dados
                 cupdate += "('" & Format(Linha("DataRegisto"), "yyyy-MM-dd") & "' ,"
                 cupdate += "'" & Linha("CodObra") & "' ,"
                 cupdate += "'" & Linha("TipoDespesa") & "' ,"
-                cupdate += "'" & Linha("Descr") & "' ,"
+                cupdate += "'" & Replace(Linha("Descr").ToString(), "'", "''") & "' ,"
                 cupdate += "'" & Replace(Linha("Quant"), ",", ".") & "' ,"
                 cupdate += "'" & Replace(Linha("ValorUnit"), ",", ".") & "' ,"
                 cupdate += "'" & Linha("OperaNovo") & "' ,"
@@ -1009,7 +1009,7 @@ Public Class Cl_Dados
         }
         bResultado = objdados.ExecutaSql(cupdate)
         objdados = Nothing
-        Return True
+        Return bResultado
     End Function
     Public Function LerImputDesqesa(ByVal sDesp As String) As DataTable
         Dim cupdate As String = String.Empty
@@ -1140,7 +1140,7 @@ Public Class Cl_Dados
         cupdate = "Select  c.Data,c.Processo,o.CodObra,o.DescrObra,cl.Nome,c.VNumDoc "
         cupdate += " From DocGcCab As c "
         cupdate += " Left outer Join isi_OBR_Obras as o ON o.CodObra=c.Processo "
-        cupdate += " Inner Join Clientes as cl ON cl.Codigo=o.CodCliente"
+        cupdate += " Left outer Join Clientes as cl ON cl.Codigo=o.CodCliente"
         cupdate += " where c.nvias <> -1"
         cupdate += " And c.TpDoc='" & sTpDoc & "' and c.Ano=" & iAno & " and c.Serie='" & sSerie & "' and c.NNumdoc=" & lNumero & ""
         Dim objdados As Geral.AcessoDados = New Geral.AcessoDados With {
@@ -1202,7 +1202,7 @@ Public Class Cl_Dados
 
         cupdate = "SELECT * "
         cupdate += "From Artigos "
-        cupdate += " WHERE (Nome = N'" & sDescr & "')"
+        cupdate += " WHERE (Nome = N'" & Replace(sDescr, "'", "''") & "')"
         Dim objdados As Geral.AcessoDados = New Geral.AcessoDados With {
             .ConectionString = mySession.ConnectionString.ToString()
         }
@@ -1447,8 +1447,8 @@ Public Class Cl_Dados
 
         For Each Linha As DataRow In dtin.Rows()
             sSql = " Update isi_OBR_Propostas_Cab "
-            sSql = sSql & " Set  Proposta='" & Linha("Proposta") & "',Versao='" & Linha("Versao") & "',Referencia='" & Linha("Referencia") & "',"
-            sSql = sSql & " Data='" & Format(Linha("Data"), "yyyy-MM-dd") & "',Cliente='" & Linha("Cliente") & "',Projeto='" & Linha("Projeto") & "',Localidade='" & Linha("Localidade") & "', "
+            sSql = sSql & " Set  Proposta='" & Linha("Proposta") & "',Versao='" & Linha("Versao") & "',Referencia='" & Replace(Linha("Referencia").ToString(), "'", "''") & "',"
+            sSql = sSql & " Data='" & Format(Linha("Data"), "yyyy-MM-dd") & "',Cliente='" & Replace(Linha("Cliente").ToString(), "'", "''") & "',Projeto='" & Replace(Linha("Projeto").ToString(), "'", "''") & "',Localidade='" & Replace(Linha("Localidade").ToString(), "'", "''") & "', "
             sSql += " IVA ='" & Replace(Linha("IVA"), ",", ".") & "' , CodObra='" & Linha("CodObra") & "' "
             sSql = sSql & " where  Proposta='" & sProp & "' and Versao='" & sVer & "' "
             sqlLista.Add(sSql)
@@ -1463,8 +1463,8 @@ Public Class Cl_Dados
             sSql = sSql & " (Proposta,Versao,Referencia,Data,Cliente,Projeto,Localidade,IVA,CodObra)"
             sSql += " VALUES "
             sSql = sSql & " ( "
-            sSql = sSql & " '" & Linha("Proposta") & "','" & Linha("Versao") & "','" & Linha("Referencia") & "','" & Format(Linha("Data"), "yyyy-MM-dd") & "','" & Linha("Cliente") & "',"
-            sSql = sSql & " '" & Linha("Projeto") & "','" & Linha("Localidade") & "', '" & Replace(Linha("IVA"), ",", ".") & "', '" & Linha("CodObra") & "'"
+            sSql = sSql & " '" & Linha("Proposta") & "','" & Linha("Versao") & "','" & Replace(Linha("Referencia").ToString(), "'", "''") & "','" & Format(Linha("Data"), "yyyy-MM-dd") & "','" & Replace(Linha("Cliente").ToString(), "'", "''") & "',"
+            sSql = sSql & " '" & Replace(Linha("Projeto").ToString(), "'", "''") & "','" & Replace(Linha("Localidade").ToString(), "'", "''") & "', '" & Replace(Linha("IVA"), ",", ".") & "', '" & Linha("CodObra") & "'"
             sSql += ") "
             sqlLista.Add(sSql)
         Next Linha
@@ -1595,7 +1595,7 @@ Public Class Cl_Dados
         Else
             cupdate += " And a.ARTOUDES=0 "
         End If
-        cupdate += " and c.Ano>=" & iAno & " and month(c.Data)>=" & iMes & "  "
+        cupdate += " and (c.Ano>" & iAno & " or (c.Ano=" & iAno & " and month(c.Data)>=" & iMes & "))  "
         cupdate += " Group by c.Ano,month(c.Data),c.Processo"
         cupdate += " Order by c.Processo,c.Ano,month(c.Data)"
         Dim objdados As Geral.AcessoDados = New Geral.AcessoDados With {
