@@ -69,7 +69,7 @@ Public Class Cl_Equipamentos
             ret = .ExecutaSql(SQL)
         End With
         cDB = Nothing
-        Return True
+        Return ret
     End Function
     Public Function ListaNaoAbatidos() As DataTable
         Dim dt As DataTable
