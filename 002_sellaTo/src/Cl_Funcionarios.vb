@@ -101,6 +101,6 @@ Public Class Cl_Funcionarios
             ret = .ExecutaSql(SQL)
         End With
         cDB = Nothing
-        Return True
+        Return ret
     End Function
 End Class
