@@ -40,24 +40,24 @@ Public Class Cl_MaoObra
                 sSql += " SET DataRegisto = '" & Format(oRow("DataRegisto"), "yyyy-MM-dd") & "' ,"
                 sSql += " CodObra = '" & Replace(oRow("CodObra").ToString(), "'", "''") & "' ,"
                 sSql += " CodFunc = '" & Replace(oRow("CodFunc").ToString(), "'", "''") & "' ,"
-                sSql += " QtdHoraNor = " & NumeroSql(oRow("QtdHoraNor")) & " ,"
-                sSql += " QtdHorExt1 = " & NumeroSql(oRow("QtdHorExt1")) & ", "
-                sSql += " QtdHorExt2 = " & NumeroSql(oRow("QtdHorExt2")) & " ,"
-                sSql += " QtdHorExt3 = " & NumeroSql(oRow("QtdHorExt3")) & " ,"
-                sSql += " QtdHorExt4 = " & NumeroSql(oRow("QtdHorExt4")) & " ,"
-                sSql += " QtdHorExt5 = " & NumeroSql(oRow("QtdHorExt5")) & " ,"
-                sSql += " VlrHorNor = " & NumeroSql(oRow("VlrHorNor")) & " ,"
-                sSql += " VlrHorExt1 = " & NumeroSql(oRow("VlrHorExt1")) & ", "
-                sSql += " VlrHorExt2 = " & NumeroSql(oRow("VlrHorExt2")) & " ,"
-                sSql += " VlrHorExt3 = " & NumeroSql(oRow("VlrHorExt3")) & " ,"
-                sSql += " VlrHorExt4 = " & NumeroSql(oRow("VlrHorExt4")) & " ,"
-                sSql += " VlrHorExt5 = " & NumeroSql(oRow("VlrHorExt5")) & " ,"
+                sSql += " QtdHoraNor = '" & NumeroSql(oRow("QtdHoraNor")) & "' ,"
+                sSql += " QtdHorExt1 = '" & NumeroSql(oRow("QtdHorExt1")) & "', "
+                sSql += " QtdHorExt2 = '" & NumeroSql(oRow("QtdHorExt2")) & "' ,"
+                sSql += " QtdHorExt3 = '" & NumeroSql(oRow("QtdHorExt3")) & "' ,"
+                sSql += " QtdHorExt4 = '" & NumeroSql(oRow("QtdHorExt4")) & "' ,"
+                sSql += " QtdHorExt5 = '" & NumeroSql(oRow("QtdHorExt5")) & "' ,"
+                sSql += " VlrHorNor = '" & NumeroSql(oRow("VlrHorNor")) & "' ,"
+                sSql += " VlrHorExt1 = '" & NumeroSql(oRow("VlrHorExt1")) & "', "
+                sSql += " VlrHorExt2 = '" & NumeroSql(oRow("VlrHorExt2")) & "' ,"
+                sSql += " VlrHorExt3 = '" & NumeroSql(oRow("VlrHorExt3")) & "' ,"
+                sSql += " VlrHorExt4 = '" & NumeroSql(oRow("VlrHorExt4")) & "' ,"
+                sSql += " VlrHorExt5 = '" & NumeroSql(oRow("VlrHorExt5")) & "' ,"
                 sSql += " OperaUp = '" & Replace(oRow("OperaUp").ToString(), "'", "''") & "' ,"
                 sSql += " OperaDataUp = '" & Format(oRow("OperaDataUp"), "yyyy-MM-dd HH:mm:ss") & "' "
                 sSql += " WHERE Id=" & lIndice & " "
 
             Else
-                ' Numbers are quoted here, unlike in the UPDATE, so the server converts the
+                ' Numbers are quoted here, as in the UPDATE, so the server converts the
                 ' invariant text to the column type.
                 sSql = " INSERT INTO isi_OBR_Funcionarios_MO "
                 sSql += " (DataRegisto,CodObra ,CodFunc,QtdHoraNor, QtdHorExt1,QtdHorExt2,QtdHorExt3,QtdHorExt4,QtdHorExt5,VlrHorNor,VlrHorExt1,VlrHorExt2,VlrHorExt3,VlrHorExt4,VlrHorExt5,OperaNovo,OperaDataNovo,OperaUp,OperaDataUp)"
@@ -139,7 +139,7 @@ Public Class Cl_MaoObra
         oDB.ConectionString = mySession.ConnectionString.ToString()
         bOk = oDB.ExecutaSql(sSql)
 
-        Return True
+        Return bOk
 
     End Function
 
