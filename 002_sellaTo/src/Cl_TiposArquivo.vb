@@ -47,7 +47,7 @@ Public Class Cl_TiposArquivo
         lSucesso = cDados.ExecutaSql(strSql)
         cDados = Nothing
 
-        Return True
+        Return lSucesso
 
     End Function
 
