@@ -45,7 +45,7 @@ Public Class Cl_TiposDespesas
         lSucesso = cDados.ExecutaSql(strSql)
         cDados = Nothing
 
-        Return True
+        Return lSucesso
 
     End Function
 
