@@ -46,7 +46,7 @@ Public Class Cl_TiposObra
         lSucesso = cDados.ExecutaSql(strSql)
         cDados = Nothing
 
-        Return True
+        Return lSucesso
 
     End Function
 
