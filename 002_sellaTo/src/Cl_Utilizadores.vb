@@ -18,7 +18,7 @@ Public Class Cl_Utilizadores
 
             ' apagar Nivel
             strSql = "DELETE FROM isi_Utilizadores_OBR Where (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
-            lSucesso = cDados.ExecutaSql(strSql)
+            lSucesso = cDados.ExecutaSql(strSql) And lSucesso
 
         Catch ex As Exception
             lSucesso = False
