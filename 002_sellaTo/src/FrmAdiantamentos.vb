@@ -124,8 +124,8 @@ Public Class FrmAdiantamentos
 
     Public Sub CriaDtAdiantamentos()
         DtAdiantamento.Columns.Add("Descr", GetType(String))
-        DtAdiantamento.Columns.Add("Valor")
-        DtAdiantamento.Columns.Add("ValorReg")
+        DtAdiantamento.Columns.Add("Valor", GetType(Decimal))
+        DtAdiantamento.Columns.Add("ValorReg", GetType(Decimal))
     End Sub
 
     Public Sub ProcessaEstadoFat()
