@@ -16,6 +16,7 @@ Public Class FrmAnaliseObras
     Dim bLimpaFiltros As Boolean = True
     Dim bExpand As Boolean
     Dim dtFinal As New DataTable
+    Dim gFilter As Syncfusion.GridHelperClasses.GridDynamicFilter
     ''' <summary>
     ''' Passed through to LerStocksResumo unchanged.
     ''' </summary>
@@ -358,7 +359,7 @@ Public Class FrmAnaliseObras
                 End If
             Next
         End If
-        ' With no rows at all, the grid is not rebound and the controls keep their previous state.
+        ' With no rows at all, the grid is hidden and print, export and expand are turned off.
         If dtFinal.Rows.Count > 0 Then
             ' Tipo is a string, so the sort is textual: 01, 02, 03, 04, 05, 06, 061, 065, 07, 08.
             ' That places SubContrato and Consumos after Equipamentos and before Custos Indiretos.
@@ -375,6 +376,11 @@ Public Class FrmAnaliseObras
             ' The grid is rebound, so the expand button and bExpand go back to the collapsed state
             ' that printing relies on.
             bExpand = False
+        Else
+            Grid.Visible = False
+            Bt_Imp.Enabled = False
+            Bt_Excel.Enabled = False
+            Bt_Expand.Visible = False
         End If
     End Sub
 
@@ -428,7 +434,8 @@ Public Class FrmAnaliseObras
             If bLimpaFiltros Then .TableDescriptor.RecordFilters.Clear()
 
             'Começa por activar a linha de "filters"
-            Dim gFilter As New Syncfusion.GridHelperClasses.GridDynamicFilter
+            If gFilter IsNot Nothing Then gFilter.UnWireGrid()
+            gFilter = New Syncfusion.GridHelperClasses.GridDynamicFilter
             ' Wiring the dynamic filter adds the filter bar row shown by ShowFilterBar.
             gFilter.WireGrid(Grid)
             .TopLevelGroupOptions.ShowFilterBar = True
@@ -561,6 +568,7 @@ Public Class FrmAnaliseObras
 
         font.Dispose()
         sf.Dispose()
+        brush.Dispose()
     End Sub
     Private Sub Pd_DrawGridPrintFooter(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)
         ' Page Size
@@ -743,6 +751,8 @@ Public Class FrmAnaliseObras
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Controlo de Obras")
             bPode = False
+            excelEngine.ThrowNotSavedOnDestroy = False
+            excelEngine.Dispose()
         End Try
     End Sub
 
@@ -830,6 +840,7 @@ Public Class FrmAnaliseObras
                 End If
             End If
         Next i
+        If sWhere.EndsWith(" OR ") Then sWhere = sWhere.Substring(0, sWhere.Length - 4)
     End Sub
 
     ''' <summary>

@@ -16,9 +16,17 @@ Namespace Syncfusion.GridHelperClasses
     ''' <summary>Filter bar cells take typed text, filtered as it is typed with the operator chosen on the cell's
     ''' menu (right button).</summary>
     Public Class GridDynamicFilter
+        Private grelha As GridGroupingControl
+
         Public Sub WireGrid(grid As GridGroupingControl)
+            grelha = grid
             grid.Dinamico = True
             grid.Touch()
+        End Sub
+
+        Public Sub UnWireGrid()
+            grelha.Dinamico = False
+            grelha.Touch()
         End Sub
     End Class
 
