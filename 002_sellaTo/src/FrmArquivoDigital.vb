@@ -84,9 +84,12 @@ Public Class FrmArquivoDigital
             CarregaGrelha()
         Else
             ' With no rows, only the columns are kept, so dtArquivo is never Nothing after this
-            ' call, but the grid is not rebound.
+            ' call, and the grid is rebound to the empty table.
             dtArquivo = dt.Clone
             ActGrelhaCampos()
+            Id_Fx = 0
+            Bt_Remover.Enabled = False
+            Bt_Visual.Enabled = False
         End If
 
     End Sub
