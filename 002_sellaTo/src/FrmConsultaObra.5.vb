@@ -75,6 +75,8 @@ Partial Public Class FrmConsultaObra
                 End If
             End If
         Next i
+
+        If sWhere.EndsWith(" OR ") Then sWhere = sWhere.Substring(0, sWhere.Length - 4)
     End Sub
 
     Private Sub FrmConsultaObra_Shown(sender As Object, e As EventArgs) Handles Me.Shown
@@ -107,7 +109,7 @@ Partial Public Class FrmConsultaObra
         If dtParam.Rows.Count > 0 Then
             sPasta = CStr(dtParam.Rows(0).Item("PastaAutos"))
             ' A trailing backslash is ensured so a file name can be appended to the folder.
-            If Mid$(sPasta, Len(sPasta), 1) <> "\" Then
+            If sPasta > "" AndAlso Mid$(sPasta, Len(sPasta), 1) <> "\" Then
                 sPasta = sPasta & "\"
             End If
         Else
