@@ -24,8 +24,8 @@ Partial Public Class FrmConsultaObra
     ''' set it to True before calling.
     ''' </summary>
     Public Sub GravaExcel(ByVal sModelo As String, ByRef sRelatorioFinal As String, PathGravar As String, ByRef bPode As Boolean)
+        Dim oExcel As New ExcelEngine()
         Try
-            Dim oExcel As New ExcelEngine()
             Dim application As IApplication = oExcel.Excel
             Dim workbook As IWorkbook = application.Workbooks.Open(sModelo)
 
@@ -647,6 +647,8 @@ Partial Public Class FrmConsultaObra
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Controlo de Obras")
             Me.Bt_Excel.Select()
             bPode = False
+            oExcel.ThrowNotSavedOnDestroy = False
+            oExcel.Dispose()
             Exit Sub
         End Try
 
