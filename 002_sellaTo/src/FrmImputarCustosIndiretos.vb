@@ -329,13 +329,14 @@ Public Class FrmImputarCustosIndiretos
                 pos1 = InStr(sTemp(i), ",")
                 sWhere = sWhere & "c.Tpdoc= '" & Mid(sTemp(i), 1, pos1 - 1) & "' "
                 sWhere = sWhere & " and c.Serie=" & Mid(sTemp(i), pos1 + 1, Len(sTemp(i)) - pos1)
-                ' The OR is decided by position, not by whether later entries are empty.
+                ' The OR is decided by position; a trailing OR left by empty entries is removed below.
                 If Not i = iMax Then
                     sWhere = sWhere & " OR "
                 End If
 
             End If
         Next
+        If sWhere.EndsWith(" OR ") Then sWhere = sWhere.Substring(0, sWhere.Length - 4)
     End Sub
 
     Private Sub Tb_Ano_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Tb_Ano.KeyPress
