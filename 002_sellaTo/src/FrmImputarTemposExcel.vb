@@ -74,6 +74,7 @@ Public Class FrmImputarTemposExcel
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Controlo de Obras")
             Tb_Fix.Text = ""
+            DtExcel = Nothing
             Bt_Fix.Select()
         End Try
     End Sub
@@ -86,17 +87,19 @@ Public Class FrmImputarTemposExcel
         Dim sheet As IWorksheet
 
         excelEngine = New ExcelEngine
-        appl = excelEngine.Excel
-        workbook = appl.Workbooks.Open(sFile)
-        sheet = workbook.Worksheets(0)
-        ' Formula cells come out as their computed values. The header rows stay in the table as
-        ' data, so each import loop skips them by counting rows.
-        DtExcel = sheet.ExportDataTable(sheet.UsedRange, ExcelExportDataTableOptions.ComputedFormulaValues)
-        workbook.Close()
-
-        ' Stops Dispose from raising because the opened workbook was never saved.
-        excelEngine.ThrowNotSavedOnDestroy = False
-        excelEngine.Dispose()
+        Try
+            appl = excelEngine.Excel
+            workbook = appl.Workbooks.Open(sFile)
+            sheet = workbook.Worksheets(0)
+            ' Formula cells come out as their computed values. The header rows stay in the table as
+            ' data, so each import loop skips them by counting rows.
+            DtExcel = sheet.ExportDataTable(sheet.UsedRange, ExcelExportDataTableOptions.ComputedFormulaValues)
+            workbook.Close()
+        Finally
+            ' Stops Dispose from raising because the opened workbook was never saved.
+            excelEngine.ThrowNotSavedOnDestroy = False
+            excelEngine.Dispose()
+        End Try
 
     End Sub
 
@@ -136,6 +139,7 @@ Public Class FrmImputarTemposExcel
             Label5.Visible = False
         End If
         Tb_Fix.Text = ""
+        DtExcel = Nothing
     End Sub
 
     Private Sub FrmImputarTemposExcel_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
@@ -169,6 +173,7 @@ Public Class FrmImputarTemposExcel
 
     Private Sub Bt_Conf_Click(sender As Object, e As EventArgs) Handles Bt_Conf.Click
 
+        If DtExcel Is Nothing Then Exit Sub
         Select Case inOp
             Case 0, 1, 4  'tempos
                 ImportarTempos()
