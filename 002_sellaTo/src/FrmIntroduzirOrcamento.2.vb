@@ -19,6 +19,7 @@ Partial Public Class FrmIntroduzirOrcamento
     Dim IgnoraKeydows As Boolean = False
     Dim bNovo As Boolean = False
     Dim LargForm As Integer = Me.Width
+    Dim dynamicFilter As GridDynamicFilter
 
     Public Sub New()
 
@@ -191,7 +192,7 @@ Partial Public Class FrmIntroduzirOrcamento
             ' ActGrelhaCampos runs again on every LimpaForm. The stacked header rows are reset
             ' here so that the Add below leaves only one header row.
             .TableDescriptor.StackedHeaderRows = Nothing
-            Dim dynamicFilter As GridDynamicFilter
+            If dynamicFilter IsNot Nothing Then dynamicFilter.UnWireGrid()
             dynamicFilter = New GridDynamicFilter
             dynamicFilter.WireGrid(GridExcel)
             .TopLevelGroupOptions.ShowFilterBar = True
