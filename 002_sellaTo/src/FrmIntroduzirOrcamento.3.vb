@@ -31,15 +31,16 @@ Partial Public Class FrmIntroduzirOrcamento
         Tb_Quant.Text = dValor.ToString("n2")
     End Sub
     Private Sub Tb_Quant_TextChanged(sender As Object, e As EventArgs) Handles Tb_Quant.TextChanged
-        ' A second separator is removed from just before the caret, e.g. typing "," at the end of
+        ' A second separator is removed, the last one before the caret, e.g. typing "," at the end of
         ' "12,5" leaves "12,5". Assigning Text raises this event again, but only one separator is
         ' left then, so it stops. The caret is put back because assigning Text moves it.
         If Tb_Quant.Text.Contains(DecimalSeparator) Then
             Dim pos As Integer = Tb_Quant.Text.IndexOf(DecimalSeparator)
             Dim last_pos As Integer = Tb_Quant.Text.LastIndexOf(DecimalSeparator)
             If pos <> last_pos Then
-                Dim i As Integer = Tb_Quant.SelectionStart - 1
-                Tb_Quant.Text = Tb_Quant.Text.Remove(Tb_Quant.SelectionStart - 1, 1)
+                Dim i As Integer = Tb_Quant.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Quant.SelectionStart - 1, 0))
+                If i < 0 Then i = last_pos
+                Tb_Quant.Text = Tb_Quant.Text.Remove(i, 1)
                 Tb_Quant.SelectionStart = i
             End If
         End If
@@ -64,8 +65,9 @@ Partial Public Class FrmIntroduzirOrcamento
             Dim pos As Integer = Tb_Venda.Text.IndexOf(DecimalSeparator)
             Dim last_pos As Integer = Tb_Venda.Text.LastIndexOf(DecimalSeparator)
             If pos <> last_pos Then
-                Dim i As Integer = Tb_Venda.SelectionStart - 1
-                Tb_Venda.Text = Tb_Venda.Text.Remove(Tb_Venda.SelectionStart - 1, 1)
+                Dim i As Integer = Tb_Venda.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Venda.SelectionStart - 1, 0))
+                If i < 0 Then i = last_pos
+                Tb_Venda.Text = Tb_Venda.Text.Remove(i, 1)
                 Tb_Venda.SelectionStart = i
             End If
         End If
@@ -90,8 +92,9 @@ Partial Public Class FrmIntroduzirOrcamento
             Dim pos As Integer = Tb_Custo.Text.IndexOf(DecimalSeparator)
             Dim last_pos As Integer = Tb_Custo.Text.LastIndexOf(DecimalSeparator)
             If pos <> last_pos Then
-                Dim i As Integer = Tb_Custo.SelectionStart - 1
-                Tb_Custo.Text = Tb_Custo.Text.Remove(Tb_Custo.SelectionStart - 1, 1)
+                Dim i As Integer = Tb_Custo.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Custo.SelectionStart - 1, 0))
+                If i < 0 Then i = last_pos
+                Tb_Custo.Text = Tb_Custo.Text.Remove(i, 1)
                 Tb_Custo.SelectionStart = i
             End If
         End If
@@ -107,8 +110,9 @@ Partial Public Class FrmIntroduzirOrcamento
     Private Sub Tb_Ajuste_TextChanged(sender As Object, e As EventArgs) Handles Tb_Per.TextChanged, Tb_Valor.TextChanged
         Dim Tb As TextBox = CType(sender, TextBox)
         If Tb.Text.IndexOf(DecimalSeparator) <> Tb.Text.LastIndexOf(DecimalSeparator) Then
-            Dim i As Integer = Tb.SelectionStart - 1
-            Tb.Text = Tb.Text.Remove(Tb.SelectionStart - 1, 1)
+            Dim i As Integer = Tb.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb.SelectionStart - 1, 0))
+            If i < 0 Then i = Tb.Text.LastIndexOf(DecimalSeparator)
+            Tb.Text = Tb.Text.Remove(i, 1)
             Tb.SelectionStart = i
         End If
     End Sub
@@ -356,7 +360,7 @@ Partial Public Class FrmIntroduzirOrcamento
     End Sub
     ''' <summary>
     ''' Each row with Totaliza = -1 is a chapter subtotal. It receives the sum of Total and
-    ''' TotalCusto over plain rows whose Capitulo starts with its code, so "01" takes "01.1" and
+    ''' TotalCusto over plain rows whose Capitulo starts with its code and a dot, so "01" takes "01.1" and
     ''' "01.2.3". Nested subtotal rows are left out by Totaliza = 0, so nothing is counted twice.
     ''' </summary>
     Public Sub CalcularSubTotais()
@@ -370,7 +374,7 @@ Partial Public Class FrmIntroduzirOrcamento
         For Each dRow As DataRow In dtExcelFinal.Rows
             If dRow.Item("Totaliza") = -1 Then
                 dTot = 0 : dTotCusto = 0
-                xCap = dRow.Item("Capitulo") & "%"
+                xCap = dRow.Item("Capitulo") & ".%"
                 dRowsCap = dtExcelFinal.Select("Capitulo Like '" & xCap & "' And Totaliza = 0")
                 For Each drCap In dRowsCap
                     dTot = dTot + drCap.Item("Total")
