@@ -4,8 +4,8 @@ Partial Public Class FrmIntroduzirOrcamento
     Inherits System.Windows.Forms.Form
 
     Public Sub GravaExcel(ByRef dtExcelfinal As DataTable, ByVal sModelo As String, ByRef sRelatorioFinal As String, ByVal sPath As String, ByVal dTotalProp As Decimal, ByRef bPode As Boolean)
+        Dim xlsIOEngine As New ExcelEngine()
         Try
-            Dim xlsIOEngine As New ExcelEngine()
             Dim app As IApplication = xlsIOEngine.Excel
             Dim WorkBook As IWorkbook = app.Workbooks.Open(sModelo)
             Dim WorkSheet As IWorksheet = WorkBook.Worksheets(0)
@@ -55,6 +55,8 @@ Partial Public Class FrmIntroduzirOrcamento
             Bt_Excel.Select()
             ' bPode is only ever cleared here, so the caller must set it True beforehand.
             bPode = False
+            xlsIOEngine.ThrowNotSavedOnDestroy = False
+            xlsIOEngine.Dispose()
         End Try
     End Sub
 
@@ -103,7 +105,7 @@ Partial Public Class FrmIntroduzirOrcamento
         dtParam = oAuto.LerParametros(1)
         If dtParam.Rows.Count > 0 Then
             sPasta = CStr(dtParam.Rows(0).Item("PastaAutos"))
-            If Mid$(sPasta, Len(sPasta), 1) <> "\" Then
+            If sPasta > "" AndAlso Mid$(sPasta, Len(sPasta), 1) <> "\" Then
                 sPasta = sPasta & "\"
             End If
         Else
