@@ -127,14 +127,14 @@ Partial Public Class FrmNewObras
                 ' vbDefaultButton2 makes "No" the default button, so a stray Enter does not
                 ' confirm the deletion.
                 If MsgBox("Confirma a anulação da Obra? ", vbQuestion + vbYesNo + vbDefaultButton2, "Controlo de Obras") = vbYes Then
-                    ' Each call overwrites bRes, so only the result of ApagarTodosAdiantamentos
-                    ' decides whether the form is cleared.
+                    ' Each call is combined into bRes, so the form is cleared only when all
+                    ' three deletions succeed.
                     bRes = oObra.Apagar(Me.tb_codigo.Text.ToString)
-                    bRes = oObra.Apagar_U_Obra(Me.tb_codigo.Text.ToString)
-                    bRes = oObra.ApagarTodosAdiantamentos(Me.tb_codigo.Text.ToString)
+                    bRes = oObra.Apagar_U_Obra(Me.tb_codigo.Text.ToString) And bRes
+                    bRes = oObra.ApagarTodosAdiantamentos(Me.tb_codigo.Text.ToString) And bRes
                     ' In a single-line If every statement after Then is conditional, so the form
                     ' is cleared and the flags set only when bRes is True.
-                    If bRes Then LimpaPosiciona() : bValidar = False : bRefresca = True
+                    If bRes Then LimpaPosiciona() : bValidar = False : bRefresca = True Else MsgBox("Erro ao anular a Obra!", vbExclamation, "Controlo de Obras")
                 End If
             Else
                 MsgBox("Impossível anular!" & vbCrLf & "Já existem movimentos para a Obra.", vbExclamation, "Controlo de Obras")
