@@ -281,7 +281,7 @@ Partial Public Class FrmNewObras
             row("DescrObra") = sDescr
             DtO.Rows.Add(row)
         Else
-            DtO.Rows(0).Item("DescrObra") = Tb_Desc.Text.ToString
+            DtO.Rows(0).Item("DescrObra") = sDescr
         End If
         oObra.Escrever_U_Obra(DtO, sCodObra)
     End Sub
