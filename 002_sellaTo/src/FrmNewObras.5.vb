@@ -133,14 +133,14 @@ Partial Public Class FrmNewObras
         strTemp = ficheiroIni.Ler("Obras", "GuiaEntradaFornecedor", False) : sTemp = Split(strTemp, ";")
         sWhereTemp = "" : Descodifica(sTemp, sWhereTemp)
         strTemp = ficheiroIni.Ler("Obras", "FaturaCompra", False) : sTemp = Split(strTemp, ";")
-        ' A joining " OR " is added only when an earlier key already produced tests.
-        If sWhereTemp > "" Then sWhereTemp = sWhereTemp & " OR "
+        ' A joining " OR " is added only when an earlier key already produced tests and this key has entries.
+        If sWhereTemp > "" AndAlso Replace(strTemp, ";", "") > "" Then sWhereTemp = sWhereTemp & " OR "
         Descodifica(sTemp, sWhereTemp) : sWhereCompras = sWhereTemp
         strTemp = ficheiroIni.Ler("Obras", "NotaCreditoFornecedor", False) : sTemp = Split(strTemp, ";")
-        If sWhereTemp > "" Then sWhereTemp = sWhereTemp & " OR "
+        If sWhereTemp > "" AndAlso Replace(strTemp, ";", "") > "" Then sWhereTemp = sWhereTemp & " OR "
         Descodifica(sTemp, sWhereTemp) : sWhereCompras = sWhereTemp
         strTemp = ficheiroIni.Ler("Obras", "DevolucaoFornecedor", False) : sTemp = Split(strTemp, ";")
-        If sWhereTemp > "" Then sWhereTemp = sWhereTemp & " OR "
+        If sWhereTemp > "" AndAlso Replace(strTemp, ";", "") > "" Then sWhereTemp = sWhereTemp & " OR "
         Descodifica(sTemp, sWhereTemp) : sWhereCompras = sWhereTemp
 
         'Linhas Transporte
@@ -148,7 +148,7 @@ Partial Public Class FrmNewObras
         ' The transport filter starts empty, so it never includes the purchase tests.
         sWhereTemp = "" : Descodifica(sTemp, sWhereTemp)
         strTemp = ficheiroIni.Ler("Obras", "DevolucaoGuiaTransporteCliente", False) : sTemp = Split(strTemp, ";")
-        If sWhereTemp > "" Then sWhereTemp = sWhereTemp & " OR "
+        If sWhereTemp > "" AndAlso Replace(strTemp, ";", "") > "" Then sWhereTemp = sWhereTemp & " OR "
         Descodifica(sTemp, sWhereTemp) : sWhereTransp = sWhereTemp
     End Sub
     ''' <summary>
@@ -158,14 +158,15 @@ Partial Public Class FrmNewObras
     ''' Empty entries add no test.
     ''' </summary>
     Public Sub Descodifica(ByVal sTemp() As String, ByRef sWhere As String)
-        Dim i As Short, Ub As Short, z As Short
+        Dim i As Short, Ub As Short, z As Short, bPrimeiro As Boolean = True
         Ub = UBound(sTemp)
         For i = 0 To Ub
             If sTemp(i) > "" Then
+                If Not bPrimeiro Then sWhere = sWhere & " OR "
+                bPrimeiro = False
                 ' InStr returns a 1-based position, so z - 1 is the length of the type code before
                 ' the comma.
                 z = InStr(sTemp(i), ",") : sWhere = sWhere & "c.Tpdoc= '" & Mid(sTemp(i), 1, z - 1) & "' "
-                If i <> Ub Then sWhere = sWhere & " OR "
             End If
         Next
     End Sub
@@ -213,7 +214,12 @@ Partial Public Class FrmNewObras
                 ' Removes the previously embedded form, so each visit to tab 2 shows a single
                 ' fresh FrmTrabalhosAMais.
                 If Painel.TabPages(2).Controls.Count > 0 Then
+                    Dim cAntigos(Painel.TabPages(2).Controls.Count - 1) As Control
+                    Painel.TabPages(2).Controls.CopyTo(cAntigos, 0)
                     Painel.TabPages(2).Controls.Clear() : Painel.PersistTabState = True
+                    For Each cAntigo As Control In cAntigos
+                        cAntigo.Dispose()
+                    Next
                 End If
                 sObra = tb_codigo.Text.ToString : sDescTrab = Tb_Desc.Text.ToString : sOp = 0 : bRet = False
                 Bt_NovoAuto_TM.Enabled = False
