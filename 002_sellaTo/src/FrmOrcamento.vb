@@ -509,16 +509,19 @@ Public Class FrmOrcamento
     ''' </summary>
     Public Sub AbrirExcel(ByVal sFile As String)
         Dim excelEngine As ExcelEngine = New ExcelEngine()
-        Dim application As Syncfusion.XlsIO.IApplication = excelEngine.Excel
-        Dim workbook As Syncfusion.XlsIO.IWorkbook = application.Workbooks.Open(sFile)
-        Dim sheet1 As Syncfusion.XlsIO.IWorksheet = workbook.Worksheets(0)
+        Try
+            Dim application As Syncfusion.XlsIO.IApplication = excelEngine.Excel
+            Dim workbook As Syncfusion.XlsIO.IWorkbook = application.Workbooks.Open(sFile)
+            Dim sheet1 As Syncfusion.XlsIO.IWorksheet = workbook.Worksheets(0)
 
-        dtExcel = sheet1.ExportDataTable(sheet1.UsedRange, ExcelExportDataTableOptions.ComputedFormulaValues)
+            dtExcel = sheet1.ExportDataTable(sheet1.UsedRange, ExcelExportDataTableOptions.ComputedFormulaValues)
 
-        workbook.Close()
-        ' Prevents disposal from raising for a workbook that was opened and never saved.
-        excelEngine.ThrowNotSavedOnDestroy = False
-        excelEngine.Dispose()
+            workbook.Close()
+        Finally
+            ' Prevents disposal from raising for a workbook that was opened and never saved.
+            excelEngine.ThrowNotSavedOnDestroy = False
+            excelEngine.Dispose()
+        End Try
     End Sub
 
     Public Function OpenFile_Excel() As String
@@ -552,6 +555,7 @@ Public Class FrmOrcamento
 
         Dim x, LinhaExcel, LastLinha As Short
         Dim i As Short
+        Dim nSemNum As Short = 0
         LinhaExcel = 0
 
         Dim Rec As Record
@@ -581,16 +585,26 @@ Public Class FrmOrcamento
                 row("QuantFat") = Rec.GetValue("QuantFat").ToString
                 row("TotalFat") = Rec.GetValue("TotalFat").ToString
 
-                ' Ends holding the NumLinha of the last grid record, not the highest one. Appended
-                ' lines continue from that value.
-                LinhaExcel = TransformaEmInteiro(Rec.GetValue("NumLinha"))
+                ' Ends holding the highest NumLinha of the grid records. Lines still numbered 0
+                ' are counted, because Gravar numbers them after the stored maximum.
+                If TransformaEmInteiro(Rec.GetValue("NumLinha")) = 0 Then
+                    nSemNum += 1
+                ElseIf TransformaEmInteiro(Rec.GetValue("NumLinha")) > LinhaExcel Then
+                    LinhaExcel = TransformaEmInteiro(Rec.GetValue("NumLinha"))
+                End If
 
                 myExcel.Rows.Add(row)
             Next
 
-            ' Leaves a gap of 10 before the appended lines. If the last grid line is 40, imported
-            ' lines become 51, 52 and so on. With an empty grid they start at 11.
-            LinhaExcel += 10
+            Dim dtMax As DataTable = oAuto.LerMaxLinhaOrc(Tb_Obra.Text, IdSel)
+            If dtMax.Rows.Count > 0 AndAlso TransformaEmInteiro(dtMax.Rows(0)("NoLinha")) > LinhaExcel Then
+                LinhaExcel = TransformaEmInteiro(dtMax.Rows(0)("NoLinha"))
+            End If
+
+            ' Leaves a gap of 10, plus one per unnumbered grid line, before the appended lines.
+            ' If the highest line is 40 and every grid line is numbered, imported lines become
+            ' 51, 52 and so on. With an empty grid and no stored lines they start at 11.
+            LinhaExcel += 10 + nSemNum
 
         End If
 
@@ -697,12 +711,12 @@ Public Class FrmOrcamento
                 Anulou = oAuto.AnularOrc(Tb_Obra.Text.ToString, IdSel)
 
                 'ACTUALIZA CAMPO NO cadastro  e LIMPA PROPOSTA
-                If IdSel > 0 Then
+                If Anulou AndAlso IdSel > 0 Then
                     Dim dt As DataTable
                     dt = oObra.LerTrab(Tb_Obra.Text, IdSel)
                     dt.Rows(0)("Valor") = 0
                     oObra.EscreverTrabalhos(dt, IdSel, True)
-                Else
+                ElseIf Anulou Then
                     Dim dt As DataTable
                     dt = oObra.Ler(Tb_Obra.Text)
                     dt.Rows(0)("ValorOrc") = 0
@@ -887,6 +901,8 @@ Public Class FrmOrcamento
             Bt_Trabalhos.Enabled = False
 
         End If
+
+        ReDim RegistosAApagar(0)
 
         dtAutos = oObra.LerTrab(sCodObra, IdSel)
         If dtAutos.Rows.Count = 0 Then
