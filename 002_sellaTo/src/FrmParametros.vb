@@ -135,15 +135,15 @@ Public Class FrmParametros
             End If
 
             Dim rs As New Cl_Autos
-            rs.EscreverParametros(myDt, 1)
+            If Not rs.EscreverParametros(myDt, 1) Then MsgBox("Erro ao gravar os Parâmetros!", MsgBoxStyle.Critical, "")
             rs = Nothing
 
         Catch ex As Exception
-
+            MsgBox("Erro ao gravar os Parâmetros: " & ex.Message, MsgBoxStyle.Critical, "")
         End Try
 
-        ' The form closes after Confirm whatever the outcome, because the empty Catch leaves any
-        ' failure in the steps above unreported.
+        ' The form closes after Confirm whatever the outcome; the Catch above reports any
+        ' failure in the steps above before it closes.
         bt_sair_Click(sender, e)
     End Sub
 
