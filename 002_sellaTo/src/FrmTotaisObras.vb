@@ -168,13 +168,13 @@ Public Class FrmTotaisObras
         ' A cancelled dialog returns Nothing, which VB compares equal to "", so both blocks below
         ' are skipped.
         sFicheiro = OpenFile_Excel()
-        ' A name keeps its extension only when it splits into exactly two parts on ".". No dot, or
-        ' more than one dot (e.g. "C:\a.b\rel.xls" gives three parts), gets ".xlsx" appended.
+        ' A name keeps its extension when the text after its last "." is XLS or XLSX. Any other
+        ' name, including one with no dot, gets ".xlsx" appended.
         sStr = Split(sFicheiro, ".")
 
         If sFicheiro <> "" Then
-            If UBound(sStr) = 1 Then
-                If UCase(sStr(1)) = "XLS" Or UCase(sStr(1)) = "XLSX" Then
+            If UBound(sStr) >= 1 Then
+                If UCase(sStr(UBound(sStr))) = "XLS" Or UCase(sStr(UBound(sStr))) = "XLSX" Then
                 Else
                     sFicheiro = sFicheiro & ".xlsx"
                 End If
@@ -279,6 +279,7 @@ Public Class FrmTotaisObras
                 End If
             End If
         Next
+        If sWhere.EndsWith(" OR ") Then sWhere = sWhere.Substring(0, sWhere.Length - 4)
 
     End Sub
     ''' <summary>
@@ -349,6 +350,7 @@ Public Class FrmTotaisObras
         ' Dispose 
         headerFont.Dispose()
         sf.Dispose()
+        bb.Dispose()
     End Sub
     Private Sub Pd_DrawGridPrintFooter(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)
         ' Prints Page Numbers and Date on the footer 
@@ -534,13 +536,14 @@ Public Class FrmTotaisObras
             workbook_load.SaveAs(sFicheiroExcel)
             workbook_load.Close()
 
-            'dispose application
-            excelEngine.Dispose()
-
         Catch ex As Exception
 
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Controlo de Obras")
             bPode = False
+        Finally
+            'dispose application
+            excelEngine.ThrowNotSavedOnDestroy = False
+            excelEngine.Dispose()
         End Try
 
     End Sub
