@@ -268,6 +268,7 @@ Public Class FrmTrabalhosAMais
         ' Queued deletions run only here, after every record has been written and before the
         ' reload. Leaving through Sair or the close box skips them.
         Call AnulaRegSel()
+        ReDim RegistosAApagar(0)
         Call CarregaGrelha()
         ' When bSai is set, a successful save also closes the form.
         If bSai = True Then Call Bt_sair_Click(sender, e)
