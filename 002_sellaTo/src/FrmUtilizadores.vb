@@ -100,8 +100,13 @@ Public Class FrmUtilizadores
             End If
 
             Dim myUtil As New Cl_Utilizadores
-            myUtil.Escrever(dtUtil, Tb_codigo.Text)
+            If Not myUtil.Escrever(dtUtil, Tb_codigo.Text) Then
+                MsgBox("Erro ao gravar o Utilizador!", MsgBoxStyle.Critical, "Controlo de Obras")
+                Exit Sub
+            End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Controlo de Obras")
+            Exit Sub
         End Try
         Call LimpaForm()
         Tb_codigo.Select()
