@@ -88,14 +88,16 @@ Module RotinasComuns
         Dim Num As Short
         Dim numTipoDoc As Short
         Dim PosVirg As Short
+        Dim bJaTem As Boolean = False
         For Num = 0 To UBound(sTemp)
             If sTemp(Num) > "" Then
                 PosVirg = InStr(sTemp(Num), ",")
-                ' An entry with no comma makes Mid get length -1, which raises ArgumentException.
-                sWhere = sWhere & "c.Tpdoc= '" & Replace(Mid$(sTemp(Num), 1, (PosVirg) - 1), "'", "''") & "' "
-                If Num <> UBound(sTemp) Then
+                If bJaTem Then
                     sWhere = sWhere & " OR "
                 End If
+                ' An entry with no comma makes Mid get length -1, which raises ArgumentException.
+                sWhere = sWhere & "c.Tpdoc= '" & Replace(Mid$(sTemp(Num), 1, (PosVirg) - 1), "'", "''") & "' "
+                bJaTem = True
             End If
         Next Num
     End Sub
