@@ -326,6 +326,7 @@ Public Class cl_DataBaseUpdate
         Catch ex As Exception
             ' On any exception the message is shown to the user and False is returned. Batches
             ' executed before the error are not undone.
+            FileClose(1)
             MsgBox(ex.Message.ToString)
             Update = False
         End Try
@@ -654,7 +655,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ("
         mySql = mySql & " [Utiliz] Asc,"
         mySql = mySql & " [CodObra] ASC,"
-        mySql = mySql & " [Tipo] Asc,"
+        mySql = mySql & " [Tipo] Asc"
         mySql = mySql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         mySql = mySql & " ) ON [PRIMARY]"
         myAceDad.ExecutaSql(mySql)
@@ -1117,7 +1118,7 @@ Public Class cl_DataBaseUpdate
         mySql = mySql & " ("
         mySql = mySql & " [Utiliz] Asc,"
         mySql = mySql & " [CodObra] ASC,"
-        mySql = mySql & " [Tipo] Asc,"
+        mySql = mySql & " [Tipo] Asc"
         mySql = mySql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         mySql = mySql & " ) ON [PRIMARY]"
         myAceDad.ExecutaSql(mySql)

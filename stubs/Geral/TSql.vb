@@ -2,7 +2,7 @@
 ' (sql_mode MSSQL) lacks, token by token so that text inside quotes is never touched
 ' (shared/notes/sql.md §2): Convert(DateTime,x,102), CAST AS nvarchar, string +, FORMAT(date,'fmt'),
 ' TOP n, ORDER BY after UNION, and in CREATE/ALTER TABLE [dbo]., bracketed types, money/ntext/image/
-' nvarchar(Max), CLUSTERED, WITH (...), ON [PRIMARY], IDENTITY, missing/trailing commas, ADD c1, c2 and
+' nvarchar(Max), CLUSTERED, WITH (...), ON [PRIMARY], IDENTITY, missing commas, ADD c1, c2 and
 ' ALTER COLUMN. CREATE TABLE becomes CREATE TABLE IF NOT EXISTS.
 Namespace Geral
     Friend Module TSql
@@ -113,7 +113,6 @@ Namespace Geral
                         Case "NTEXT" : t(i) = "LONGTEXT"
                         Case "IMAGE" : t(i) = "LONGBLOB"
                         Case "CONSTRAINT" : If Not {",", "("}.Contains(t(Pv(i))) AndAlso primeiro = "CREATE" Then t(i) = ", " & t(i)
-                        Case "," : If t(Nx(i)) = ")" Then t(i) = ""
                         Case "IDENTITY"
                             ' MariaDB wants the AUTO_INCREMENT column to lead a key: add one of its own.
                             fim = Fecha(t.IndexOf("(")) : chave = ", KEY (" & t(Pv(Pv(i))) & ")"
