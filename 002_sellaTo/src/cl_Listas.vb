@@ -715,9 +715,9 @@ Public Class cl_Listas
                 sResult = reg.GetValue("Doc").ToString
                 sOutraInf(1) = reg.GetValue("Obra").ToString
                 sOutraInf(2) = reg.GetValue("Nome Cliente").ToString
-                ' Unlike ToString, CStr throws on a DBNull Data. That lands in the Catch, and the
-                ' whole pick returns "" even though a row was chosen.
-                sOutraInf(3) = CStr(reg.GetValue("Data"))
+                ' Data goes through ToString, so a DBNull Data yields "" instead of failing the
+                ' whole pick.
+                sOutraInf(3) = reg.GetValue("Data").ToString
             End If
         Catch ex As Exception
             sResult = ""
