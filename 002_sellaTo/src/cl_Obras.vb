@@ -55,7 +55,7 @@ Public Class cl_Obras
             bOK = .ExecutaSql(sSql)
         End With
 
-        Return True
+        Return bOK
 
     End Function
     Public Function Lista() As DataTable
@@ -175,7 +175,7 @@ Public Class cl_Obras
             bOK = .ExecutaSql(sSql)
         End With
 
-        Return True
+        Return bOK
 
     End Function
     ''' <summary>
@@ -261,7 +261,7 @@ Public Class cl_Obras
             bOK = .ExecutaSql(sSql)
         End With
 
-        Return True
+        Return bOK
 
     End Function
     ''' <summary>
@@ -285,7 +285,7 @@ Public Class cl_Obras
             bOK = .ExecutaSql(sSql)
         End With
 
-        Return True
+        Return bOK
 
     End Function
     Public Function Ler_U_Obra(ByVal sCodigo As String) As DataTable
@@ -330,7 +330,7 @@ Public Class cl_Obras
             bOK = .ExecutaSql(sSql)
         End With
 
-        Return True
+        Return bOK
 
     End Function
     Public Function Ler_LinhaImpObra(ByVal sCodigo As String) As DataTable
@@ -446,7 +446,7 @@ Public Class cl_Obras
             bOK = .ExecutaSql(sSql)
         End With
 
-        Return True
+        Return bOK
 
     End Function
     ''' <summary>
@@ -529,7 +529,7 @@ Public Class cl_Obras
             bOK = .ExecutaSql(sSql)
         End With
 
-        Return True
+        Return bOK
 
     End Function
 
@@ -588,7 +588,7 @@ Public Class cl_Obras
             bOK = .ExecutaSql(sSql)
         End With
 
-        Return True
+        Return bOK
 
     End Function
     ''' <summary>
