@@ -86,17 +86,18 @@ Partial Public Class FrmNewObras
             Find = Tb_Orc.Text.IndexOf(DecimalSeparator)
             'Find the last period
             FindLast = Tb_Orc.Text.LastIndexOf(DecimalSeparator)
-            ' A second decimal separator has just been typed. The character before the caret is
-            ' taken to be that extra separator and removed. Example: "12,5" plus a typed "," gives
+            ' A second decimal separator has just been typed. The last separator before the caret is
+            ' taken to be that extra one and removed. Example: "12,5" plus a typed "," gives
             ' "12,5," with the caret at 5, so index 4 is removed, leaving "12,5" with the caret at
             ' 4.
             If Not Find = FindLast Then
                 'Remove a period
-                PosFind = Tb_Orc.SelectionStart - 1
+                PosFind = Tb_Orc.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Orc.SelectionStart - 1, 0))
+                If PosFind < 0 Then PosFind = FindLast
                 ' Assigning Text moves the caret back to the start and fires TextChanged again, so
                 ' the position is saved first in PosFind and restored after. The second pass finds
                 ' only one separator and stops.
-                Tb_Orc.Text = Tb_Orc.Text.Remove(Tb_Orc.SelectionStart - 1, 1)
+                Tb_Orc.Text = Tb_Orc.Text.Remove(PosFind, 1)
                 Tb_Orc.SelectionStart = PosFind
 
             End If
@@ -149,8 +150,9 @@ Partial Public Class FrmNewObras
             FindLast = Tb_Reter.Text.LastIndexOf(DecimalSeparator)
             If Not Find = FindLast Then
                 'Remove a period
-                PosFind = Tb_Reter.SelectionStart - 1
-                Tb_Reter.Text = Tb_Reter.Text.Remove(Tb_Reter.SelectionStart - 1, 1)
+                PosFind = Tb_Reter.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Reter.SelectionStart - 1, 0))
+                If PosFind < 0 Then PosFind = FindLast
+                Tb_Reter.Text = Tb_Reter.Text.Remove(PosFind, 1)
                 Tb_Reter.SelectionStart = PosFind
             End If
         End If
@@ -202,8 +204,9 @@ Partial Public Class FrmNewObras
             FindLast = Tb_Adj.Text.LastIndexOf(DecimalSeparator)
             If Not Find = FindLast Then
                 'Remove a period
-                PosFind = Tb_Adj.SelectionStart - 1
-                Tb_Adj.Text = Tb_Adj.Text.Remove(Tb_Adj.SelectionStart - 1, 1)
+                PosFind = Tb_Adj.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Adj.SelectionStart - 1, 0))
+                If PosFind < 0 Then PosFind = FindLast
+                Tb_Adj.Text = Tb_Adj.Text.Remove(PosFind, 1)
                 Tb_Adj.SelectionStart = PosFind
             End If
         End If
@@ -255,8 +258,9 @@ Partial Public Class FrmNewObras
             FindLast = Tb_Custo.Text.LastIndexOf(DecimalSeparator)
             If Not Find = FindLast Then
                 'Remove a period
-                PosFind = Tb_Custo.SelectionStart - 1
-                Tb_Custo.Text = Tb_Custo.Text.Remove(Tb_Custo.SelectionStart - 1, 1)
+                PosFind = Tb_Custo.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Custo.SelectionStart - 1, 0))
+                If PosFind < 0 Then PosFind = FindLast
+                Tb_Custo.Text = Tb_Custo.Text.Remove(PosFind, 1)
                 Tb_Custo.SelectionStart = PosFind
             End If
         End If
