@@ -54,7 +54,7 @@ Public Class ConsultaTests
             "('FA', 2024, 'A', 1, 1, 'CIM', 'Betonagem', 1, 1, 2000, 0), ('FA', 2024, 'A', 2, 1, 'CIM', 'Acabamentos', 1, 1, 999, 0), " &
             "('FC', 2024, 'B', 1, 1, 'DESP', 'Aluguer de andaime', 1, 1, 200, 0), ('FC', 2024, 'B', 1, 2, 'CIM', 'Cimento', 10, 10, 300, 300), " &
             "('FC', 2024, 'B', 1, 3, 'SUBE', 'Pichelaria', 1, 1, 400, 0), ('GT', 2024, 'B', 1, 1, 'CIM', 'Cimento', 0, 5, 0, 100), " &
-            "('CI', 2024, 'A', 1, 1, 'CIM', 'Cimento', 2, 2, 60, 60), ('RD', 2024, 'A', 1, 1, 'RET', 'Retenção 5%', 1, 1, 50, 0);" & vbLf &
+            "('CI', 2024, 'A', 1, 1, 'CIM', 'Cimento', 2, 2, 60, 60), ('RD', 2024, 'A', 1, 1, 'RET', 'Retenção 5%', 1, 1, 25, 0), ('RD', 2024, 'A', 1, 2, 'RET', 'Retenção 5%', 1, 1, 25, 0);" & vbLf &
             "INSERT INTO U_DocGcLin (TpDocum, Ano, Serie, NNumdoc, NumLinha, Obra) VALUES ('FC', 2024, 'B', 1, 1, 'OB1'), ('FC', 2024, 'B', 1, 2, 'OB1'), " &
             "('FC', 2024, 'B', 1, 3, 'OB1'), ('GT', 2024, 'B', 1, 1, 'OB1')")
         Dim a As New Cl_Autos
@@ -216,6 +216,8 @@ Public Class ConsultaTests
                 ' Labour by kind of hours at its rate; each article's average unit value.
                 Assert.Equal({"Ext1", 2D, 15D, 30D}, Valores(f.Grid_Mao.Table.Records(1), "Tipo", "Quant", "ValorUnit", "Total"))
                 Assert.Equal({20D, 30D}, f.Grid_Art_Res.Table.Records.Select(Function(r) CDec(r.GetValue("ValorMedio"))).OrderBy(Function(v) v).ToArray())
+                ' The withholding document's total, once, though two of its lines share the description.
+                Assert.Equal(50D, CDec(f.Grid_Reter.Table.Records(0).GetValue("Valor")))
             End Sub)
     End Sub
 

@@ -135,6 +135,16 @@ Public Class GrelhaTests
         Assert.Equal(1, f.Grid.Table.Records.Count)
         f.Bt_Conf.PerformClick()
         Assert.Equal(1, New cl_Obras().LerTrab("OB3", -1).Rows.Count)
+
+        ' A work added and saved next takes the freed id 2, and stays.
+        For Each c In {"DataTrab|" & New Date(2025, 3, 5).ToShortDateString(), "Descr|Janela"}
+            g.CurrentCell = g.Rows(1).Cells(g.Columns(c.Split("|"c)(0)).Index)
+            g.BeginEdit(True)
+            g.EditingControl.Text = c.Split("|"c)(1)
+            g.CurrentCell = g.Rows(0).Cells(g.Columns("Descr").Index)
+        Next
+        f.Bt_Conf.PerformClick()
+        Assert.Equal({"Muro", "Janela"}, New cl_Obras().LerTrab("OB3", -1).Rows.Cast(Of DataRow).Select(Function(r) r("Descr")).ToArray())
         f.Close()
     End Sub
 

@@ -104,20 +104,20 @@ Public Class ImportarTests
         Dim r = Importa(2, "equipamentos.xlsx", "isi_OBR_Equipamentos_Imp",
                         {"Data", "Obra", "Equip", "Descr", "Quant", "Preço"},
                         {#3/18/2024#, "OB1", "E1", "Grua", 3, 0},
-                        {#3/19/2024#, "OB1", "E1", "Grua", 1, 60},
+                        {#3/19/2024#, "OB1", "E1", "Grua d'obra", 1, 60},
                         {Nothing, "OB1", "E1", "sem data", 9, 9})
         Assert.Equal(2, r.Length)
         Assert.Equal({CObj(#3/18/2024#), "OB1", "E1", "Grua", 3.0, 50.0}, Valores(r(0), "DataRegisto", "CodObra", "CodEquip", "Descr", "Quant", "ValorUnit"))
-        Assert.Equal(60.0, Valores(r(1), "ValorUnit")(0))
+        Assert.Equal({60.0, "Grua d'obra"}, Valores(r(1), "ValorUnit", "Descr"))
     End Sub
 
     <Fact>
     Public Sub Despesas()
         Dim r = Importa(3, "despesas.xlsx", "isi_OBR_Despesas_Imp",
                         {"Data", "Obra", "Tipo", "Descr", "Quant", "Valor"},
-                        {#3/20/2024#, "OB2", "D1", "Almoços", 2, 12.5},
+                        {#3/20/2024#, "OB2", "D1", "Almoços d'obra", 2, 12.5},
                         {Nothing, "OB2", "D1", "sem data", 1, 1})
         Assert.Single(r)
-        Assert.Equal({CObj(#3/20/2024#), "OB2", "D1", "Almoços", 2.0, 12.5}, Valores(r(0), "DataRegisto", "CodObra", "TipoDespesa", "Descr", "Quant", "ValorUnit"))
+        Assert.Equal({CObj(#3/20/2024#), "OB2", "D1", "Almoços d'obra", 2.0, 12.5}, Valores(r(0), "DataRegisto", "CodObra", "TipoDespesa", "Descr", "Quant", "ValorUnit"))
     End Sub
 End Class

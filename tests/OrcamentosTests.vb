@@ -193,13 +193,14 @@ Public Class OrcamentosTests
                 Nova(f, "P1")
                 Assert.True(f.Bt_Conf.Enabled)
                 Linha(f, "1", "", "Fundações", bTotal:=True)
+                f.Tb_Projeto.Text = "Casa d'Ouro"
                 Linha(f, "1.1", "Betão", "Sapatas", "10", "100", "80")
                 Clica(f.Bt_Conf)
                 Assert.Equal("", f.Tb_Proposta.Text)
                 Assert.False(f.Bt_Conf.Enabled)
             End Sub)
         Assert.Equal({"A Proposta indicada não existe!" & vbNewLine & "Pretende criar uma nova Proposta?"}, msgs)
-        Assert.Equal({"1", "Ref P1", "Construtora Lda", 23.0, ""}, Valores(Le("SELECT * FROM isi_OBR_Propostas_Cab WHERE Proposta='P1'").Single(), "Versao", "Referencia", "Cliente", "IVA", "CodObra"))
+        Assert.Equal({"1", "Ref P1", "Construtora Lda", "Casa d'Ouro", 23.0, ""}, Valores(Le("SELECT * FROM isi_OBR_Propostas_Cab WHERE Proposta='P1'").Single(), "Versao", "Referencia", "Cliente", "Projeto", "IVA", "CodObra"))
         Dim l = Le("SELECT * FROM isi_OBR_Propostas_Lin WHERE Proposta='P1' ORDER BY Capitulo")
         Assert.Equal({"1", "Fundações", -1S}, Valores(l(0), "Capitulo", "Trabalho", "Totaliza"))
         Assert.Equal({"1.1", "Betão", "Sapatas", "M3", 10.0, 100.0, 80.0, 0S}, Valores(l(1), "Capitulo", "Artigo", "Trabalho", "Unidade", "Quant", "VlrUnit", "VlrUnitCusto", "Totaliza"))
@@ -248,9 +249,11 @@ Public Class OrcamentosTests
                 Linha(f, "1.2", "Aço", "Armaduras", "5", "20", "15")
                 Linha(f, "2", "", "Paredes", bTotal:=True)
                 Linha(f, "2.1", "Tijolo", "Alvenaria", "1", "50", "40")
+                ' Chapter 10's line is not chapter 1's.
+                Linha(f, "10.1", "Areia", "Enchimento", "1", "10", "5")
                 Assert.Equal({1100D, 875D, 50D, 40D}, f.GridExcel.Table.Records.Where(Function(r) CInt(r.GetValue("Totaliza")) = -1).
                              SelectMany(Function(r) {CDec(r.GetValue("Total")), CDec(r.GetValue("TotalCusto"))}).ToArray())
-                Assert.Equal({N2(1150), N2(1414.5D)}, {f.Tb_TotalLiq.Text, f.tb_TotalVA.Text})
+                Assert.Equal({N2(1160), N2(1426.8D)}, {f.Tb_TotalLiq.Text, f.tb_TotalVA.Text})
                 ' A subtotal row's item panel: its quantity and prices are locked.
                 Escreve(f.Tb_Cap, "2", f.Tb_Descr)
                 Assert.True(f.cb_Total.Checked)
@@ -505,6 +508,41 @@ Public Class OrcamentosTests
         Assert.Equal({"BET", "Sapatas", "M3", 10.0, 100.0, 1000.0, 0S}, Valores(l(0), "ArtOrc", "Descr", "Un", "QuantOrc", "PUnitOrc", "TotalOrc", "Tipo"))
         Assert.Equal({"FER", 100.0}, Valores(l(1), "ArtOrc", "TotalOrc"))
         Assert.Equal(1100D, CDec(Le("SELECT ValorOrc FROM isi_OBR_Obras WHERE CodObra='OB3'").Single()(0)))
+    End Sub
+
+    <Fact>
+    Public Sub OrcamentoComLinhaNovaImportaDepoisDasGravadas()
+        ' Lines 11 and 12 stored, a line typed in the grid and not yet saved, then an import: the typed line takes
+        ' 23 on saving (the stored maximum + 10 + 1), so the imported one follows it and no stored line is overwritten.
+        Obra("OB7", 0, "11|BET|10|100|0", "12|FER|5|20|0")
+        Dim sFicheiro = IO.Path.Combine(pasta, "acrescimo.xlsx")
+        Using wb As New XLWorkbook
+            Dim ws = wb.Worksheets.Add("Orçamento")
+            ws.Cell("A1").Value = "Orçamento OB7"
+            ws.Cell(14, 2).InsertData({New Object() {"TIJ", "Alvenaria", "M2", 4, 25, 100}})
+            ws.Cell("F15").Value = "Total"
+            wb.SaveAs(sFicheiro)
+        End Using
+        PeloMenu(Of FrmOrcamento)("1.3",
+            Sub(f)
+                Escreve(f.Tb_Obra, "OB7", f.Tb_Desc)
+                f.Tb_Obra.Enabled = False
+                Dim g As DataGridView = f.GridExcel.TableControl
+                For Each c In {"ArtOrc|NOV", "QuantOrc|2", "PUnitOrc|10"}
+                    g.CurrentCell = g.Rows(2).Cells(c.Split("|"c)(0))
+                    g.BeginEdit(True)
+                    g.EditingControl.Text = c.Split("|"c)(1)
+                    g.CurrentCell = g.Rows(2).Cells("Descr")
+                Next
+                Clica(f.Bt_Fix)
+                Clica(f.Bt_Conf)
+            End Sub,
+            Sub(d)
+                d.Controls.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFicheiro
+                d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+            End Sub)
+        Assert.Equal({"11 BET", "12 FER", "23 NOV", "24 TIJ"}, Le("SELECT * FROM isi_OBR_Orcamentos WHERE CodObra='OB7' ORDER BY NumLinha").
+                     Select(Function(r) r("NumLinha") & " " & r("ArtOrc")).ToArray())
     End Sub
 
     <Fact>
