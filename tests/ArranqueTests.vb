@@ -2,7 +2,7 @@ Imports Xunit
 Imports System.Windows.Forms
 Imports sellaTo
 
-' The start (issue 6): FrmLogin against sellaTo.ini next to the program, FrmMain's forbidden options.
+' The start: FrmLogin against sellaTo.ini next to the program, FrmMain's forbidden options.
 Public Class ArranqueTests
     Implements IClassFixture(Of BaseDadosTeste), IDisposable
     Private ReadOnly fx As BaseDadosTeste

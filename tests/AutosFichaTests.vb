@@ -2,7 +2,7 @@ Imports Xunit
 Imports System.Windows.Forms
 Imports sellaTo
 
-' The autos (issue 8) from FrmNewObras (Obras, 1.1): the work's and the extra work's autos statements,
+' The autos from FrmNewObras (Obras, 1.1): the work's and the extra work's autos statements,
 ' new autos (Auto, Auto TM), opened again from their rows (double-click), edited and deleted.
 Public Class AutosFichaTests
     Implements IClassFixture(Of BaseDadosTeste), IDisposable

@@ -2,7 +2,7 @@ Imports Xunit
 Imports System.Windows.Forms
 Imports sellaTo
 
-' The autos (issue 8): FrmAutos opened as FrmNewObras opens it, on a work with a budget (1000), an extra
+' The autos: FrmAutos opened as FrmNewObras opens it, on a work with a budget (1000), an extra
 ' work with its own budget (100) and advances (300, 200 of them recovered by the autos).
 Public Class AutosTests
     Implements IClassFixture(Of BaseDadosTeste)

@@ -4,7 +4,7 @@ Imports sellaTo
 Imports Syncfusion.Windows.Forms.Grid.Grouping
 Imports ClosedXML.Excel
 
-' Consultation and reports (issue 10) through FrmMain's menu: FrmConsultaObra (2.1), FrmAnaliseObras (2.2),
+' Consultation and reports through FrmMain's menu: FrmConsultaObra (2.1), FrmAnaliseObras (2.2),
 ' FrmTotaisObras (2.3), FrmDefinirOpcoes (4.3). Work OB1 has, in March 2024, ERP sales, purchases (expense,
 ' article, subcontract), a transport guide, a consumption and a retention, and the program's labour, equipment,
 ' expenses and indirect costs; a sale in May 2024 is outside that period. OB2 has only labour.

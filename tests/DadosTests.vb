@@ -1,7 +1,7 @@
 Imports Xunit
 Imports sellaTo
 
-' The data jobs (issue 3), through the program's own classes on a database of their own.
+' The data jobs, through the program's own classes on a database of their own.
 Public Class DadosTests
     Implements IClassFixture(Of BaseDadosTeste)
     Private ReadOnly fx As BaseDadosTeste

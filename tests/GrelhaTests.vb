@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports sellaTo
 Imports Syncfusion.Windows.Forms.Grid.Grouping
 
-' The grid stand-ins (issue 4) through the forms that use them: columns, formats and sums of FrmTotaisObras,
+' The grid stand-ins through the forms that use them: columns, formats and sums of FrmTotaisObras,
 ' FrmTrabalhosAMais' editing (validation, Enter, deleting) and a cl_Listas pick list.
 ' The user's actions go to the inner DataGridView (the grid's TableControl): current cell, editing, keys.
 Public Class GrelhaTests

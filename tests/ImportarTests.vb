@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports ClosedXML.Excel
 Imports sellaTo
 
-' Imports from Excel (issue 11): FrmImputarTemposExcel from the Custos menu (3.2 … 3.6 = inOp 0 … 4),
+' Imports from Excel: FrmImputarTemposExcel from the Custos menu (3.2 … 3.6 = inOp 0 … 4),
 ' the sheet picked in the file dialog as a user does. Each sheet holds rows the code skips.
 Public Class ImportarTests
     Implements IClassFixture(Of BaseDadosTeste), IDisposable

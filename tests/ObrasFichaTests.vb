@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports sellaTo
 Imports Syncfusion.Windows.Forms.Grid.Grouping
 
-' The works (issue 7) from the main window: FrmNewObras (Obras, 1.1) creating, loading, editing, copying and
+' The works from the main window: FrmNewObras (Obras, 1.1) creating, loading, editing, copying and
 ' deleting a work, its extra works, advances, archive and cost chart. The ERP's tables are set up here.
 Public Class ObrasFichaTests
     Implements IClassFixture(Of BaseDadosTeste), IDisposable

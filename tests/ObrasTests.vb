@@ -2,7 +2,7 @@ Imports Xunit
 Imports System.Windows.Forms
 Imports sellaTo
 
-' The works (issue 7): the digital archive of a work.
+' The works: the digital archive of a work.
 Public Class ObrasTests
     Implements IClassFixture(Of BaseDadosTeste)
     Private ReadOnly fx As BaseDadosTeste

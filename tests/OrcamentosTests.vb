@@ -4,7 +4,7 @@ Imports ClosedXML.Excel
 Imports sellaTo
 Imports Syncfusion.Windows.Forms.Grid.Grouping
 
-' Budgets (issue 9): FrmIntroduzirOrcamento (proposals, menu 1.2) and FrmOrcamento (a work's budget, menu 1.3),
+' Budgets: FrmIntroduzirOrcamento (proposals, menu 1.2) and FrmOrcamento (a work's budget, menu 1.3),
 ' opened from FrmMain's menu as the user does; message boxes answered Yes (their texts in msgs).
 Public Class OrcamentosTests
     Implements IClassFixture(Of BaseDadosTeste), IDisposable

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Grid.Grouping
 Imports sellaTo
 
-' Parameters and users (issue 11): FrmParametros and FrmUtilizadores from FrmMain's Sistema menu.
+' Parameters and users: FrmParametros and FrmUtilizadores from FrmMain's Sistema menu.
 Public Class SistemaTests
     Implements IClassFixture(Of BaseDadosTeste)
     Private ReadOnly fx As BaseDadosTeste
