@@ -1011,7 +1011,7 @@ Public Class Cl_Dados
         objdados = Nothing
         Return bResultado
     End Function
-    Public Function LerImputDesqesa(ByVal sDesp As String) As DataTable
+    Public Function LerImputDespesa(ByVal sDesp As String) As DataTable
         Dim cupdate As String = String.Empty
         Dim dt As DataTable
 
