@@ -30,21 +30,6 @@ Partial Public Class FrmIntroduzirOrcamento
         dValor = TransformaEmDouble(Tb_Quant.Text.ToString())
         Tb_Quant.Text = dValor.ToString("n2")
     End Sub
-    Private Sub Tb_Quant_TextChanged(sender As Object, e As EventArgs) Handles Tb_Quant.TextChanged
-        ' A second separator is removed, the last one before the caret, e.g. typing "," at the end of
-        ' "12,5" leaves "12,5". Assigning Text raises this event again, but only one separator is
-        ' left then, so it stops. The caret is put back because assigning Text moves it.
-        If Tb_Quant.Text.Contains(DecimalSeparator) Then
-            Dim pos As Integer = Tb_Quant.Text.IndexOf(DecimalSeparator)
-            Dim last_pos As Integer = Tb_Quant.Text.LastIndexOf(DecimalSeparator)
-            If pos <> last_pos Then
-                Dim i As Integer = Tb_Quant.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Quant.SelectionStart - 1, 0))
-                If i < 0 Then i = last_pos
-                Tb_Quant.Text = Tb_Quant.Text.Remove(i, 1)
-                Tb_Quant.SelectionStart = i
-            End If
-        End If
-    End Sub
     Private Sub Tb_Venda_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Tb_Venda.KeyPress
         If Char.IsPunctuation(e.KeyChar) And e.KeyChar.ToString <> DecimalSeparator Or Char.IsLetter(e.KeyChar) Or Char.IsSymbol(e.KeyChar) Then
             e.Handled = True
@@ -59,18 +44,6 @@ Partial Public Class FrmIntroduzirOrcamento
         Dim dValor As Decimal
         dValor = TransformaEmDouble(Tb_Venda.Text.ToString())
         Tb_Venda.Text = dValor.ToString("n2")
-    End Sub
-    Private Sub Tb_Venda_TextChanged(sender As Object, e As EventArgs) Handles Tb_Venda.TextChanged
-        If Tb_Venda.Text.Contains(DecimalSeparator) Then
-            Dim pos As Integer = Tb_Venda.Text.IndexOf(DecimalSeparator)
-            Dim last_pos As Integer = Tb_Venda.Text.LastIndexOf(DecimalSeparator)
-            If pos <> last_pos Then
-                Dim i As Integer = Tb_Venda.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Venda.SelectionStart - 1, 0))
-                If i < 0 Then i = last_pos
-                Tb_Venda.Text = Tb_Venda.Text.Remove(i, 1)
-                Tb_Venda.SelectionStart = i
-            End If
-        End If
     End Sub
     Private Sub Tb_Custo_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Tb_Custo.KeyPress
         If Char.IsPunctuation(e.KeyChar) And e.KeyChar.ToString <> DecimalSeparator Or Char.IsLetter(e.KeyChar) Or Char.IsSymbol(e.KeyChar) Then
@@ -87,18 +60,6 @@ Partial Public Class FrmIntroduzirOrcamento
         dValor = TransformaEmDouble(Tb_Custo.Text.ToString())
         Tb_Custo.Text = dValor.ToString("n2")
     End Sub
-    Private Sub Tb_Custo_TextChanged(sender As Object, e As EventArgs) Handles Tb_Custo.TextChanged
-        If Tb_Custo.Text.Contains(DecimalSeparator) Then
-            Dim pos As Integer = Tb_Custo.Text.IndexOf(DecimalSeparator)
-            Dim last_pos As Integer = Tb_Custo.Text.LastIndexOf(DecimalSeparator)
-            If pos <> last_pos Then
-                Dim i As Integer = Tb_Custo.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb_Custo.SelectionStart - 1, 0))
-                If i < 0 Then i = last_pos
-                Tb_Custo.Text = Tb_Custo.Text.Remove(i, 1)
-                Tb_Custo.SelectionStart = i
-            End If
-        End If
-    End Sub
     ''' <summary>The adjustment's % and value take numbers as Tb_Quant does.</summary>
     Private Sub Tb_Ajuste_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Tb_Per.KeyPress, Tb_Valor.KeyPress
         Tb_Quant_KeyPress(sender, e)
@@ -107,7 +68,12 @@ Partial Public Class FrmIntroduzirOrcamento
         Dim Tb As TextBox = CType(sender, TextBox)
         Tb.Text = CDec(TransformaEmDouble(Tb.Text.ToString())).ToString("n2")
     End Sub
-    Private Sub Tb_Ajuste_TextChanged(sender As Object, e As EventArgs) Handles Tb_Per.TextChanged, Tb_Valor.TextChanged
+    ''' <summary>
+    ''' A second separator is removed, the last one before the caret, e.g. typing "," at the end of
+    ''' "12,5" leaves "12,5". Assigning Text raises this event again, but only one separator is
+    ''' left then, so it stops. The caret is put back because assigning Text moves it.
+    ''' </summary>
+    Private Sub Tb_Numero_TextChanged(sender As Object, e As EventArgs) Handles Tb_Quant.TextChanged, Tb_Venda.TextChanged, Tb_Custo.TextChanged, Tb_Per.TextChanged, Tb_Valor.TextChanged
         Dim Tb As TextBox = CType(sender, TextBox)
         If Tb.Text.IndexOf(DecimalSeparator) <> Tb.Text.LastIndexOf(DecimalSeparator) Then
             Dim i As Integer = Tb.Text.LastIndexOf(DecimalSeparator, Math.Max(Tb.SelectionStart - 1, 0))
