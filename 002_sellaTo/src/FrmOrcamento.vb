@@ -587,10 +587,11 @@ Public Class FrmOrcamento
 
                 ' Ends holding the highest NumLinha of the grid records. Lines still numbered 0
                 ' are counted, because Gravar numbers them after the stored maximum.
-                If TransformaEmInteiro(Rec.GetValue("NumLinha")) = 0 Then
+                Dim iNumLinha As Short = TransformaEmInteiro(Rec.GetValue("NumLinha"))
+                If iNumLinha = 0 Then
                     nSemNum += 1
-                ElseIf TransformaEmInteiro(Rec.GetValue("NumLinha")) > LinhaExcel Then
-                    LinhaExcel = TransformaEmInteiro(Rec.GetValue("NumLinha"))
+                ElseIf iNumLinha > LinhaExcel Then
+                    LinhaExcel = iNumLinha
                 End If
 
                 myExcel.Rows.Add(row)
