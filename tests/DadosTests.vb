@@ -154,5 +154,12 @@ Public Class DadosTests
         Assert.Equal(1, iNivel)
         Assert.False(u.Utilizador_ValidarPassword("JOAO", "segredo10", sNome, iNivel, "", ""))
         Assert.NotEqual("segredo10x", u.Ler("JOAO").Rows(0)("Password"))
+
+        ' An edit that fails halfway (its table has no Nivel) leaves the user as it was.
+        dt = u.Ler("JOAO")
+        dt.Columns.Remove("Nivel")
+        dt.Rows(0)("Password") = "outra"
+        Assert.False(u.Escrever(dt, "JOAO"))
+        Assert.True(u.Utilizador_ValidarPassword("JOAO", "segredo10x", sNome, iNivel, "", ""))
     End Sub
 End Class

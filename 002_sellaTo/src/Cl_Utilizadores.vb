@@ -35,6 +35,8 @@ Public Class Cl_Utilizadores
         cDados.ConectionString = mySession.ConnectionString.ToString
         Dim lsucesso As Boolean = False
         Dim dtTab As DataTable
+        ' the deletes and the inserts stand or fall together
+        Dim oTransacao As New Transactions.TransactionScope
 
         Try
 
@@ -44,7 +46,7 @@ Public Class Cl_Utilizadores
 
             ' apagar Nivel
             strSql = " delete from isi_Utilizadores_OBR WHERE(CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
-            lsucesso = cDados.ExecutaSql(strSql)
+            lsucesso = cDados.ExecutaSql(strSql) And lsucesso
 
             strSql = "SELECT  CodUtil, Nome, Password FROM   isi_Utilizadores WHERE  (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
             dtTab = cDados.DataTable_Get(strSql)
@@ -60,7 +62,7 @@ Public Class Cl_Utilizadores
                 dr.Item("Password") = Edit.Encripta(dtIn.Rows(0)("Password"))
                 Edit = Nothing
                 dtTab.Rows.Add(dr)
-                lsucesso = cDados.DataTable_Set(dtTab, strSql)
+                lsucesso = cDados.DataTable_Set(dtTab, strSql) And lsucesso
 
             End If
 
@@ -74,11 +76,14 @@ Public Class Cl_Utilizadores
                 dr.Item("CodUtil") = dtIn.Rows(0)("CodUtil")
                 dr.Item("Nivel") = dtIn.Rows(0)("Nivel")
                 dtTab.Rows.Add(dr)
-                lsucesso = cDados.DataTable_Set(dtTab, strSql)
+                lsucesso = cDados.DataTable_Set(dtTab, strSql) And lsucesso
 
             End If
 
+            If lsucesso Then oTransacao.Complete()
+            oTransacao.Dispose()
         Catch ex As Exception
+            oTransacao.Dispose()
             lsucesso = False
         End Try
         cDados = Nothing

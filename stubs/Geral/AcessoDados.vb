@@ -1,7 +1,8 @@
 ' Stand-in for the maker's Geral.AcessoDados (data access over the ERP's SQL Server), which can't be
 ' had here. MariaDB stands in for SQL Server: the program's T-SQL goes through TSql.Reescreve and is
 ' handed to MySqlConnector. The connection string is the program's own (Data Source, Initial Catalog,
-' User ID, Password); the options MySqlConnector needs are added to it. Values go in as named parameters
+' User ID, Password); the options MySqlConnector needs are added to it (inside a TransactionScope each open
+' takes the same session, as SQL Server's does without escalating). Values go in as named parameters
 ' (@Nome in the text, "@Nome" → value in parametros), handed to MySqlConnector after the rewrite.
 Imports MySqlConnector
 
@@ -10,7 +11,7 @@ Namespace Geral
         Public Property ConectionString As String
 
         Friend Function Abre() As MySqlConnection
-            Dim cn As New MySqlConnection(ConectionString & ";CharacterSet=utf8mb4;SslMode=None;ConvertZeroDateTime=True")
+            Dim cn As New MySqlConnection(ConectionString & ";CharacterSet=utf8mb4;SslMode=None;ConvertZeroDateTime=True;UseXaTransactions=False")
             cn.Open()
             ' Literals and CASTs take the database's collation, as on SQL Server (else UNIONs of them fail).
             Using cmd As New MySqlCommand("SET collation_connection = utf8mb4_uca1400_as_ci", cn) : cmd.ExecuteNonQuery() : End Using
@@ -48,20 +49,20 @@ Namespace Geral
             Return ExecutaSqlEmTransacao(New List(Of String) From {sql})
         End Function
 
-        ''' <summary>Runs the statements in one transaction: all or nothing.</summary>
+        ''' <summary>Runs the statements in one transaction (the caller's TransactionScope, if there is one): all or nothing.</summary>
         Public Function ExecutaSqlEmTransacao(sqls As List(Of String), Optional parametros As Dictionary(Of String, Object) = Nothing) As Boolean
-            Using cn = Abre(), tr = cn.BeginTransaction()
+            Using cn = Abre(), tr = If(Transactions.Transaction.Current Is Nothing, cn.BeginTransaction(), Nothing)
                 Try
                     For Each s In sqls
                         Using cmd = Comando(s, cn, parametros, tr)
                             cmd.ExecuteNonQuery()
                         End Using
                     Next
-                    tr.Commit()
+                    tr?.Commit()
                     Return True
                 Catch ex As MySqlException
                     Console.Error.WriteLine("AcessoDados: " & ex.Message)
-                    tr.Rollback()
+                    tr?.Rollback()
                     Return False
                 End Try
             End Using
